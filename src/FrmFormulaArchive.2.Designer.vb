@@ -1,0 +1,52 @@
+Partial Class FrmFormulaArchive
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents pnlStileHeader As Panel
+    Friend WithEvents pnlStileLinea As Panel
+    Friend WithEvents lblStileTitolo As Label
+    Friend WithEvents lblStileSottotitolo As Label
+    Friend WithEvents pnlCard1 As Panel
+    Friend WithEvents pnlCard2 As Panel
+    Friend WithEvents Label1 As Label
+    Friend WithEvents txtSearch As TextBox
+    Friend WithEvents cboFiltroStato As ComboBox
+    Friend WithEvents cboFiltroFamiglia As ComboBox
+    Friend WithEvents cboFiltroVoc As ComboBox
+    Friend WithEvents cboFiltroAutore As ComboBox
+    Friend WithEvents chkFiltroPrezzi As CheckBox
+    Friend WithEvents chkFiltroObsolete As CheckBox
+    Friend WithEvents chkFiltroVoc As CheckBox
+    Friend WithEvents lblConteggio As Label
+    Friend WithEvents TabControl1 As TabControl
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents TabPage2 As TabPage
+    Friend WithEvents dgvFormulas As DataGridView
+    Friend WithEvents colID As DataGridViewTextBoxColumn
+    Friend WithEvents colStato As DataGridViewTextBoxColumn
+    Friend WithEvents colCodice As DataGridViewTextBoxColumn
+    Friend WithEvents colNome As DataGridViewTextBoxColumn
+    Friend WithEvents colVer As DataGridViewTextBoxColumn
+    Friend WithEvents colCosto As DataGridViewTextBoxColumn
+    Friend WithEvents colVoc As DataGridViewTextBoxColumn
+    Friend WithEvents colModifica As DataGridViewTextBoxColumn
+    Friend WithEvents colAutore As DataGridViewTextBoxColumn
+    Friend WithEvents colAvvisi As DataGridViewTextBoxColumn
+    Friend WithEvents Label2 As Label
+    Friend WithEvents txtFormulaNotes As RichTextBox
+    Friend WithEvents lblFormulaA As Label
+    Friend WithEvents cboFormulaA As ComboBox
+    Friend WithEvents btnScambia As Button
+    Friend WithEvents lblFormulaB As Label
+    Friend WithEvents cboFormulaB As ComboBox
+    Friend WithEvents lblDft As Label
+    Friend WithEvents txtConfrontoDFT As TextBox
+    Friend WithEvents lblConfrontoAvviso As Label
+    Friend WithEvents dgvConfronto As DataGridView
+    Friend WithEvents colCfParametro As DataGridViewTextBoxColumn
+    Friend WithEvents colCfA As DataGridViewTextBoxColumn
+    Friend WithEvents colCfB As DataGridViewTextBoxColumn
+    Friend WithEvents colCfDiff As DataGridViewTextBoxColumn
+    Friend WithEvents colCfPerc As DataGridViewTextBoxColumn
+    Friend WithEvents lblComposizione As Label
+    Friend WithEvents dgvConfrontoComp As DataGridView
+End Class

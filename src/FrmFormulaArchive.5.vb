@@ -1,0 +1,444 @@
+Imports System.Text
+Imports System.Text.Json
+Imports System.Drawing.Drawing2D
+Imports ClosedXML.Excel
+Imports MacroMix.Dati
+Imports MacroMix.FrmFormulaArchive.GestoreDB
+
+Partial Public Class FrmFormulaArchive
+    Inherits System.Windows.Forms.Form
+
+    ' Flag anti-ri-entrancy: impedisce cicli quando il codice programmatico
+    ' assegna il SelectedIndex di una combo, scatenando SelectedIndexChanged.
+    Private _aggiornamento_in_corso As Boolean
+
+    Private Shared ReadOnly _coloreValore As Color
+    Private Shared ReadOnly _coloreQuantita As Color
+    Private Shared ReadOnly _coloreAvviso As Color
+
+    Private Sub PopolaComboCategoria(tabella As DataTable)
+        ' Remember the current choice so it can be restored after the list is rebuilt.
+        Dim selezionato As String = ValoreCombo(cmbCategoria)
+        Dim valori As New List(Of String)
+        Dim indice As Integer
+        For Each riga As DataRow In tabella.Rows
+            Dim valore As String = Convert.ToString(riga("")).Trim()
+            ' Duplicates that differ only in case collapse into the first spelling met.
+            If valore <> "" AndAlso Not valori.Contains(valore, StringComparer.OrdinalIgnoreCase) Then
+                valori.Add(valore)
+            End If
+        Next
+        valori.Sort(StringComparer.OrdinalIgnoreCase)
+        cmbCategoria.Items.Clear()
+        cmbCategoria.Items.Add(New VoceCombo(Traduzioni.Trad(""), ""))
+        ' If the previous choice no longer exists, the first entry is selected.
+        indice = 0
+        For Each valore As String In valori
+            cmbCategoria.Items.Add(New VoceCombo(valore, valore))
+            If String.Equals(valore, selezionato, StringComparison.OrdinalIgnoreCase) Then
+                indice = cmbCategoria.Items.Count - 1
+            End If
+        Next
+        ' Setting SelectedIndex raises SelectedIndexChanged.
+        cmbCategoria.SelectedIndex = indice
+    End Sub
+
+    Private Shared Function ValoreCombo(combo As ComboBox) As String
+        ' Returns an empty string when nothing, or something other than a VoceCombo, is selected.
+        Dim voce As VoceCombo = TryCast(combo.SelectedItem, VoceCombo)
+        If voce IsNot Nothing Then
+            Return voce.Valore
+        End If
+        Return ""
+    End Function
+
+    '──────────────────────────────────────────────────────────────────────────
+    '  EVENTI COMBO FILTRO
+    '──────────────────────────────────────────────────────────────────────────
+    ''' <summary>
+    ''' Metodo generico chiamato da tutte le combo di filtro.
+    ''' Ricorda la riga selezionata, applica tutti i filtri, poi:
+    '''  - Se la riga è ancora visibile dopo il filtro, la mantiene.
+    '''  - Se la riga non è più visibile, sposta la selezione alla prima
+    '''    riga disponibile.
+    ''' In entrambi i casi aggiorna il dettaglio.
+    ''' Evita ricorsione usando un flag anti-rientro.
+    ''' </summary>
+    Private Sub ComboFiltro_Changed(sender As Object, e As EventArgs)
+        If Not _aggiornamento_in_corso Then
+            Dim idCorrente As Integer = IdFormulaCorrente()
+            ' Remember the id before filtering, because changing RowFilter rebinds the grid and
+            ' can move or drop the current row.
+            _aggiornamento_in_corso = True
+            ' The flag mutes SelectionChanged while the view is rebuilt, so the detail is
+            ' refreshed once below and not once per intermediate row.
+            Try
+                ApplicaFiltri()
+            Finally
+                ' Reset in Finally so that an exception raised while setting RowFilter cannot
+                ' leave every later combo and selection event muted.
+                _aggiornamento_in_corso = False
+            End Try
+            ' Keep the same formula if it survived the filter; otherwise fall back to the first
+            ' visible row, which does nothing on an empty view.
+            If Not SelezionaFormula(idCorrente) Then
+                SelezionaPrimaRiga()
+            End If
+            AggiornaDettaglio()
+        End If
+    End Sub
+
+    ''' <summary>Applica in memoria tutti i filtri su griglia e contatore.</summary>
+    ''' <remarks>
+    ''' Applica i filtri direttamente al DataTable in memoria tramite DefaultView.RowFilter,
+    ''' senza alcuna query: il DataTable è già legato alla griglia.
+    ''' DefaultView.Count restituisce immediatamente il numero di righe visibili dopo
+    ''' il filtro, senza dover iterare o bindare nuovamente la griglia.
+    ''' </remarks>
+    Private Sub ApplicaFiltri()
+        ' Does nothing unless the grid is bound directly to a DataTable.
+        Dim tabella As DataTable = TryCast(dgvFormule.DataSource, DataTable)
+        If tabella IsNot Nothing Then
+            Dim condizioni As New List(Of String)
+            Dim testo As String = txtCerca.Text.Trim()
+            Dim tipo, gruppo, stato, categoria As String
+            If testo <> "" Then
+                Dim modello As String = EscapeLike(testo)
+                condizioni.Add("" & modello & "" & modello & "" & modello & "" & modello & "")
+            End If
+            tipo = ValoreCombo(cmbTipo)
+            If tipo <> "" Then
+                condizioni.Add("" & SqlString(tipo) & "'")
+            End If
+            gruppo = ValoreCombo(cmbGruppo)
+            If gruppo <> "" Then
+                condizioni.Add("" & SqlString(gruppo) & "'")
+            End If
+            stato = ValoreCombo(cmbStato)
+            If stato = "" Then
+                condizioni.Add("")
+            ElseIf stato <> "" Then
+                condizioni.Add("" & SqlString(stato) & "'")
+            End If
+            categoria = ValoreCombo(cmbCategoria)
+            If categoria <> "" Then
+                condizioni.Add("" & SqlString(categoria) & "'")
+            End If
+            If chkFiltro1.Checked Then
+                condizioni.Add("")
+            End If
+            If chkFiltro2.Checked Then
+                condizioni.Add("")
+            End If
+            If chkFiltro3.Checked Then
+                condizioni.Add("")
+            End If
+            tabella.DefaultView.RowFilter = String.Join("", condizioni)
+            ' The counter shows visible rows after filtering against all loaded rows.
+            lblContatore.Text = String.Format(Traduzioni.Trad(""), tabella.DefaultView.Count, tabella.Rows.Count)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Only doubles single quotes, so the value cannot close the quoted literal. It does not escape
+    ''' wildcards, so it is meant for equality tests, not LIKE.
+    ''' </summary>
+    Private Shared Function SqlString(valore As String) As String
+        Return valore.Replace("'", "''")
+    End Function
+
+    ''' <summary>
+    ''' Escapes a value for a LIKE pattern in a DataColumn expression: quotes are doubled, and * and
+    ''' % (the wildcards) and the brackets are each wrapped in brackets so they match literally.
+    ''' Example: 50%[a] becomes 50[%][[]a[]].
+    ''' </summary>
+    Private Shared Function EscapeLike(valore As String) As String
+        Dim builder As New StringBuilder
+        For Each carattere As Char In valore
+            Select Case carattere
+                Case "'"c
+                    builder.Append("''")
+                Case "["c
+                    builder.Append("[[]")
+                Case "]"c
+                    builder.Append("[]]")
+                Case "*"c
+                    builder.Append("[*]")
+                Case "%"c
+                    builder.Append("[%]")
+                Case Else
+                    builder.Append(carattere)
+            End Select
+        Next
+        Return builder.ToString()
+    End Function
+
+    '──────────────────────────────────────────────────────────────────────────
+    '  EVENTI DI COLORAZIONE DELLA GRIGLIA
+    '──────────────────────────────────────────────────────────────────────────
+    ''' <summary>
+    ''' Disegna le colonne "Tipo formula" e "Compilazione" come indicatori a
+    ''' pillola colorati, affiancati in ordine fisso, solo per i segnali
+    ''' realmente attivi per quella formula.
+    ''' La larghezza di ogni indicatore deriva dal testo reale.
+    ''' </summary>
+    Private Sub dgvFormule_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs)
+        If e.RowIndex >= 0 Then
+            If e.ColumnIndex = colTipo.Index OrElse e.ColumnIndex = colCompilazione.Index Then
+                Dim riga As DataRowView = TryCast(dgvFormule.Rows(e.RowIndex).DataBoundItem, DataRowView)
+                If riga IsNot Nothing Then
+                    ' Paint the background including the selection colour; e.Handled below then
+                    ' suppresses the default cell text.
+                    e.PaintBackground(e.CellBounds, True)
+                    Dim g As Graphics = e.Graphics
+                    g.SmoothingMode = SmoothingMode.AntiAlias
+                    ' The font is created for every painted cell and disposed at the end of the
+                    ' block.
+                    Using carattere As New Font(dgvFormule.Font.FontFamily, 7.5F, FontStyle.Bold)
+                        Dim indicatori As New List(Of (String, Color))
+                        If e.ColumnIndex = colTipo.Index Then
+                            Dim tipo As String = Convert.ToString(riga(""))
+                            indicatori.Add((EtichettaTipo(tipo).ToUpper(), ColoreTipo(tipo)))
+                        Else
+                            Dim valore As Integer = CInt(ValoreNumerico(riga("")))
+                            Dim quantita As Integer = CInt(ValoreNumerico(riga("")))
+                            Dim stato As Integer = CInt(ValoreNumerico(riga("")))
+                            ' Values are rounded by CInt; zero or negative amounts produce no
+                            ' badge.
+                            If valore > 0 Then
+                                indicatori.Add((Moneta.Simbolo & "" & CStr(valore), _coloreValore))
+                            End If
+                            If quantita > 0 Then
+                                indicatori.Add(("" & CStr(quantita), _coloreQuantita))
+                            End If
+                            If stato = 2 Then
+                                indicatori.Add(("", _coloreQuantita))
+                            End If
+                            If stato = 1 Then
+                                indicatori.Add(("", _coloreValore))
+                            End If
+                            If Convert.ToString(riga("")) = "" Then
+                                indicatori.Add(("", _coloreAvviso))
+                            End If
+                        End If
+
+                        ' Badge height is the font height plus 6, capped at cell height minus 8.
+                        ' Example: a 22 px cell with a 12 px font gives Min(14, 18) = 14, and y is
+                        ' offset by (22 - 14) \ 2 = 4.
+                        Dim altezza As Integer = Math.Min(e.CellBounds.Height - 8, CInt(carattere.GetHeight(g)) + 6)
+                        Dim x As Integer = e.CellBounds.X + 6
+                        Dim y As Integer = e.CellBounds.Y + (e.CellBounds.Height - altezza) \ 2
+                        ' Only a lone type badge is centred; Math.Max keeps a 4 px left margin
+                        ' when the text is wider than the cell.
+                        If e.ColumnIndex = colTipo.Index AndAlso indicatori.Count = 1 Then
+                            Dim larghezzaTotale As Integer = TextRenderer.MeasureText(indicatori(0).Item1, carattere).Width + 8
+                            x = e.CellBounds.X + Math.Max(4, (e.CellBounds.Width - larghezzaTotale) \ 2)
+                        End If
+                        Dim selezionata As Boolean = (e.State And DataGridViewElementStates.Selected) <> 0
+
+                        For Each indicatore As (String, Color) In indicatori
+                            Dim larghezza As Integer = TextRenderer.MeasureText(indicatore.Item1, carattere).Width + 8
+                            ' Badges keep a fixed order and stop at the first one that would cross
+                            ' the right edge minus 2 px, so later badges are dropped rather than
+                            ' clipped.
+                            If x + larghezza > e.CellBounds.Right - 2 Then
+                                Exit For
+                            End If
+                            Dim area As New Rectangle(x, y, larghezza, altezza)
+                            ' Unselected rows use a faint fill (alpha 38) and a stronger border
+                            ' (alpha 150). Selected rows use a solid fill with white border and
+                            ' text so the badge stays readable on the selection colour.
+                            Using pennello As New SolidBrush(If(selezionata, indicatore.Item2, Color.FromArgb(38, indicatore.Item2)))
+                                Using penna As New Pen(If(selezionata, Color.White, Color.FromArgb(150, indicatore.Item2)))
+                                    Using percorso As GraphicsPath = PercorsoArrotondato(area, altezza \ 2)
+                                        g.FillPath(pennello, percorso)
+                                        g.DrawPath(penna, percorso)
+                                    End Using
+                                End Using
+                            End Using
+                            TextRenderer.DrawText(g, indicatore.Item1, carattere, area,
+                                                  If(selezionata, Color.White, indicatore.Item2),
+                                                  TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.NoPadding)
+                            ' Each badge is its text width plus 8 px of padding, followed by a 4
+                            ' px gap.
+                            x += larghezza + 4
+                        Next
+                    End Using
+                    e.Handled = True
+                End If
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' With raggio equal to half the height, the four corner arcs meet and the shape becomes a
+    ''' pill.
+    ''' </summary>
+    Private Shared Function PercorsoArrotondato(area As Rectangle, raggio As Integer) As GraphicsPath
+        Dim percorso As New GraphicsPath()
+        ' The diameter is at least 2, so no arc is given zero size.
+        Dim diametro As Integer = Math.Max(2, raggio * 2)
+        percorso.AddArc(area.X, area.Y, diametro, diametro, 180.0F, 90.0F)
+        percorso.AddArc(area.Right - diametro, area.Y, diametro, diametro, 270.0F, 90.0F)
+        percorso.AddArc(area.Right - diametro, area.Bottom - diametro, diametro, diametro, 0.0F, 90.0F)
+        percorso.AddArc(area.X, area.Bottom - diametro, diametro, diametro, 90.0F, 90.0F)
+        percorso.CloseFigure()
+        Return percorso
+    End Function
+
+    Private Sub dgvFormule_CellToolTipTextNeeded(sender As Object, e As DataGridViewCellToolTipTextNeededEventArgs)
+        If e.RowIndex >= 0 AndAlso e.ColumnIndex = colCompilazione.Index Then
+            Dim riga As DataRowView = TryCast(dgvFormule.Rows(e.RowIndex).DataBoundItem, DataRowView)
+            If riga IsNot Nothing Then
+                e.ToolTipText = Convert.ToString(riga(""))
+            End If
+        End If
+    End Sub
+
+    Private Function SelezionaFormula(id As Integer) As Boolean
+        ' Zero or a negative id means no formula, as returned by IdFormulaCorrente.
+        If id <= 0 Then
+            Return False
+        End If
+        For Each riga As DataGridViewRow In dgvFormule.Rows
+            If Convert.ToInt32(riga.Cells(colId.Index).Value) = id Then
+                dgvFormule.ClearSelection()
+                riga.Selected = True
+                ' Setting CurrentCell moves CurrentRow as well, which RigaCorrente and
+                ' IdFormulaCorrente read.
+                dgvFormule.CurrentCell = riga.Cells(colNome.Index)
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+    Private Sub SelezionaPrimaRiga()
+        If dgvFormule.Rows.Count <> 0 Then
+            dgvFormule.ClearSelection()
+            dgvFormule.Rows(0).Selected = True
+            dgvFormule.CurrentCell = dgvFormule.Rows(0).Cells(colNome.Index)
+        End If
+    End Sub
+
+    Private Sub SelezionaRigaIndice(indice As Integer)
+        If dgvFormule.Rows.Count <> 0 Then
+            ' Clamp into the valid range. Example: index 10 with 4 rows selects row 3; -1 selects
+            ' row 0.
+            indice = Math.Max(0, Math.Min(indice, dgvFormule.Rows.Count - 1))
+            dgvFormule.ClearSelection()
+            dgvFormule.Rows(indice).Selected = True
+            dgvFormule.CurrentCell = dgvFormule.Rows(indice).Cells(colNome.Index)
+        End If
+    End Sub
+
+    Private Function IdFormulaCorrente() As Integer
+        If dgvFormule.CurrentRow Is Nothing Then
+            Return 0
+        End If
+        Dim valore As Object = dgvFormule.CurrentRow.Cells(colId.Index).Value
+        ' A missing row or a null id both give 0, which callers treat as no formula.
+        If valore Is Nothing OrElse valore Is DBNull.Value Then
+            Return 0
+        End If
+        Return Convert.ToInt32(valore)
+    End Function
+
+    Private Function RigaCorrente() As DataRowView
+        If dgvFormule.CurrentRow Is Nothing Then
+            Return Nothing
+        End If
+        Return TryCast(dgvFormule.CurrentRow.DataBoundItem, DataRowView)
+    End Function
+
+    Private Function IdSelezionati() As List(Of Integer)
+        Dim ids As New List(Of Integer)
+        For Each riga As DataGridViewRow In dgvFormule.SelectedRows
+            Dim valore As Object = riga.Cells(colId.Index).Value
+            ' Rows with a null id are skipped.
+            If valore IsNot Nothing AndAlso valore IsNot DBNull.Value Then
+                ids.Add(Convert.ToInt32(valore))
+            End If
+        Next
+        ' When no whole row is selected, fall back to the current row so actions still have a
+        ' target.
+        If ids.Count = 0 AndAlso IdFormulaCorrente() > 0 Then
+            ids.Add(IdFormulaCorrente())
+        End If
+        Return ids
+    End Function
+
+    Private Sub dgvFormule_SelectionChanged(sender As Object, e As EventArgs)
+        ' Muted while filters are applied; ComboFiltro_Changed refreshes the detail itself
+        ' afterwards.
+        If Not _aggiornamento_in_corso Then
+            AggiornaDettaglio()
+        End If
+    End Sub
+
+    Private Sub AggiornaDettaglio()
+        ' Clear first so no stale note stays on screen when there is no current row.
+        PulisciDettaglio()
+        txtNote.Clear()
+        Dim riga As DataRowView = RigaCorrente()
+        If riga IsNot Nothing Then
+            Dim note As String = Convert.ToString(riga("")).Trim()
+            txtNote.Text = If(note = "", Traduzioni.Trad(""), note)
+        End If
+    End Sub
+
+    Private Function LeggiDettagli(id As Integer) As List(Of VoceDettaglio)
+        Dim voci As New List(Of VoceDettaglio)
+        Using connessione As SqliteConnection = ApriConnessione()
+            Using comando As New SqliteCommand("", connessione)
+                ' The id is passed as a parameter, not concatenated into the SQL text.
+                comando.Parameters.AddWithValue("", id)
+                Using lettore As SqliteDataReader = comando.ExecuteReader()
+                    While lettore.Read()
+                        voci.Add(New VoceDettaglio With {
+                            .Nome = Convert.ToString(lettore("")),
+                            .Note = Convert.ToString(lettore("")),
+                            .Unita = Convert.ToString(lettore("")),
+                            .Valore = ValoreNumerico(lettore(""))
+                        })
+                    End While
+                End Using
+            End Using
+        End Using
+        ' Empty list when the query returns no rows.
+        Return voci
+    End Function
+
+    Private Shared Function TraduciCategoria(categoria As String) As String
+        If String.IsNullOrWhiteSpace(categoria) Then
+            Return Traduzioni.Trad("")
+        End If
+        Dim chiave As String = "" & categoria.Trim()
+        Dim tradotto As String = Traduzioni.Trad(chiave)
+        ' When Trad returns the key unchanged it is treated as untranslated, and the trimmed raw
+        ' category is shown.
+        Return If(tradotto = chiave, categoria.Trim(), tradotto)
+    End Function
+
+    Private Shared Function ColoreCategoria(categoria As String) As Color
+        ' Matching is on the trimmed, lower-case name; unknown categories fall back to grey.
+        Select Case categoria.Trim().ToLowerInvariant()
+            Case "", ""
+                Return Color.FromArgb(46, 117, 182)
+            Case "", ""
+                Return Color.FromArgb(123, 97, 200)
+            Case "", ""
+                Return Color.FromArgb(220, 90, 60)
+            Case "", ""
+                Return Color.FromArgb(170, 140, 90)
+            Case ""
+                Return Color.FromArgb(230, 150, 30)
+            Case ""
+                Return Color.FromArgb(40, 170, 200)
+            Case ""
+                Return Color.FromArgb(40, 140, 80)
+            Case Else
+                Return Color.FromArgb(120, 130, 145)
+        End Select
+    End Function
+End Class
