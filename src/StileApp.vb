@@ -19,8 +19,8 @@ Public Module StileApp
 		' A form that already holds a control with this name is only refreshed. Blank texts keep
 		' the old ones, and nothing is shifted or added a second time.
 		If frm.Controls.ContainsKey(NomeHeaderStile) Then
-			ImpostaTestiHeader(frm, NomeHeaderStile, titolo)
-			ImpostaTestiHeader(frm, NomeHeaderStile & ".testo2", sottotitolo)
+			ImpostaTestiHeader(frm, "lblStileTitolo", titolo)
+			ImpostaTestiHeader(frm, "lblStileSottotitolo", sottotitolo)
 			StileControlli(frm)
 			AdattaFormSchermo(frm)
 			Return
@@ -83,11 +83,11 @@ Public Module StileApp
 	End Sub
 
 	Private Function CreaHeader(frm As Form, titolo As String, sottotitolo As String, altezza As Integer) As Panel
-		Dim pannello As New Panel With {.Dock = DockStyle.Top, .Height = altezza, .BackColor = TemaBlu}
+		Dim pannello As New Panel With {.Name = NomeHeaderStile, .Dock = DockStyle.Top, .Height = altezza, .BackColor = TemaBlu}
 		Dim accento As New Panel With {.Dock = DockStyle.Bottom, .Height = DimPx(frm, 3), .BackColor = TemaAccento}
-		Dim titoloLbl As New Label With {.AutoSize = True, .Text = titolo, .ForeColor = Color.White, .BackColor = Color.Transparent,
+		Dim titoloLbl As New Label With {.Name = "lblStileTitolo", .AutoSize = True, .Text = titolo, .ForeColor = Color.White, .BackColor = Color.Transparent,
 		  .Font = New Font(self.TipoCarattere, 15, FontStyle.Bold), .Location = New Point(DimPx(frm, 20), DimPx(frm, 6))}
-		Dim sottoLbl As New Label With {.AutoSize = True, .Text = sottotitolo, .ForeColor = Color.FromArgb(160, 190, 220), .BackColor = Color.Transparent,
+		Dim sottoLbl As New Label With {.Name = "lblStileSottotitolo", .AutoSize = True, .Text = sottotitolo, .ForeColor = Color.FromArgb(160, 190, 220), .BackColor = Color.Transparent,
 		  .Font = New Font(self.TipoCarattere, 9, FontStyle.Regular), .Location = New Point(DimPx(frm, 22), DimPx(frm, 34))}
 		pannello.Controls.Add(accento)
 		pannello.Controls.Add(titoloLbl)
@@ -103,7 +103,7 @@ Public Module StileApp
 	''' <summary>Se il form supera l'area utile dello schermo corrente, abilita lo scorrimento
 	''' e limita la dimensione, così da non coprire la barra delle applicazioni né uscire dallo
 	''' schermo. Centra poi la finestra sul parent (caso dialog) o sull'area utile.</summary>
-	Private Sub AdattaFormSchermo(frm As Form)
+	Public Sub AdattaFormSchermo(frm As Form)
 		Dim Area As Rectangle = Screen.FromControl(frm).WorkingArea
 		If frm.Width > Area.Width OrElse frm.Height > Area.Height Then
 			' The scroll area keeps the full client size before the window shrinks, so clipped
@@ -322,7 +322,7 @@ Public Module StileApp
 	''' <summary>Applica un ridimensionamento in pixel in relazione all'impostazione DPI dell'ambiente.</summary>
 	Private Function DimPx(controllo As Control, pixel As Integer) As Integer
 		' 96 DPI is 100% scaling, so 24 becomes 36 at 144 DPI.
-		Return CInt(pixel * controllo.DeviceDpi / 96)
+		Return CInt(pixel * controllo.CreateGraphics().DpiX / 96)
 	End Function
 #End Region
 End Module

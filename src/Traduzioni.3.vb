@@ -3,9 +3,8 @@ Partial Public Module Traduzioni
     ''' <summary>
     ''' Maps each key to its translations, with one slot per LinguaApp value cast to Integer.
     ''' </summary>
-    Private ReadOnly dvx As Dictionary(Of String, String())
+    Private ReadOnly dvx As New Dictionary(Of String, String())
 
-    Public Property LinguaCorrente As LinguaApp
 
     ''' <summary>
     ''' Fallback order is the current language's slot, then slot 1, then slot 0, then the key

@@ -10,7 +10,8 @@ Namespace Dati
         ''' <summary>
         ''' One file per machine, shared by all Windows users of this computer.
         ''' </summary>
-        Public Const PercorsoConfig As String = "C:\ProgramData\MacroMix\config.json"
+        ' Windows gives C:\ProgramData; elsewhere (Mono) the user's data folder, which is writable.
+        Public PercorsoConfig As String = Path.Combine(Environment.GetFolderPath(If(Path.DirectorySeparatorChar = "\"c, Environment.SpecialFolder.CommonApplicationData, Environment.SpecialFolder.LocalApplicationData)), "MacroMix", "config.json")
 
         ''' <summary>
         ''' This is set before the file is read, so a failed read is never retried and the getters

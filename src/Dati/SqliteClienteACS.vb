@@ -19,11 +19,11 @@ Public Class SqliteConnection
         Me.ConnectionString = connectionString
     End Sub
     Public Sub Open()
-        If Config.Modalita = Config.ModalitaAvvio.Locale Then
+        If Config.Modalita = ModalitaAccesso.Locale Then
             Try
                 ConnessioneReale = New Microsoft.Data.Sqlite.SqliteConnection(ConnectionString)
                 ConnessioneReale.Open()
-            Catch ex As SqliteException
+            Catch ex As Microsoft.Data.Sqlite.SqliteException
                 Throw Traduci(ex)
             End Try
         Else
@@ -35,10 +35,10 @@ Public Class SqliteConnection
     End Sub
 
     Public Function BeginTransaction() As SqliteTransaction
-        If Config.Modalita = Config.ModalitaAvvio.Locale Then
+        If Config.Modalita = ModalitaAccesso.Locale Then
             Try
                 Return New SqliteTransaction(Me, ConnessioneReale.BeginTransaction())
-            Catch ex As SqliteException
+            Catch ex As Microsoft.Data.Sqlite.SqliteException
                 Throw Traduci(ex)
             End Try
         Else
@@ -51,20 +51,20 @@ Public Class SqliteConnection
     End Function
 
     Public Sub BackupDatabase(ByVal destinazione As SqliteConnection)
-        If Config.Modalita <> Config.ModalitaAvvio.Locale Then
+        If Config.Modalita <> ModalitaAccesso.Locale Then
             ' Checked before touching ConnessioneReale, which is never opened in remote mode.
             Throw New NotSupportedException("Database backup must be performed from the PC that hosts the database (the one running in local mode), not from a PC connected over the network.")
         End If
         Try
             ' The destination must be an open local connection.
             ConnessioneReale.BackupDatabase(destinazione.ConnessioneReale)
-        Catch ex As SqliteException
+        Catch ex As Microsoft.Data.Sqlite.SqliteException
             Throw Traduci(ex)
         End Try
     End Sub
 
     Public Sub Close()
-        If Config.Modalita = Config.ModalitaAvvio.Locale Then
+        If Config.Modalita = ModalitaAccesso.Locale Then
             If ConnessioneReale IsNot Nothing Then ConnessioneReale.Close()
         Else
             ' An empty id means never opened or already closed, so Close can be called more than
@@ -88,7 +88,7 @@ Public Class SqliteConnection
     End Sub
 
     Public Shared Sub ClearAllPools()
-        If Config.Modalita = Config.ModalitaAvvio.Locale Then
+        If Config.Modalita = ModalitaAccesso.Locale Then
             ' Only local connections are pooled, so in remote mode there is nothing to clear.
             Microsoft.Data.Sqlite.SqliteConnection.ClearAllPools()
         End If
@@ -113,10 +113,10 @@ Public Class SqliteTransaction
             ' The flag is set before the call, so a failing commit still counts as finished and
             ' Dispose will not try to roll it back.
             _conclusa = True
-            If Config.Modalita = Config.ModalitaAvvio.Locale Then
+            If Config.Modalita = ModalitaAccesso.Locale Then
                 Try
                     TransazioneReale.Commit()
-                Catch ex As SqliteException
+                Catch ex As Microsoft.Data.Sqlite.SqliteException
                     Throw Traduci(ex)
                 End Try
             Else
@@ -129,7 +129,7 @@ Public Class SqliteTransaction
     Public Sub Rollback()
         If Not _conclusa Then
             _conclusa = True
-            If Config.Modalita = Config.ModalitaAvvio.Locale Then
+            If Config.Modalita = ModalitaAccesso.Locale Then
                 ' Local rollback errors are not passed through Traduci and surface as
                 ' SqliteException.
                 TransazioneReale.Rollback()
@@ -184,7 +184,7 @@ Public Class SqliteCommand
         Inizializza()
     End Sub
     Private Sub Inizializza()
-        If Config.Modalita = Config.ModalitaAvvio.Locale Then
+        If Config.Modalita = ModalitaAccesso.Locale Then
             ComandoReale = New Microsoft.Data.Sqlite.SqliteCommand(CommandText, Connection.ConnessioneReale)
             If Transaction IsNot Nothing Then
                 ComandoReale.Transaction = Transaction.TransazioneReale
@@ -193,10 +193,10 @@ Public Class SqliteCommand
     End Sub
 
     Public Function ExecuteNonQuery() As Integer
-        If Config.Modalita = Config.ModalitaAvvio.Locale Then
+        If Config.Modalita = ModalitaAccesso.Locale Then
             Try
                 Return ComandoReale.ExecuteNonQuery()
-            Catch ex As SqliteException
+            Catch ex As Microsoft.Data.Sqlite.SqliteException
                 Throw Traduci(ex)
             End Try
         Else
@@ -212,10 +212,10 @@ Public Class SqliteCommand
     End Function
 
     Public Function ExecuteScalar() As Object
-        If Config.Modalita = Config.ModalitaAvvio.Locale Then
+        If Config.Modalita = ModalitaAccesso.Locale Then
             Try
                 Return ComandoReale.ExecuteScalar()
-            Catch ex As SqliteException
+            Catch ex As Microsoft.Data.Sqlite.SqliteException
                 Throw Traduci(ex)
             End Try
         Else
@@ -226,10 +226,10 @@ Public Class SqliteCommand
     End Function
 
     Public Function ExecuteReader() As SqliteDataReader
-        If Config.Modalita = Config.ModalitaAvvio.Locale Then
+        If Config.Modalita = ModalitaAccesso.Locale Then
             Try
                 Return New SqliteDataReader(ComandoReale.ExecuteReader())
-            Catch ex As SqliteException
+            Catch ex As Microsoft.Data.Sqlite.SqliteException
                 Throw Traduci(ex)
             End Try
         Else
@@ -408,12 +408,12 @@ Public Class SqliteDataReader
         If _readerReale IsNot Nothing Then Return _readerReale.GetInt64(i)
         Return Convert.ToInt64(GetValue(i), CultureInfo.InvariantCulture)
     End Function
-    ReadOnly Property Item(i As Integer) As Object Implements IDataRecord.Item
+    Default ReadOnly Property Item(i As Integer) As Object Implements IDataRecord.Item
         Get
             Return GetValue(i)
         End Get
     End Property
-    ReadOnly Property Item(nome As String) As Object Implements IDataRecord.Item
+    Default ReadOnly Property Item(nome As String) As Object Implements IDataRecord.Item
         Get
             Return GetValue(GetOrdinal(nome))
         End Get
