@@ -47,7 +47,7 @@ Public Module FileFormule
     ''' table already exists.
     ''' </summary>
     Private Function ApriConnessione() As SqliteConnection
-        Dim cn As New SqliteConnection(Configurazione.StringaConnessione)
+        Dim cn As New SqliteConnection(A.DatabaseInit.ConnectionString)
         cn.Open()
 
         Using cmd As New SqliteCommand(CA0001.CA0003.CA0007, cn)
@@ -86,28 +86,11 @@ Public Module FileFormule
         End Using
     End Function
 
-    ''' <summary>Verifica che un file esista, sia piccolo, non vuoto e di un tipo consentito.
-    ''' Restituisce la stringa vuota se il file è valido, altrimenti il messaggio d'errore.</summary>
-    Public Function ControllaFile(percorso As String) As String
-        Dim info As New FileInfo(percorso)
-        ' Existence is checked first because FileInfo.Length throws on a missing file.
-        If Not info.Exists Then Return Traduzioni.Trad(CA0001.CA0003.CA0012)
-        If info.Length = 0 Then Return Traduzioni.Trad(CA0001.CA0003.CA0013)
-        If info.Length > FileMaterie.DimensioneMassimaFile Then
-            Return Traduzioni.Trad(CA0001.CA0003.CA0014) &
-                   (FileMaterie.DimensioneMassimaFile \ (1024 * 1024)).ToString() & Traduzioni.Trad(CA0001.CA0003.CA0015)
-        End If
-        If Not FileMaterie.EstensioniConsentite.Contains(info.Extension.ToLowerInvariant()) Then
-            Return Traduzioni.Trad(CA0001.CA0003.CA0016) & info.Extension & Traduzioni.Trad(CA0001.CA0003.CA0017) &
-                   String.Join(CA0001.CA0003.CA0018, FileMaterie.EstensioniConsentite)
-        End If
-        Return CA0001.CA0003.CA0019
-    End Function
-
     Public Sub AggiungiFileFormula(idFormula As Integer, percorso As String, descrizione As String)
         ' Checking first keeps ReadAllBytes from loading a missing, empty, oversized or disallowed
         ' file.
-        Dim errore = ControllaFile(percorso)
+        ' The checks are FileMaterie's: one size limit and one list of extensions for both.
+        Dim errore = FileMaterie.ControllaFile(percorso)
         If errore <> CA0001.CA0003.CA0019 Then Throw New InvalidOperationException(errore)
 
         ' The file is read before the connection opens, so a read failure happens before any
@@ -128,8 +111,8 @@ Public Module FileFormule
                     ' A null description is replaced by a fixed value, so the parameter never
                     ' carries Nothing.
                     cmd.Parameters.AddWithValue(CA0001.CA0003.CA0023, If(descrizione, CA0001.CA0003.CA0019))
-                    cmd.Parameters.AddWithValue(CA0001.CA0003.CA0025, If(Configurazione.UtenteCorrente, CA0001.CA0003.CA0019))
-                    cmd.Parameters.AddWithValue(CA0001.CA0003.CA0026, Configurazione.Adesso())
+                    cmd.Parameters.AddWithValue(CA0001.CA0003.CA0025, If(A.DatabaseInit.CurrentUser, CA0001.CA0003.CA0019))
+                    cmd.Parameters.AddWithValue(CA0001.CA0003.CA0026, A.DatabaseInit.Adesso())
                     ' I byte entrano come parametro binario vero e proprio: niente esadecimale,
                     ' niente rischio d'iniezione, e file fino a 25 MB senza problemi.
                     cmd.Parameters.Add(CA0001.CA0003.CA0027, SqliteType.Blob).Value = contenuto
@@ -177,8 +160,8 @@ Public Module FileFormule
     ''' </summary>
     Private Sub Registra(cn As SqliteConnection, tr As SqliteTransaction, evento As String, idFormula As Integer, nome As String)
         Using cmd As New SqliteCommand(CA0001.CA0003.CA0032, cn, tr)
-            cmd.Parameters.AddWithValue(CA0001.CA0003.CA0023, Configurazione.Adesso())
-            cmd.Parameters.AddWithValue(CA0001.CA0003.CA0025, If(Configurazione.UtenteCorrente, CA0001.CA0003.CA0019))
+            cmd.Parameters.AddWithValue(CA0001.CA0003.CA0023, A.DatabaseInit.Adesso())
+            cmd.Parameters.AddWithValue(CA0001.CA0003.CA0025, If(A.DatabaseInit.CurrentUser, CA0001.CA0003.CA0019))
             cmd.Parameters.AddWithValue(CA0001.CA0003.CA0006, evento)
             cmd.Parameters.AddWithValue(CA0001.CA0003.CA0003, idFormula)
             cmd.Parameters.AddWithValue(CA0001.CA0003.CA0005, nome)

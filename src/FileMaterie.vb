@@ -44,7 +44,7 @@ Public Module FileMaterie
     ''' created too early.
     ''' </summary>
     Private Function ApriConnessione() As SqliteConnection
-        Dim cn As New SqliteConnection(Configurazione.StringaConnessione)
+        Dim cn As New SqliteConnection(A.DatabaseInit.ConnectionString)
         cn.Open()
 
         Using cmd As New SqliteCommand(CA0001.CA0003.CA0007, cn)
@@ -127,8 +127,8 @@ Public Module FileMaterie
                     cmd.Parameters.AddWithValue(CA0001.CA0003.CA0021, Path.GetExtension(nomeFile).ToLowerInvariant())
                     cmd.Parameters.AddWithValue(CA0001.CA0003.CA0022, contenuto.LongLength)
                     cmd.Parameters.AddWithValue(CA0001.CA0003.CA0023, If(descrizione, CA0001.CA0003.CA0019))
-                    cmd.Parameters.AddWithValue(CA0001.CA0003.CA0025, If(Configurazione.UtenteCorrente, CA0001.CA0003.CA0019))
-                    cmd.Parameters.AddWithValue(CA0001.CA0003.CA0026, Configurazione.Adesso())
+                    cmd.Parameters.AddWithValue(CA0001.CA0003.CA0025, If(A.DatabaseInit.CurrentUser, CA0001.CA0003.CA0019))
+                    cmd.Parameters.AddWithValue(CA0001.CA0003.CA0026, A.DatabaseInit.Adesso())
                     ' I byte entrano come parametro binario vero e proprio: niente esadecimale,
                     ' niente rischio d'iniezione, e file fino a 25 MB senza problemi.
                     cmd.Parameters.Add(CA0001.CA0003.CA0027, SqliteType.Blob).Value = contenuto
@@ -175,8 +175,8 @@ Public Module FileMaterie
     ''' </summary>
     Private Sub Registra(cn As SqliteConnection, tr As SqliteTransaction, evento As String, idMateria As Integer, nome As String)
         Using cmd As New SqliteCommand(CA0001.CA0004.CA0023, cn, tr)
-            cmd.Parameters.AddWithValue(CA0001.CA0003.CA0023, Configurazione.Adesso())
-            cmd.Parameters.AddWithValue(CA0001.CA0003.CA0025, If(Configurazione.UtenteCorrente, CA0001.CA0003.CA0019))
+            cmd.Parameters.AddWithValue(CA0001.CA0003.CA0023, A.DatabaseInit.Adesso())
+            cmd.Parameters.AddWithValue(CA0001.CA0003.CA0025, If(A.DatabaseInit.CurrentUser, CA0001.CA0003.CA0019))
             cmd.Parameters.AddWithValue(CA0001.CA0003.CA0006, evento)
             cmd.Parameters.AddWithValue(CA0001.CA0003.CA0003, idMateria)
             cmd.Parameters.AddWithValue(CA0001.CA0003.CA0005, nome)

@@ -19,12 +19,12 @@ Public Module FilmProprieta
             New Object() {caa.ccm.ES(), caa.ccm.Es(), 5, 0.3, 0.8, 0.4, 0.55, 0.7, 0.85, 0.75, 0.9, 0, 0, 0.5, 0.75, 0, 0},
             New Object() {caa.ccm.o(), caa.ccm.ET(), 6, 0.3, 0.8, 0.35, 0.5, 0.65, 0.8, 0.75, 0.9, 0.6, 0.8, 0.5, 0.75, 0.45, 0.75}
         }
-        For Each p In profiliIniziali
+        For Each p As Object() In profiliIniziali
             ' This runs after the create statement above on the same connection. Each row gets a
             ' fresh command so parameters never pile up from the previous row.
             Using scmd As New SqliteCommand(caa.ccm.Et(), cn)
                 Dim nomi() As String = {caa.ccm.EU(), caa.ccm.Eu(), caa.ccm.EV(), caa.ccm.Ev(), caa.ccm.EW(), caa.ccm.Ew(), caa.ccm.EX(), caa.ccm.Ex(), caa.ccm.EY(), caa.ccm.Ey(), caa.ccm.EZ(), caa.ccm.Ez(), caa.ccm.eA(), caa.ccm.ea(), caa.ccm.eB(), caa.ccm.eb(), caa.ccm.eC()}
-                For i = 0 To nomi.Length - 1
+                For i As Integer = 0 To nomi.Length - 1
                     scmd.Parameters.AddWithValue(nomi(i), p(i))
                 Next
                 scmd.ExecuteNonQuery()
@@ -38,7 +38,7 @@ Public Module FilmProprieta
         Try
             ' Any failure is swallowed. Callers get the rows read so far, or an empty list, and
             ' never an exception.
-            Using cn As New SqliteConnection(CnDb)
+            Using cn As New SqliteConnection(A.DatabaseInit.ConnectionString)
                 cn.Open()
                 Using cmd As New SqliteCommand(caa.ccm.ec(), cn)
                     Using rdr = cmd.ExecuteReader()

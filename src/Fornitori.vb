@@ -38,7 +38,7 @@ Public Module Fornitori
             Using cmd As New SqliteCommand(caa.ccm.Fg(), cn)
                 cmd.Parameters.AddWithValue(caa.ccm.bL(), codice)
                 cmd.Parameters.AddWithValue(caa.ccm.bo(), nome)
-                cmd.Parameters.AddWithValue(caa.ccm.bm(), A())
+                cmd.Parameters.AddWithValue(caa.ccm.bm(), A.DatabaseInit.Adesso())
                 cmd.ExecuteNonQuery()
             End Using
         Next
@@ -55,7 +55,7 @@ Public Module Fornitori
         Dim l As New List(Of String)
         ' Errors are swallowed and give a partial or empty list.
         Try
-            Using cn As New SqliteConnection(CnDb)
+            Using cn As New SqliteConnection(A.DatabaseInit.ConnectionString)
                 cn.Open()
                 Using cmd As New SqliteCommand(caa.ccm.Fh(), cn)
                     Using rdr = cmd.ExecuteReader()

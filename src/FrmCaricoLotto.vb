@@ -89,15 +89,15 @@ Public Class FrmCaricoLotto
                     ' If no row is found, the fields and the current material stay as they were,
                     ' and no expiry is suggested.
                     If Not reader.Read() Then Exit Sub
-                    _rawMaterialID = Magazzino.LeggiInt(reader, "ID")
-                    _maxExpiryMonths = Magazzino.LeggiInt(reader, "MaxExpiryMonths")
-                    Me.txtMateria.Text = Magazzino.LeggiStringa(reader, "Manufacturer") & " - " & Magazzino.LeggiStringa(reader, "Name")
+                    _rawMaterialID = Magazzino.LeggiIntero(reader, "ID")
+                    _maxExpiryMonths = Magazzino.LeggiIntero(reader, "MaxExpiryMonths")
+                    Me.txtMateria.Text = Magazzino.LeggiTesto(reader, "Manufacturer") & " - " & Magazzino.LeggiTesto(reader, "Name")
 
                     If Me.txtFornitore.Text.Trim = "" Then
-                        Me.txtFornitore.Text = Magazzino.LeggiStringa(reader, "Fornitore")
+                        Me.txtFornitore.Text = Magazzino.LeggiTesto(reader, "Fornitore")
                     End If
 
-                    If Magazzino.LeggiInt(reader, "HasBatch") <> 0 Then
+                    If Magazzino.LeggiIntero(reader, "HasBatch") <> 0 Then
                         MessageBox.Show(Traduzioni.Trad("La materia non è tracciata a lotti. Sarà registrato un lotto interno."), Traduzioni.Trad("Carico lotto materia prima"), MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 End Using

@@ -38,7 +38,7 @@ Public Class FrmDisclaimer
                             .ReadOnly = True, .BackColor = Color.White,
                             .BorderStyle = BorderStyle.FixedSingle,
                             .Location = New Point(24, 90),
-                            .Size = New Size(ClientSize.Width - 48, 360), .Font = New Font(FontGlobale, 9.5F),
+                            .Size = New Size(ClientSize.Width - 48, 360), .Font = New Font(self.TipoCarattere, 9.5F),
                             .Anchor = AnchorStyles.Top Or AnchorStyles.Left Or
                                       AnchorStyles.Right Or AnchorStyles.Bottom
                         }
@@ -51,7 +51,7 @@ Public Class FrmDisclaimer
                             .AutoSize = False,
                             .Location = New Point(24, 462),
                             .Size = New Size(ClientSize.Width - 48, 40),
-                            .Font = New Font(FontGlobale, 9.5F, FontStyle.Bold),
+                            .Font = New Font(self.TipoCarattere, 9.5F, FontStyle.Bold),
                             .Anchor = AnchorStyles.Left Or AnchorStyles.Right Or AnchorStyles.Bottom
                         }
         Controls.Add(chkAccetto)

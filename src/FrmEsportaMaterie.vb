@@ -1,4 +1,4 @@
-Imports Microsoft.Data.Sqlite
+Imports MacroMix.Dati
 
 ''' <summary>
 ''' Lets the user pick subjects by id and export them to a file. The selection persists across
@@ -47,7 +47,7 @@ Public Class FrmEsportaMaterie
         txtFilter.Location = New Point(24, 84)
         txtFilter.Width = 572
         txtFilter.Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
-        txtFilter.PlaceholderText = Traduzioni.Trad(ElementiLingua.strFiltriRicerca)
+        txtFilter.AccessibleDescription = Traduzioni.Trad(ElementiLingua.strFiltriRicerca)
 
         ' Lista
         chkSubjects.Location = New Point(24, 116)
@@ -142,7 +142,7 @@ Public Class FrmEsportaMaterie
         StileApp.StileBottone(btnClearAll, TipoBottone.Secondario)
 
         Try
-            Using conn = New SqliteConnection(DatabaseScuola.Connessione)
+            Using conn = New SqliteConnection(A.DatabaseInit.ConnectionString)
 
                 conn.Open()
                 Using cmd As New SqliteCommand(ProgrammazioneMacroMateria.DBsql_GetProgrammazioni, conn)

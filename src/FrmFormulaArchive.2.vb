@@ -14,15 +14,15 @@ Partial Public Class FrmFormulaArchive
     Private inAggiornamentoCombo As Boolean
 
 
-    Private Sub btnPurgaZero_Click(sender As Object, e As EventArgs)
+    Private Sub btnPurgaZero_Click(sender As Object, e As EventArgs) Handles btnEsportaExcel.Click
 
         ' Ignored until the form has finished loading.
         If Not loaded Then Exit Sub
 
-        Dim dt = TryCast(dgvProdotti.DataSource, DataTable)
+        Dim dt = TryCast(dgvElenco.DataSource, DataTable)
         If dt Is Nothing Then Exit Sub
 
-        Dim storicoIds = ottieniIdsDelloStoricoGestito()
+        Dim storicoIds = IdSelezionati()
 
         ' With one id or none, the set may be widened to every row in the current view that passes
         ' the same above-0 test. If the user answers No, the original set is kept.
@@ -31,7 +31,7 @@ Partial Public Class FrmFormulaArchive
             ' This loop reads DefaultView, so only rows that pass the current filter count. The
             ' removal loop below reads dt.Rows, which holds every row.
             For Each rowView As DataRowView In dt.DefaultView
-                If ConvertiDouble(rowView(ColMPProdotto.nomeColonna)) > 0 Then
+                If NumR(rowView(ColMPProdotto.nomeColonna)) > 0 Then
                     idsZero.Add(Convert.ToInt32(rowView(ColMPProdotto.nomeColonnaId)))
                 End If
             Next
@@ -39,7 +39,7 @@ Partial Public Class FrmFormulaArchive
             ' A single matching row does not trigger the prompt, and storicoIds stays unchanged.
             If idsZero.Count > 1 Then
                 Dim rispPurga As DialogResult = MessageBox.Show(
-                                String.Format(Traduzioni.Trad("""Lo storico contiene solo %0 righe con Prz. e Costo a zero. Per vedere prezzi e perdite storiche, è necessario inserire i prezzi storici per tutte. Vuoi comunque purgare tutte queste %1 righe?"""), idsZero.Count),
+                                String.Format(Traduzioni.Trad("""Lo storico contiene solo {0} righe con Prz. e Costo a zero. Per vedere prezzi e perdite storiche, è necessario inserire i prezzi storici per tutte. Vuoi comunque purgare tutte queste {0} righe?"""), idsZero.Count),
                     Traduzioni.Trad("Macro Mix"),
                     MessageBoxButtons.YesNo,
                     MessageBoxIcon.Question
@@ -55,7 +55,7 @@ Partial Public Class FrmFormulaArchive
             ' A row is removed only if its id is in the set and its nomeColonna value is above 0.
             ' An id in the set whose value is 0 or less stays.
             If storicoIds.Contains(Convert.ToInt32(row(ColMPProdotto.nomeColonnaId))) AndAlso
-           ConvertiDouble(row(ColMPProdotto.nomeColonna)) > 0 Then
+           NumR(row(ColMPProdotto.nomeColonna)) > 0 Then
                 elementiEliminati.Add(row)
             End If
         Next
@@ -73,8 +73,8 @@ Partial Public Class FrmFormulaArchive
         ' The confirmation lists at most 20 rows. With 27 rows, 20 are listed and the last line
         ' reports the other 7.
         For Each row As DataRow In elementiEliminati.Take(20)
-            Dim prezzoVecchio As Double = ConvertiDouble(row(ColMPProdotto.nomeColonnaPrecedente))
-            Dim prezzoNuovo As Double = ConvertiDouble(row(ColMPProdotto.nomeColonnaPrezzoUnitarioConSpese))
+            Dim prezzoVecchio As Double = NumR(row(ColMPProdotto.nomeColonnaPrecedente))
+            Dim prezzoNuovo As Double = NumR(row(ColMPProdotto.nomeColonnaPrezzoUnitarioConSpese))
             ' Percent change from the previous price. It is 0 when the previous price is 0 or
             ' less, which avoids a division by zero. Example: 2.00 to 2.50 gives 25.
             Dim variazione As Double = If(prezzoVecchio > 0, (prezzoNuovo - prezzoVecchio) / prezzoVecchio * 100, 0)
@@ -105,7 +105,7 @@ Partial Public Class FrmFormulaArchive
         Try
             ' Every deletion, version and log entry in this loop goes into one transaction. Either
             ' all selected rows are removed or none are.
-            Using conn As SqliteConnection = apriConnessione()
+            Using conn As SqliteConnection = ApriConnessione()
                 Using tx As SqliteTransaction = conn.BeginTransaction()
                     Try
                         For Each row As DataRow In elementiEliminati
@@ -123,18 +123,18 @@ Partial Public Class FrmFormulaArchive
                             ' well.
                             Using cmd As New SqliteCommand(ColMP.sqlEliminaFornitoreStorico, conn, tx)
                                 cmd.Parameters.AddWithValue(ColMP.ColonnaId, idMateriaPrima)
-                                cmd.Parameters.AddWithValue(ColMP.nomeColonnaData, Sessione.DataOraCorrente())
+                                cmd.Parameters.AddWithValue(ColMP.nomeColonnaData, A.DatabaseInit.Adesso())
                                 cmd.ExecuteNonQuery()
                             End Using
 
                             VersioniFormule.RegistraVersione(
                                 conn, tx, idMateriaPrima,
-                                Traduzioni.Trad("""Manutenzione"""), Sessione.DataOraCorrente(), Nothing
+                                Traduzioni.Trad("""Manutenzione"""), A.DatabaseInit.Adesso(), Nothing
                             )
 
-                            scriviLogManutenzione(conn, tx, FormuleArchive.TipoSezioneMF, idMateriaPrima,
-                              """Stagionatura automatica costi listino. Prezzo anteriore e precedente azzerati a seguito di  comparsa costo negativo. Prezzi post aggiornamento prodotto: """ & ConvertiDouble(row(ColMPProdotto.nomeColonnaPrecedente)).ToString(ColMP.FormatoPrezzoUnitarioListino) &
-                              ColMP.NomeColonnaAnteriore & ConvertiDouble(row(ColMPProdotto.nomeColonnaPrezzoUnitarioConSpese)).ToString(ColMP.FormatoPrezzoUnitarioListino))
+                            RegistraOperazione(conn, tx, FormuleArchive.TipoSezioneMF, idMateriaPrima,
+                              """Stagionatura automatica costi listino. Prezzo anteriore e precedente azzerati a seguito di  comparsa costo negativo. Prezzi post aggiornamento prodotto: """ & NumR(row(ColMPProdotto.nomeColonnaPrecedente)).ToString(ColMP.FormatoPrezzoUnitarioListino) &
+                              ColMP.NomeColonnaAnteriore & NumR(row(ColMPProdotto.nomeColonnaPrezzoUnitarioConSpese)).ToString(ColMP.FormatoPrezzoUnitarioListino))
                         Next
                         tx.Commit()
                     Catch
@@ -146,10 +146,10 @@ Partial Public Class FrmFormulaArchive
 
             ' The reload runs only after the commit. If the reload itself throws, the deletions
             ' stay committed and only the error message appears.
-            ricaricaStorico(ottieniProdottiDellaLogicaGestione())
+            CaricaGrigliaFormule(IdFormulaCorrente())
 
             MessageBox.Show(
-            String.Format(Traduzioni.Trad("""%0 materie prime con prezzo a 0 sono state rimosse dallo storico. Lo storico è ora in uno stato di consistenza con le Materie prime."""), elementiEliminati.Count),
+            String.Format(Traduzioni.Trad("""{0} materie prime con prezzo a 0 sono state rimosse dallo storico. Lo storico è ora in uno stato di consistenza con le Materie prime."""), elementiEliminati.Count),
             Traduzioni.Trad("Macro Mix"),
             MessageBoxButtons.OK,
             MessageBoxIcon.Information
@@ -161,8 +161,8 @@ Partial Public Class FrmFormulaArchive
 
     End Sub
 
-    Private Sub btnExportExcel_Click(sender As Object, e As EventArgs)
-        Dim dt As DataTable = TryCast(dgvProdotti.DataSource, DataTable)
+    Private Sub btnExportExcel_Click(sender As Object, e As EventArgs) Handles btnStoricoModifiche.Click
+        Dim dt As DataTable = TryCast(dgvElenco.DataSource, DataTable)
         ' Nothing is exported when no row is visible. The export follows the view's filter and
         ' sort, not the whole table.
         If dt Is Nothing OrElse dt.DefaultView.Count = 0 Then Exit Sub
@@ -248,28 +248,28 @@ Partial Public Class FrmFormulaArchive
 
                 Dim tipoVoce = Convert.ToString(rowView(ColMPProdotto.nomeColonnaTipoVoce))
                 ws.Cell(rowI, 1).Value = Convert.ToString(rowView(ColMPProdotto.nomeColonnaNome))
-                ws.Cell(rowI, 1).Style.Font.FontColor = XLColor.FromArgb(ColoreFormulaArchive(tipoVoce).R, ColoreFormulaArchive(tipoVoce).G, ColoreFormulaArchive(tipoVoce).B)
+                ws.Cell(rowI, 1).Style.Font.FontColor = XLColor.FromArgb(Colore(tipoVoce).R, Colore(tipoVoce).G, Colore(tipoVoce).B)
                 ws.Cell(rowI, 1).Style.Font.Bold = True
                 ws.Cell(rowI, 2).Value = Convert.ToString(rowView(ColMPProdotto.nomeColonnaAcquisto))
                 ws.Cell(rowI, 3).Value = Convert.ToString(rowView(ColMPProdotto.nomeColonnaProduttore))
                 ' CInt rounds to the nearest even number, so 2.5 becomes 2 and 3.5 becomes 4.
-                ws.Cell(rowI, 4).Value = CInt(ConvertiDouble(rowView(ColMPProdotto.nomeColonnaPeso)))
+                ws.Cell(rowI, 4).Value = CInt(NumR(rowView(ColMPProdotto.nomeColonnaPeso)))
                 If isStoricoPrecedente Then
-                    ws.Cell(rowI, 5).Value = ConvertiDouble(rowView(ColMPProdotto.nomeColonnaPrecedente))
-                    ws.Cell(rowI, 7).Value = ConvertiDouble(rowView(ColMPProdotto.nomeColonnaPesoPrecedente))
-                    ws.Cell(rowI, 8).Value = ConvertiDouble(rowView(ColMPProdotto.nomeColonnaConfezione))
-                    ws.Cell(rowI, 10).Value = ConvertiDouble(rowView(ColMPProdotto.nomeColonnaPrezzoUnitario))
-                    ws.Cell(rowI, 11).Value = ConvertiDouble(rowView(ColMPProdotto.nomeColonnaPrezzoUnitarioConSpesePrecedente))
+                    ws.Cell(rowI, 5).Value = NumR(rowView(ColMPProdotto.nomeColonnaPrecedente))
+                    ws.Cell(rowI, 7).Value = NumR(rowView(ColMPProdotto.nomeColonnaPesoPrecedente))
+                    ws.Cell(rowI, 8).Value = NumR(rowView(ColMPProdotto.nomeColonnaConfezione))
+                    ws.Cell(rowI, 10).Value = NumR(rowView(ColMPProdotto.nomeColonnaPrezzoUnitario))
+                    ws.Cell(rowI, 11).Value = NumR(rowView(ColMPProdotto.nomeColonnaPrezzoUnitarioConSpesePrecedente))
                 End If
-                ws.Cell(rowI, 6).Value = ConvertiDouble(rowView(ColMPProdotto.nomeColonnaPrezzoUnitarioConSpese))
-                If ConvertiDouble(rowView(ColMPProdotto.nomeColonna)) > 0 Then
+                ws.Cell(rowI, 6).Value = NumR(rowView(ColMPProdotto.nomeColonnaPrezzoUnitarioConSpese))
+                If NumR(rowView(ColMPProdotto.nomeColonna)) > 0 Then
                     ws.Cell(rowI, 6).Style.Font.FontColor = XLColor.FromHtml(ColMP.ColoreUltimoPrezzoAcquistoConSpeseExcel)
                 End If
                 If rowView(ColMPProdotto.nomeColonnaPrezzoPrevisionale) IsNot DBNull.Value Then
-                    ws.Cell(rowI, 9).Value = ConvertiDouble(rowView(ColMPProdotto.nomeColonnaPrezzoPrevisionale))
+                    ws.Cell(rowI, 9).Value = NumR(rowView(ColMPProdotto.nomeColonnaPrezzoPrevisionale))
                 End If
                 ' Only values 1 and 2 colour the package cell. Any other value leaves it unfilled.
-                Select Case CInt(ConvertiDouble(rowView(ColMPProdotto.nomeColonnaConfrontoAcquisto)))
+                Select Case CInt(NumR(rowView(ColMPProdotto.nomeColonnaConfrontoAcquisto)))
                     Case 1
                         ws.Cell(rowI, 8).Style.Fill.BackgroundColor = XLColor.FromHtml(ColMPProdotto.ColoreMiglioreDelloStoricoExcel)
                     Case 2
@@ -293,10 +293,10 @@ Partial Public Class FrmFormulaArchive
                 ' overwrites the column 8 colour set above, so that colour is applied again here.
                 If (rowI - 4) Mod 2 = 0 Then
                     ws.Range(rowI, 1, rowI, headers.Length).Style.Fill.BackgroundColor = XLColor.FromHtml(ColMPProdotto.ColoreRigaAlternataExcel)
-                    If CInt(ConvertiDouble(rowView(ColMPProdotto.nomeColonnaConfrontoAcquisto))) = 2 Then
+                    If CInt(NumR(rowView(ColMPProdotto.nomeColonnaConfrontoAcquisto))) = 2 Then
                         ws.Cell(rowI, 8).Style.Fill.BackgroundColor = XLColor.FromHtml(ColMPProdotto.ColoreNonAncoraInStoricoExcel)
                     End If
-                    If CInt(ConvertiDouble(rowView(ColMPProdotto.nomeColonnaConfrontoAcquisto))) = 1 Then
+                    If CInt(NumR(rowView(ColMPProdotto.nomeColonnaConfrontoAcquisto))) = 1 Then
                         ws.Cell(rowI, 8).Style.Fill.BackgroundColor = XLColor.FromHtml(ColMPProdotto.ColoreMiglioreDelloStoricoExcel)
                     End If
                 End If
@@ -328,7 +328,7 @@ Partial Public Class FrmFormulaArchive
 
             wb.Properties.Title = Traduzioni.Trad("""Macro Mix – Archivio Prodotti cliccati""")
             ' The author is empty when no user name is set.
-            wb.Properties.Author = If(Sessione.NomeUtente, ColMP.StringaVuota)
+            wb.Properties.Author = If(A.DatabaseInit.CurrentUser, ColMP.StringaVuota)
 
             wb.SaveAs(filePath)
         End Using
@@ -339,16 +339,16 @@ Partial Public Class FrmFormulaArchive
     ''' </summary>
     Private Sub inizializzaDataGridViewMP()
 
-        titleFont = New Font(dgvMP.Font, FontStyle.Bold)
+        titleFont = New Font(dgvComponenti.Font, FontStyle.Bold)
 
-        Dim listaDgv As DataGridView() = {dgvMP, dgvStorico}
+        Dim listaDgv As DataGridView() = {dgvComponenti, dgvComposizione}
         For Each dgv As DataGridView In listaDgv
             For Each col As DataGridViewColumn In dgv.Columns
                 col.SortMode = DataGridViewColumnSortMode.NotSortable
             Next
         Next
 
-        Dim listaColonneCentrali As DataGridViewTextBoxColumn() = {VarPercPrezzoUnitarioConSpeseRispettoPrecedente, VarPrzUniConTrasf, VarPercPrzConTrasf, VarPercPrevRispAttuale, VarPercPrevRispPrec, VarPercVariabileRispetto1702, VarPercPrevRispBase}
+        Dim listaColonneCentrali As DataGridViewTextBoxColumn() = {colUnitaMisura, colDescrizione, colCodiceCNC, colComposizione, colValore, colTipoValore, colTotale}
 
         For Each col As DataGridViewTextBoxColumn In listaColonneCentrali
             col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
@@ -359,21 +359,21 @@ Partial Public Class FrmFormulaArchive
 
     ''' <summary>
     ''' The current choices survive the rebind. If nothing is chosen in the main picker, it falls
-    ''' back to ottieniProdottiDellaLogicaGestione, while the comparison picker may stay empty.
+    ''' back to IdFormulaCorrente, while the comparison picker may stay empty.
     ''' </summary>
     Private Sub inizializzaComboRaggruppamento(dtFormule As DataTable)
 
-        Dim selezionata As Integer = getSelezioneSelezionata(ComboRaggr)
-        Dim selezionataConfronto As Integer = getSelezioneSelezionata(ComboRaggrConfronto)
+        Dim selezionata As Integer = getSelezioneSelezionata(cmbFamiglia)
+        Dim selezionataConfronto As Integer = getSelezioneSelezionata(cmbAzienda)
         If selezionata = 0 Then
-            selezionata = ottieniProdottiDellaLogicaGestione()
+            selezionata = IdFormulaCorrente()
         End If
 
         ' The flag stops SelectedValueChanged from refreshing while the pickers are rebound.
         ' Finally always clears it, and a single refresh follows.
         inAggiornamentoCombo = True
         Try
-            Dim listaCombo As ComboBox() = {ComboRaggr, ComboRaggrConfronto}
+            Dim listaCombo As ComboBox() = {cmbFamiglia, cmbAzienda}
             For Each combo As ComboBox In listaCombo
                 ' Each picker gets its own copy of the table. Binding both to the same table would
                 ' make them share one position, so choosing in one would move the other.
@@ -386,13 +386,13 @@ Partial Public Class FrmFormulaArchive
                 combo.ValueMember = ColMPProdotto.nomeColonnaId
                 combo.DataSource = dtCopia
             Next
-            ImpostaComboRaggruppamentoSelezionata(ComboRaggr, selezionata)
-            ImpostaComboRaggruppamentoSelezionata(ComboRaggrConfronto, selezionataConfronto)
+            ImpostaComboRaggruppamentoSelezionata(cmbFamiglia, selezionata)
+            ImpostaComboRaggruppamentoSelezionata(cmbAzienda, selezionataConfronto)
         Finally
             inAggiornamentoCombo = False
         End Try
 
-        aggiornaStorico()
+        AggiornaConfronto()
 
     End Sub
 
@@ -400,16 +400,16 @@ Partial Public Class FrmFormulaArchive
     ''' The index is reset first, so an id that is not found, or one of 0 or less, leaves the picker
     ''' with no selection.
     ''' </summary>
-    Private Shared Sub ImpostaComboRaggruppamentoSelezionata(comboRaggr As ComboBox, selezionata As Integer)
-        comboRaggr.SelectedIndex = -1
+    Private Shared Sub ImpostaComboRaggruppamentoSelezionata(cmbFamiglia As ComboBox, selezionata As Integer)
+        cmbFamiglia.SelectedIndex = -1
         'pulisce qualsiasi selezione precedente
         If selezionata <= 0 Then Exit Sub
 
-        For i = 0 To comboRaggr.Items.Count - 1
-            Dim rv = TryCast(comboRaggr.Items(i), DataRowView)
+        For i = 0 To cmbFamiglia.Items.Count - 1
+            Dim rv = TryCast(cmbFamiglia.Items(i), DataRowView)
             If rv IsNot Nothing AndAlso
                 Convert.ToInt32(rv(ColMPProdotto.nomeColonnaId)) = selezionata Then
-                comboRaggr.SelectedIndex = i
+                cmbFamiglia.SelectedIndex = i
                 Exit For
             End If
         Next
@@ -418,9 +418,9 @@ Partial Public Class FrmFormulaArchive
     ''' <summary>
     ''' Returns 0 when nothing is selected, and callers treat 0 as no selection.
     ''' </summary>
-    Private Shared Function getSelezioneSelezionata(comboRaggr As ComboBox) As Integer
+    Private Shared Function getSelezioneSelezionata(cmbFamiglia As ComboBox) As Integer
         Dim selezionata As Integer
-        Dim rvSelezionata = TryCast(comboRaggr.SelectedItem, DataRowView)
+        Dim rvSelezionata = TryCast(cmbFamiglia.SelectedItem, DataRowView)
         If rvSelezionata Is Nothing Then
             selezionata = 0
         Else
@@ -430,10 +430,10 @@ Partial Public Class FrmFormulaArchive
 
     End Function
 
-    Private Sub ComboRaggr_SelectedValueChanged(sender As Object, e As EventArgs)
+    Private Sub ComboRaggr_SelectedValueChanged(sender As Object, e As EventArgs) Handles cmbFamiglia.SelectedValueChanged, cmbAzienda.SelectedValueChanged
 
         If inAggiornamentoCombo = False Then
-            aggiornaStorico()
+            AggiornaConfronto()
         End If
     End Sub
 
@@ -441,29 +441,29 @@ Partial Public Class FrmFormulaArchive
     ''' This handler does not check inAggiornamentoCombo. It only skips the refresh before the
     ''' window handle exists.
     ''' </summary>
-    Private Sub ComboRaggr_DataSourceChanged(sender As Object, e As EventArgs)
+    Private Sub ComboRaggr_DataSourceChanged(sender As Object, e As EventArgs) Handles cmbFamiglia.DataSourceChanged, cmbAzienda.DataSourceChanged
 
         If Not IsHandleCreated Then Exit Sub
-        aggiornaStorico()
+        AggiornaConfronto()
 
     End Sub
 
-    Private Sub btnScambiaFormule_Click(sender As Object, e As EventArgs)
+    Private Sub btnScambiaFormule_Click(sender As Object, e As EventArgs) Handles btnRigeneraFormula.Click
 
         ' Both ids are read before either picker changes. Otherwise the second assignment would
         ' see the value already swapped.
-        Dim selezionata As Integer = getSelezioneSelezionata(ComboRaggr)
-        Dim selezionataConfronto As Integer = getSelezioneSelezionata(ComboRaggrConfronto)
+        Dim selezionata As Integer = getSelezioneSelezionata(cmbFamiglia)
+        Dim selezionataConfronto As Integer = getSelezioneSelezionata(cmbAzienda)
 
         inAggiornamentoCombo = True
         Try
-            ImpostaComboRaggruppamentoSelezionata(ComboRaggr, selezionataConfronto)
-            ImpostaComboRaggruppamentoSelezionata(ComboRaggrConfronto, selezionata)
+            ImpostaComboRaggruppamentoSelezionata(cmbFamiglia, selezionataConfronto)
+            ImpostaComboRaggruppamentoSelezionata(cmbAzienda, selezionata)
         Finally
             inAggiornamentoCombo = False
         End Try
 
-        aggiornaStorico()
+        AggiornaConfronto()
     End Sub
 
     ''' <summary>
@@ -472,7 +472,7 @@ Partial Public Class FrmFormulaArchive
     ''' </summary>
     Private Function getQuantita() As Double
         Dim valore As Double
-        If Not Double.TryParse(txtQuantita.Text.Trim.Replace(ColMP.VirgolaIT, ColMP.PuntoIT), NumberStyles.Float, CultureInfo.InvariantCulture, valore) OrElse valore <= 0 Then
+        If Not Double.TryParse(TxtVariazione.Text.Trim.Replace(ColMP.VirgolaIT, ColMP.PuntoIT), NumberStyles.Float, CultureInfo.InvariantCulture, valore) OrElse valore <= 0 Then
             valore = 0
         End If
         Return valore
@@ -482,30 +482,30 @@ Partial Public Class FrmFormulaArchive
     ''' Returns Nothing when no row matches. Fields are read by position, so the column order of
     ''' sqlSelectProdottoId must match these indexes.
     ''' </summary>
-    Private Function getRow(idProdotto As Integer) As CampiRigaMPFormuleArchive
-        Using conn = apriConnessione()
+    Private Function getRow(idProdotto As Integer) As RecordFormula
+        Using conn = ApriConnessione()
             Using cmd As New SqliteCommand(ColMP.sqlSelectProdottoId, conn)
                 cmd.Parameters.AddWithValue(ColMP.Id, idProdotto)
                 Using reader As SqliteDataReader = cmd.ExecuteReader()
                     If Not reader.Read() Then Return Nothing
-                    Dim risp = New CampiRigaMPFormuleArchive() With {
-                       .Codice = reader.GetString(0),
-                       .Fornitore = reader.GetString(1),
-                       .Ticket = reader.GetInt32(2),
-                       .TipoStorico = reader.GetString(3),
-                       .Data = reader.GetString(4),
-                       .PesoPrecedente = reader.GetDouble(5),
-                       .PesoSelezionato = reader.GetDouble(6),
-                       .pesoUpdate = reader.GetDouble(7),
-                       .pesoBase = reader.GetDouble(8),
-                       .ConfPrecedente = reader.GetDouble(9),
-                       .ConfSelezionato = reader.GetDouble(10),
-                       .ConfUpdate = reader.GetDouble(11),
-                       .ConfBase = reader.GetDouble(12),
-                       .UltimoPrezzoAcquistoPre = reader.GetDouble(13),
-                       .PrezzoUnitarioPrecedente = reader.GetDouble(14),
-                       .PrezzoUnitarioSelezionato = reader.GetDouble(15),
-                       .PrezzoUnitarioUpdate = reader.GetDouble(16)
+                    Dim risp = New RecordFormula() With {
+                       .Nome = reader.GetString(0),
+                       .Codice = reader.GetString(1),
+                       .Id = reader.GetInt32(2),
+                       .Riferimento = reader.GetString(3),
+                       .Descrizione = reader.GetString(4),
+                       .Valore1 = reader.GetDouble(5),
+                       .Valore2 = reader.GetDouble(6),
+                       .Valore3 = reader.GetDouble(7),
+                       .Valore4 = reader.GetDouble(8),
+                       .Valore5 = reader.GetDouble(9),
+                       .Valore6 = reader.GetDouble(10),
+                       .Valore7 = reader.GetDouble(11),
+                       .Valore8 = reader.GetDouble(12),
+                       .Valore9 = reader.GetDouble(13),
+                       .Valore10 = reader.GetDouble(14),
+                       .Valore11 = reader.GetDouble(15),
+                       .Valore12 = reader.GetDouble(16)
                    }
                     Return risp
                 End Using
@@ -516,26 +516,26 @@ Partial Public Class FrmFormulaArchive
     ''' <summary>
     ''' Null when the row has no value, otherwise the given price.
     ''' </summary>
-    Private Shared Function getPri(riga As CampiRigaMPFormuleArchive, prezzo As Double) As Double?
-        Return If(riga.hasValue = False, CType(Nothing, Double?), prezzo)
+    Private Shared Function getPri(riga As RecordFormula, prezzo As Double) As Double?
+        Return If(riga.HaRiferimento = False, CType(Nothing, Double?), prezzo)
     End Function
 
-    Private Shared Function getVarPerc(riga As CampiRigaMPFormuleArchive) As Double?
-        ' ConfUpdate as a percent of ConfBase, for example 12 over 10 gives 120. Null when
-        ' ConfBase is 0 or less.
-        Return If(riga.hasValue = False OrElse riga.ConfBase <= 0, CType(Nothing, Double?), riga.ConfUpdate / riga.ConfBase * 100)
+    Private Shared Function getVarPerc(riga As RecordFormula) As Double?
+        ' Valore7 as a percent of Valore8, for example 12 over 10 gives 120. Null when
+        ' Valore8 is 0 or less.
+        Return If(riga.HaRiferimento = False OrElse riga.Valore8 <= 0, CType(Nothing, Double?), riga.Valore7 / riga.Valore8 * 100)
     End Function
 
-    Private Shared Function Quantita(riga As CampiRigaMPFormuleArchive, prezzo As Double) As Double?
-        ' Price divided by pesoUpdate taken as a percent, for example 3 with 50 gives 6. Null when
+    Private Shared Function Quantita(riga As RecordFormula, prezzo As Double) As Double?
+        ' Price divided by Valore3 taken as a percent, for example 3 with 50 gives 6. Null when
         ' either value is 0 or less.
-        Return If(riga.hasValue = False OrElse prezzo <= 0 OrElse riga.pesoUpdate <= 0, CType(Nothing, Double?), prezzo / (riga.pesoUpdate / 100))
+        Return If(riga.HaRiferimento = False OrElse prezzo <= 0 OrElse riga.Valore3 <= 0, CType(Nothing, Double?), prezzo / (riga.Valore3 / 100))
     End Function
 
-    Private Shared Function QuantitaCarta2(riga As CampiRigaMPFormuleArchive, prezzo As Double) As Double?
-        ' pesoUpdate times 10 over price, for example 50 with 4 gives 125. Null when either value
+    Private Shared Function QuantitaCarta2(riga As RecordFormula, prezzo As Double) As Double?
+        ' Valore3 times 10 over price, for example 50 with 4 gives 125. Null when either value
         ' is 0 or less.
-        Return If(riga.hasValue = False OrElse prezzo <= 0 OrElse riga.pesoUpdate <= 0, CType(Nothing, Double?), riga.pesoUpdate * 10 / prezzo)
+        Return If(riga.HaRiferimento = False OrElse prezzo <= 0 OrElse riga.Valore3 <= 0, CType(Nothing, Double?), riga.Valore3 * 10 / prezzo)
     End Function
 
 End Class

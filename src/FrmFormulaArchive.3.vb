@@ -1,109 +1,95 @@
 Partial Public Class FrmFormulaArchive
     Inherits System.Windows.Forms.Form
 
-    ' font usato per evidenziare le differenze nei prospetti
-    Private cia As Font
-
-    ''' <summary>
-    ''' Required designer variable.
-    ''' </summary>
-    Private cie As System.ComponentModel.IContainer
-
-    ' colori delle evidenziazioni nel confronto: cib = presente solo nella formula destra (aggiunta),
-    ' cic = presente solo nella formula sinistra (rimossa), cid = stesso componente ma quantità diversa
-    Private Shared ReadOnly cib As Color
-    Private Shared ReadOnly cic As Color
-    Private Shared ReadOnly cid As Color
-
     ''' <summary>
     ''' Aggiorna gli header del confronto e ricalcola il delta
     ''' </summary>
     Private Sub AggiornaConfronto()
         ' ripulite solo le righe dei prospetti, mantenendo colonne e intestazioni
-        dgvConfronto.Rows.Clear()
         dgvComponenti.Rows.Clear()
-        txtDelta.Text = My.Resources.TestoAssente
+        dgvComposizione.Rows.Clear()
+        lblNazione.Text = My.Resources.TestoAssente
 
-        Dim idA As Integer = IdSelezionato(cmbArchivioA)
-        Dim idB As Integer = IdSelezionato(cmbArchivioB)
+        Dim idA As Integer = getSelezioneSelezionata(cmbFamiglia)
+        Dim idB As Integer = getSelezioneSelezionata(cmbAzienda)
 
         ' An id of 0 on either side is treated as nothing selected. Headers go back to their
         ' generic text and the grids stay empty.
         If idA = 0 OrElse idB = 0 Then
-            colFormulaA.HeaderText = Traduzioni.Trad(My.Resources.IntestazioneFormulaA)
-            colFormulaB.HeaderText = Traduzioni.Trad(My.Resources.IntestazioneFormulaB)
-            colPercentualeA.HeaderText = My.Resources.IntestazionePercentualeA
-            colPercentualeB.HeaderText = My.Resources.IntestazionePercentualeB
-            txtDelta.ForeColor = SystemColors.GrayText
-            txtDelta.Text = Traduzioni.Trad(My.Resources.MessaggioSelezionaFormule)
+            colUnitaMisura.HeaderText = Traduzioni.Trad(My.Resources.IntestazioneFormulaA)
+            colDescrizione.HeaderText = Traduzioni.Trad(My.Resources.IntestazioneFormulaB)
+            colValore.HeaderText = My.Resources.IntestazionePercentualeA
+            colTipoValore.HeaderText = My.Resources.IntestazionePercentualeB
+            lblNazione.ForeColor = SystemColors.GrayText
+            lblNazione.Text = Traduzioni.Trad(My.Resources.MessaggioSelezionaFormule)
             Return
         End If
 
 
         Try
-            Dim formulaA As FormulaArchiviata = CaricaFormula(idA)
-            Dim formulaB As FormulaArchiviata = CaricaFormula(idB)
+            Dim formulaA As RecordFormula = getRow(idA)
+            Dim formulaB As RecordFormula = getRow(idB)
             ' If either load returns Nothing, the method leaves quietly. The grids stay empty
             ' and the delta box keeps the placeholder text.
             If formulaA Is Nothing OrElse formulaB Is Nothing Then Return
 
-            colFormulaA.HeaderText = My.Resources.PrefissoFormulaA & formulaA.Nome
-            colFormulaB.HeaderText = My.Resources.PrefissoFormulaB & formulaB.Nome
-            colPercentualeA.HeaderText = My.Resources.IntestazionePercentualeA
-            colPercentualeB.HeaderText = My.Resources.IntestazionePercentualeB
+            colUnitaMisura.HeaderText = My.Resources.PrefissoFormulaA & formulaA.Nome
+            colDescrizione.HeaderText = My.Resources.PrefissoFormulaB & formulaB.Nome
+            colValore.HeaderText = My.Resources.IntestazionePercentualeA
+            colTipoValore.HeaderText = My.Resources.IntestazionePercentualeB
 
             ' The margin is computed once. It is shared by both margin rows and by the check
             ' on margine further down.
-            Dim margine As Double = CalcolaMargine()
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaVersione), My.Resources.PrefissoVersione & formulaA.Versione, My.Resources.PrefissoVersione & formulaB.Versione)
+            Dim margine As Double = getQuantita()
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaVersione), My.Resources.PrefissoVersione & formulaA.Id, My.Resources.PrefissoVersione & formulaB.Id)
             AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaDescrizione), TestoOMancante(formulaA.Descrizione), TestoOMancante(formulaB.Descrizione))
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaNote), TestoOMancante(formulaA.Note), TestoOMancante(formulaB.Note))
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaNote), TestoOMancante(formulaA.Codice), TestoOMancante(formulaB.Codice))
             ' The last argument gives the favourable direction: -1 means a decrease is better,
             ' 0 means no judgement, and 1 means an increase is better. The decimals argument
             ' also sets how the delta is rounded.
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaCostoTotale) & Moneta.Simbolo & Traduzioni.Trad(My.Resources.SuffissoCosto), ValoreFormula(formulaA, formulaA.CostoTotale), ValoreFormula(formulaB, formulaB.CostoTotale), 3, -1)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaCostoUnitario) & Moneta.Simbolo & Traduzioni.Trad(My.Resources.SuffissoCosto), ValoreFormula(formulaA, formulaA.CostoUnitario), ValoreFormula(formulaB, formulaB.CostoUnitario), 2, -1)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaQuantita), ValoreFormula(formulaA, formulaA.QuantitaTotale), ValoreFormula(formulaB, formulaB.QuantitaTotale), 1, -1)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaResa), ValoreFormula(formulaA, formulaA.Resa), ValoreFormula(formulaB, formulaB.Resa), 2, -1)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro1), ValoreFormula(formulaA, formulaA.Parametro1), ValoreFormula(formulaB, formulaB.Parametro1), 2, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro2), ValoreFormula(formulaA, formulaA.Parametro2), ValoreFormula(formulaB, formulaB.Parametro2), 2, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaValoreCalcolato), ValoreCalcolato(formulaA), ValoreCalcolato(formulaB), 2, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro3), ValoreFormula(formulaA, formulaA.Parametro3), ValoreFormula(formulaB, formulaB.Parametro3), 3, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro4), ValoreFormula(formulaA, formulaA.Parametro4), ValoreFormula(formulaB, formulaB.Parametro4), 2, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro5), ValoreFormula(formulaA, formulaA.Parametro5), ValoreFormula(formulaB, formulaB.Parametro5), 2, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro6), ValoreFormula(formulaA, formulaA.Parametro6), ValoreFormula(formulaB, formulaB.Parametro6), 3, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro7), ValoreFormula(formulaA, formulaA.Parametro7), ValoreFormula(formulaB, formulaB.Parametro7), 2, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro8), ValoreFormula(formulaA, formulaA.Parametro8), ValoreFormula(formulaB, formulaB.Parametro8), 0, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaIndiceMargine), IndiceMargine(formulaA, margine), IndiceMargine(formulaB, margine), 1, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaValoreMargine), ValoreMargine(formulaA, margine), ValoreMargine(formulaB, margine), 2, 1)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaCostoTotale) & Moneta.Simbolo & Traduzioni.Trad(My.Resources.SuffissoCosto), getPri(formulaA, formulaA.Valore1), getPri(formulaB, formulaB.Valore1), 3, -1)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaCostoUnitario) & Moneta.Simbolo & Traduzioni.Trad(My.Resources.SuffissoCosto), getPri(formulaA, formulaA.Valore2), getPri(formulaB, formulaB.Valore2), 2, -1)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaQuantita), getPri(formulaA, formulaA.Valore3), getPri(formulaB, formulaB.Valore3), 1, -1)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaResa), getPri(formulaA, formulaA.Valore4), getPri(formulaB, formulaB.Valore4), 2, -1)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro1), getPri(formulaA, formulaA.Valore5), getPri(formulaB, formulaB.Valore5), 2, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro2), getPri(formulaA, formulaA.Valore6), getPri(formulaB, formulaB.Valore6), 2, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaValoreCalcolato), getVarPerc(formulaA), getVarPerc(formulaB), 2, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro3), getPri(formulaA, formulaA.Valore7), getPri(formulaB, formulaB.Valore7), 3, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro4), getPri(formulaA, formulaA.Valore8), getPri(formulaB, formulaB.Valore8), 2, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro5), getPri(formulaA, formulaA.Valore9), getPri(formulaB, formulaB.Valore9), 2, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro6), getPri(formulaA, formulaA.Valore10), getPri(formulaB, formulaB.Valore10), 3, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro7), getPri(formulaA, formulaA.Valore11), getPri(formulaB, formulaB.Valore11), 2, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro8), getPri(formulaA, formulaA.Valore12), getPri(formulaB, formulaB.Valore12), 0, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaIndiceMargine), Quantita(formulaA, margine), Quantita(formulaB, margine), 1, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaValoreMargine), QuantitaCarta2(formulaA, margine), QuantitaCarta2(formulaB, margine), 2, 1)
 
             ' This clears the selection the grid leaves after the rows are added, so row
             ' colours stay visible.
-            dgvConfronto.ClearSelection()
+            dgvComponenti.ClearSelection()
             ' evidenzia i componenti aggiunti, rimossi o variati
             ConfrontaComponenti(idA, idB)
 
             ' formule con bilancio fallito
             Dim messaggi As New List(Of String)
-            If Not formulaA.IsBilanciata() Then messaggi.Add(Traduzioni.Trad(My.Resources.MessaggioBilancioFallitoA) & formulaA.Nome & Traduzioni.Trad(My.Resources.SuffissoBilancioFallito))
-            If Not formulaB.IsBilanciata() Then messaggi.Add(Traduzioni.Trad(My.Resources.MessaggioBilancioFallitoB) & formulaB.Nome & Traduzioni.Trad(My.Resources.SuffissoBilancioFallito))
+            If Not formulaA.HaRiferimento Then messaggi.Add(Traduzioni.Trad(My.Resources.MessaggioBilancioFallitoA) & formulaA.Nome & Traduzioni.Trad(My.Resources.SuffissoBilancioFallito))
+            If Not formulaB.HaRiferimento Then messaggi.Add(Traduzioni.Trad(My.Resources.MessaggioBilancioFallitoB) & formulaB.Nome & Traduzioni.Trad(My.Resources.SuffissoBilancioFallito))
 
             ' A failed balance takes precedence over the margin warning, and only one message
             ' is shown.
             If messaggi.Count > 0 Then
                 ' caso bilanci falliti
-                txtDelta.ForeColor = Color.Firebrick
-                txtDelta.Text = String.Join(My.Resources.SeparatoreRighe, messaggi) & Traduzioni.Trad(My.Resources.SuffissoBilanciFalliti)
+                lblNazione.ForeColor = Color.Firebrick
+                lblNazione.Text = String.Join(My.Resources.SeparatoreRighe, messaggi) & Traduzioni.Trad(My.Resources.SuffissoBilanciFalliti)
             ElseIf margine <= 0 Then
-                txtDelta.ForeColor = Color.Firebrick
-                txtDelta.Text = Traduzioni.Trad(My.Resources.MessaggioMargineNegativo)
+                lblNazione.ForeColor = Color.Firebrick
+                lblNazione.Text = Traduzioni.Trad(My.Resources.MessaggioMargineNegativo)
             Else
-                txtDelta.ForeColor = SystemColors.GrayText
-                txtDelta.Text = Traduzioni.Trad(My.Resources.MessaggioConfrontoRiuscito)
+                lblNazione.ForeColor = SystemColors.GrayText
+                lblNazione.Text = Traduzioni.Trad(My.Resources.MessaggioConfrontoRiuscito)
             End If
         Catch ex As Exception
-            txtDelta.ForeColor = Color.Firebrick
-            txtDelta.Text = Traduzioni.Trad(My.Resources.MessaggioErroreConfronto) & ex.Message
+            lblNazione.ForeColor = Color.Firebrick
+            lblNazione.Text = Traduzioni.Trad(My.Resources.MessaggioErroreConfronto) & ex.Message
         End Try
     End Sub
 
@@ -112,8 +98,8 @@ Partial Public Class FrmFormulaArchive
     ''' </summary>
     Private Sub ConfrontaComponenti(idA As Integer, idB As Integer)
         ' percentuali dei componenti delle due formule, raggruppate per chiave
-        Dim percentualiA As Dictionary(Of String, ComponenteFormula) = RaggruppaPercentuali(ComponentiFormula(idA))
-        Dim percentualiB As Dictionary(Of String, ComponenteFormula) = RaggruppaPercentuali(ComponentiFormula(idB))
+        Dim percentualiA As Dictionary(Of String, IngredienteMP) = RaggruppaPercentuali(ComponentiFormula(idA))
+        Dim percentualiB As Dictionary(Of String, IngredienteMP) = RaggruppaPercentuali(ComponentiFormula(idB))
 
         ' chiavi di entrambe le formule, senza doppioni
         Dim chiavi As New List(Of String)
@@ -123,66 +109,66 @@ Partial Public Class FrmFormulaArchive
             End If
         Next
         ' chiavi ordinate per percentuale decrescente
-        chiavi = chiavi.OrderByDescending(Function(chiave) Math.Max(If(percentualiA.ContainsKey(chiave), percentualiA(chiave).Percentuale, 0.0), If(percentualiB.ContainsKey(chiave), percentualiB(chiave).Percentuale, 0.0))).ToList()
+        chiavi = chiavi.OrderByDescending(Function(chiave) Math.Max(If(percentualiA.ContainsKey(chiave), percentualiA(chiave).Dose, 0.0), If(percentualiB.ContainsKey(chiave), percentualiB(chiave).Dose, 0.0))).ToList()
 
         For Each chiave As String In chiavi
             Dim inA As Boolean = percentualiA.ContainsKey(chiave)
             Dim inB As Boolean = percentualiB.ContainsKey(chiave)
-            Dim valoreA As Double = If(inA, percentualiA(chiave).Percentuale, 0.0)
-            Dim valoreB As Double = If(inB, percentualiB(chiave).Percentuale, 0.0)
+            Dim valoreA As Double = If(inA, percentualiA(chiave).Dose, 0.0)
+            Dim valoreB As Double = If(inB, percentualiB(chiave).Dose, 0.0)
             ' When the key is in both formulas, the name comes from A.
-            Dim nome As String = If(inA, percentualiA(chiave).Nome, percentualiB(chiave).Nome)
+            Dim nome As String = If(inA, percentualiA(chiave).Descrizione, percentualiB(chiave).Descrizione)
 
             Dim semantica As String
             Dim sfondo As Color = Color.Empty
             Dim coloreTesto As Color = Color.Empty
             If inA AndAlso Not inB Then
                 semantica = Traduzioni.Trad(My.Resources.StatoRimosso)
-                sfondo = cic
+                sfondo = mClrStatoObsoletaSfondo
                 coloreTesto = Color.Firebrick
             ElseIf inB AndAlso Not inA Then
                 semantica = Traduzioni.Trad(My.Resources.StatoAggiunto)
-                sfondo = cib
+                sfondo = mClrStatoNuovaVersioneSfondo
                 coloreTesto = Color.DarkGreen
             ElseIf Math.Abs(valoreB - valoreA) >= 0.0005 Then
                 semantica = (valoreB - valoreA).ToString(My.Resources.FormatoDifferenza)
-                sfondo = cid
+                sfondo = mClrSeam3PricesSfondo
                 coloreTesto = Color.FromArgb(180, 95, 0)
             Else
                 semantica = My.Resources.StatoInvariato
             End If
 
             ' A side that lacks the component shows the missing-text marker instead of 0.
-            Dim indiceRiga As Integer = dgvComponenti.Rows.Add(chiave, nome, If(inA, valoreA.ToString(My.Resources.FormatoPercentuale), My.Resources.TestoMancante), If(inB, valoreB.ToString(My.Resources.FormatoPercentuale), My.Resources.TestoMancante), semantica)
+            Dim indiceRiga As Integer = dgvComposizione.Rows.Add(chiave, nome, If(inA, valoreA.ToString(My.Resources.FormatoPercentuale), My.Resources.TestoMancante), If(inB, valoreB.ToString(My.Resources.FormatoPercentuale), My.Resources.TestoMancante), semantica)
             ' Unchanged rows keep the grid's default style.
             If Not sfondo.IsEmpty Then
-                dgvComponenti.Rows(indiceRiga).DefaultCellStyle.BackColor = sfondo
-                Dim stile As DataGridViewCellStyle = dgvComponenti.Rows(indiceRiga).Cells(colVariazione.Index).Style
+                dgvComposizione.Rows(indiceRiga).DefaultCellStyle.BackColor = sfondo
+                Dim stile As DataGridViewCellStyle = dgvComposizione.Rows(indiceRiga).Cells(colTotale.Index).Style
                 stile.ForeColor = coloreTesto
-                stile.Font = cia
+                stile.Font = titleFont
             End If
         Next
-        dgvComponenti.ClearSelection()
+        dgvComposizione.ClearSelection()
     End Sub
 
-    Private Shared Function RaggruppaPercentuali(componenti As List(Of ComponenteFormula)) As Dictionary(Of String, ComponenteFormula)
+    Private Shared Function RaggruppaPercentuali(componenti As List(Of IngredienteMP)) As Dictionary(Of String, IngredienteMP)
         ' percentuali in % del mix, raggruppate per chiave (senza distinzione di maiuscole) e sommate
-        Dim totale As Double = componenti.Sum(Function(c) c.Percentuale)
-        Dim risultato As New Dictionary(Of String, ComponenteFormula)(StringComparer.OrdinalIgnoreCase)
+        Dim totale As Double = componenti.Sum(Function(c) c.Dose)
+        Dim risultato As New Dictionary(Of String, IngredienteMP)(StringComparer.OrdinalIgnoreCase)
 
-        For Each componente As ComponenteFormula In componenti
+        For Each componente As IngredienteMP In componenti
             ' Each share is rescaled so the formula totals 100 before comparing. For example,
             ' components of 30 and 10 become 75 and 25. If the total is zero or negative,
             ' every share becomes 0.
-            Dim quota As Double = If(totale > 0, componente.Percentuale / totale * 100, 0.0)
+            Dim quota As Double = If(totale > 0, componente.Dose / totale * 100, 0.0)
             ' Repeated keys add their shares together. Name and code come from the first
             ' occurrence.
-            If risultato.ContainsKey(componente.Chiave) Then
-                risultato(componente.Chiave).Percentuale += quota
+            If risultato.ContainsKey(componente.Codice) Then
+                risultato(componente.Codice).Dose += quota
             Else
                 ' A new instance is stored here, so the += above never changes the caller's
                 ' components.
-                risultato(componente.Chiave) = New ComponenteFormula() With {.Chiave = componente.Chiave, .Nome = componente.Nome, .Codice = componente.Codice, .Percentuale = quota}
+                risultato(componente.Codice) = New IngredienteMP() With {.Codice = componente.Codice, .Descrizione = componente.Descrizione, .Tipo = componente.Tipo, .Dose = quota}
             End If
         Next
         Return risultato
@@ -196,7 +182,7 @@ Partial Public Class FrmFormulaArchive
     ''' Rows with text values never get a delta, a percentage or any colouring.
     ''' </summary>
     Private Sub AggiungiRiga(etichetta As String, testoA As String, testoB As String)
-        dgvConfronto.Rows.Add(etichetta, testoA, testoB, My.Resources.TestoAssente, My.Resources.TestoAssente)
+        dgvComponenti.Rows.Add(etichetta, testoA, testoB, My.Resources.TestoAssente, My.Resources.TestoAssente)
     End Sub
 
     ' aggiunge una riga al prospetto: verso > 0 = aumento favorevole, verso < 0 = diminuzione favorevole, verso = 0 nessuna valutazione
@@ -224,7 +210,7 @@ Partial Public Class FrmFormulaArchive
             End If
         End If
 
-        Dim indiceRiga As Integer = dgvConfronto.Rows.Add(etichetta, testoA, testoB, testoDelta, testoPercentuale)
+        Dim indiceRiga As Integer = dgvComponenti.Rows.Add(etichetta, testoA, testoB, testoDelta, testoPercentuale)
         ' Both colours are set only inside the branch below, and are read only when delta is
         ' not zero.
         Dim coloreTesto, sfondo As Color
@@ -237,20 +223,20 @@ Partial Public Class FrmFormulaArchive
                 coloreTesto = Color.FromArgb(25, 65, 105)
             ElseIf delta * verso > 0 Then
                 coloreTesto = Color.DarkGreen
-                sfondo = cib
+                sfondo = mClrStatoNuovaVersioneSfondo
             Else
                 coloreTesto = Color.Firebrick
-                sfondo = cic
+                sfondo = mClrStatoObsoletaSfondo
             End If
 
             If Not sfondo.IsEmpty Then
-                dgvConfronto.Rows(indiceRiga).DefaultCellStyle.BackColor = sfondo
+                dgvComponenti.Rows(indiceRiga).DefaultCellStyle.BackColor = sfondo
             End If
             ' Only the two delta cells get the highlight font and text colour.
-            For Each colonna As DataGridViewColumn In {colDelta, colDeltaPercento}
-                Dim stile As DataGridViewCellStyle = dgvConfronto.Rows(indiceRiga).Cells(colonna.Index).Style
+            For Each colonna As DataGridViewColumn In {colCodiceCNC, colComposizione}
+                Dim stile As DataGridViewCellStyle = dgvComponenti.Rows(indiceRiga).Cells(colonna.Index).Style
                 stile.ForeColor = coloreTesto
-                stile.Font = cia
+                stile.Font = titleFont
             Next
         End If
     End Sub
@@ -263,8 +249,8 @@ Partial Public Class FrmFormulaArchive
         ' The base Dispose runs in Finally, so it still runs if disposing the container
         ' throws.
         Try
-            If disposing AndAlso cie IsNot Nothing Then
-                cie.Dispose()
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
             End If
         Finally
             MyBase.Dispose(disposing)

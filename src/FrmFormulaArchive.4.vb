@@ -6,12 +6,6 @@ Partial Public Class FrmFormulaArchive
 
     Private haPermessoEliminazione As Boolean
     Private haPermessoModifica As Boolean
-    Private suppressFiltroChanged As Boolean
-
-    ' Colori della colonna Stato della griglia formule.
-    Private Shared ReadOnly ColoreStatoBozza As Color
-    Private Shared ReadOnly ColoreStatoApprovata As Color
-    Private Shared ReadOnly ColoreStatoObsoleta As Color
 
     Private Sub FrmFormulaArchive_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If Not CaricaPermessiArchivio() Then
@@ -32,13 +26,13 @@ Partial Public Class FrmFormulaArchive
         AutoScroll = True
         WindowState = FormWindowState.Maximized
 
-        StileApp.StileBottone(btnOpen, TipoBottone.Primario)
-        StileApp.StileBottone(btnDuplica, TipoBottone.Secondario)
-        StileApp.StileBottone(btnVersioni, TipoBottone.Secondario)
-        StileApp.StileBottone(btnStato, TipoBottone.Secondario)
-        StileApp.StileBottone(btnAggiornaPrezzi, TipoBottone.Secondario)
-        StileApp.StileBottone(btnEsporta, TipoBottone.Secondario)
-        StileApp.StileBottone(btnDelete, TipoBottone.Pericolo)
+        StileApp.StileBottone(btnAggiungiElenco, TipoBottone.Primario)
+        StileApp.StileBottone(btnModificaElenco, TipoBottone.Secondario)
+        StileApp.StileBottone(btnEliminaElenco, TipoBottone.Secondario)
+        StileApp.StileBottone(btnDuplicaElenco, TipoBottone.Secondario)
+        StileApp.StileBottone(btnEsportaExcel, TipoBottone.Secondario)
+        StileApp.StileBottone(btnStoricoModifiche, TipoBottone.Secondario)
+        StileApp.StileBottone(btnChiudi, TipoBottone.Pericolo)
         StileApp.StileBottone(btnEsci, TipoBottone.Secondario)
 
         MostraTestiVocabolario()
@@ -51,51 +45,52 @@ Partial Public Class FrmFormulaArchive
 
         CaricaFiltri()
         CaricaGrigliaFormule(0)
+        loaded = True
     End Sub
 
     ' Imposta i testi tradotti dei controlli della videata.
     Private Sub MostraTestiVocabolario()
-        txtFiltro.PlaceholderText = Traduzioni.Trad(Testi.cevLblFiltroTesto)
-        lblStileDid1.Text = Traduzioni.Trad(Testi.cevLblRiepilogoFormula)
-        btnOpen.Text = Traduzioni.Trad(Testi.cevBtnApri)
-        btnDelete.Text = Traduzioni.Trad(Testi.cevBtnElimina)
-        btnDuplica.Text = Traduzioni.Trad(Testi.cevBtnDuplica)
-        btnVersioni.Text = Traduzioni.Trad(Testi.cevBtnVersioni)
+        TxtRicerca.AccessibleDescription = Traduzioni.Trad(Testi.cevLblFiltroTesto)
+        lblValoreTotale.Text = Traduzioni.Trad(Testi.cevLblRiepilogoFormula)
+        btnAggiungiElenco.Text = Traduzioni.Trad(Testi.cevBtnApri)
+        btnChiudi.Text = Traduzioni.Trad(Testi.cevBtnElimina)
+        btnModificaElenco.Text = Traduzioni.Trad(Testi.cevBtnDuplica)
+        btnEliminaElenco.Text = Traduzioni.Trad(Testi.cevBtnVersioni)
         ' The arrow suffix is appended untranslated after the translated caption.
-        btnStato.Text = Traduzioni.Trad(Testi.cevBtnStato) & Testi.cevBtnStatoFreccia
-        btnAggiornaPrezzi.Text = Traduzioni.Trad(Testi.cevBtnAggiornaPrezzi)
-        btnEsporta.Text = Traduzioni.Trad(Testi.cevBtnEsporta)
-        mnuStatoBozza.Text = EtichettaStato(Testi.cevStatoBozza)
-        mnuStatoApprovata.Text = EtichettaStato(Testi.cevStatoApprovata)
-        mnuStatoObsoleta.Text = EtichettaStato(Testi.cevStatoObsoleta)
+        btnDuplicaElenco.Text = Traduzioni.Trad(Testi.cevBtnStato) & Testi.cevBtnStatoFreccia
+        btnEsportaExcel.Text = Traduzioni.Trad(Testi.cevBtnAggiornaPrezzi)
+        btnStoricoModifiche.Text = Traduzioni.Trad(Testi.cevBtnEsporta)
+        mnuLavora.Text = EtichettaStato(Testi.cevStatoBozza)
+        mnuOmologa.Text = EtichettaStato(Testi.cevStatoApprovata)
+        ToolStripMenuItem3.Text = EtichettaStato(Testi.cevStatoObsoleta)
         lblProdotto.Text = Traduzioni.Trad(Testi.cevLblFiltroProdotto)
         lblCliente.Text = Traduzioni.Trad(Testi.cevLblFiltroCliente)
         lblStato.Text = Traduzioni.Trad(Testi.cevLblFiltroStato)
         lblFiltroVoc.Text = Traduzioni.Trad(Testi.cevLblFiltroVoc)
         lblFiltroTempoAging.Text = Traduzioni.Trad(Testi.cevLblFiltroTempoAging)
         btnEsci.Text = Traduzioni.Trad(Testi.cevBtnEsci)
-        lblFiltroTesto.Text = Traduzioni.Trad(Testi.cevLblFiltro)
+        lblRicerca.Text = Traduzioni.Trad(Testi.cevLblFiltro)
         lblConfronto.Text = Traduzioni.Trad(Testi.cevLblConfronto)
         lblConfrontoVersioni.Text = Traduzioni.Trad(Testi.cevLblConfrontoVersioni)
         btnCancellaFiltri.Text = Traduzioni.Trad(Testi.cevBtnCancellaFiltri)
         btnConfronta.Text = Traduzioni.Trad(Testi.cevBtnConfronta)
         btnChiudiConfronto.Text = Traduzioni.Trad(Testi.cevBtnChiudiConfronto)
-        colCodiceFormula.HeaderText = Traduzioni.Trad(Testi.cevColCodiceFormula)
-        colVersione.HeaderText = Traduzioni.Trad(Testi.cevColVersione)
-        colStato.HeaderText = Traduzioni.Trad(Testi.cevColStato)
+        colFormula.HeaderText = Traduzioni.Trad(Testi.cevColCodiceFormula)
+        colAroma.HeaderText = Traduzioni.Trad(Testi.cevColVersione)
+        colAzienda.HeaderText = Traduzioni.Trad(Testi.cevColStato)
         colNomeProfilo.HeaderText = Traduzioni.Trad(Testi.cevColNomeProfilo)
         colProdotto.HeaderText = Traduzioni.Trad(Testi.cevColProdotto)
         ' This header is used as is, without going through Traduzioni.Trad.
-        colDataModifica.HeaderText = Testi.cevColDataModificaTitolo
-        colCostoTotale.HeaderText = Traduzioni.Trad(Testi.cevColCostoTotale)
+        colNegozio.HeaderText = Testi.cevColDataModificaTitolo
+        colFamiglia.HeaderText = Traduzioni.Trad(Testi.cevColCostoTotale)
         colNoteVersione.HeaderText = Traduzioni.Trad(Testi.cevColNoteVersione)
         colFile.HeaderText = Traduzioni.Trad(Testi.cevColFile)
         colCategoria.HeaderText = Traduzioni.Trad(Testi.cevColCategoria)
-        colLimiteVoc.HeaderText = Traduzioni.Trad(Testi.cevColLimiteVocTitolo)
+        colNazione.HeaderText = Traduzioni.Trad(Testi.cevColLimiteVocTitolo)
         colIndicatoreVoc.HeaderText = Traduzioni.Trad(Testi.cevColIndicatoreVoc)
-        colCcCodice.HeaderText = Traduzioni.Trad(Testi.cevColVersione)
-        colCcDescr.HeaderText = Traduzioni.Trad(Testi.cevColDescrizione)
-        colCcDiff.HeaderText = Traduzioni.Trad(Testi.cevColDifferenza)
+        colIdCoinvolto.HeaderText = Traduzioni.Trad(Testi.cevColVersione)
+        colNomeCoinvolto.HeaderText = Traduzioni.Trad(Testi.cevColDescrizione)
+        colTotale.HeaderText = Traduzioni.Trad(Testi.cevColDifferenza)
     End Sub
 
     ''' <summary>
@@ -114,11 +109,11 @@ Partial Public Class FrmFormulaArchive
         haPermessoModifica = Permessi.HaPermesso(Testi.cevRsrcArchivio, Permessi.AzionePermesso.Modifica)
 
         ' Read permission was already checked above, so Open is always available from this point.
-        btnOpen.Enabled = True
-        btnDelete.Enabled = haPermessoEliminazione
-        btnDuplica.Enabled = haPermessoModifica
-        btnStato.Enabled = haPermessoModifica
-        btnAggiornaPrezzi.Enabled = haPermessoModifica
+        btnAggiungiElenco.Enabled = True
+        btnChiudi.Enabled = haPermessoEliminazione
+        btnModificaElenco.Enabled = haPermessoModifica
+        btnDuplicaElenco.Enabled = haPermessoModifica
+        btnEsportaExcel.Enabled = haPermessoModifica
 
         Return True
     End Function
@@ -126,7 +121,7 @@ Partial Public Class FrmFormulaArchive
     Private Function ApriConnessione() As SqliteConnection
         ' The connection is returned already open, and the caller owns and disposes it (see the
         ' Using in CaricaGrigliaFormule).
-        Dim conn As New SqliteConnection(SQLite.cnVOC)
+        Dim conn As New SqliteConnection(A.DatabaseInit.ConnectionString)
         conn.Open()
         Using pragma As New SqliteCommand(SQLite.cnPRGM, conn)
             pragma.ExecuteNonQuery()
@@ -156,11 +151,11 @@ Partial Public Class FrmFormulaArchive
     Private Shared Function Colore(statoDB As String) As Color
         Select Case statoDB
             Case Testi.cevStatoApprovata
-                Return ColoreStatoApprovata
+                Return mClrStileAccentoVerde
             Case Testi.cevStatoObsoleta
-                Return ColoreStatoObsoleta
+                Return mClrStileAccentoRosso
             Case Else
-                Return ColoreStatoBozza
+                Return mClrStileAccentoArancio
         End Select
     End Function
 
@@ -184,18 +179,18 @@ Partial Public Class FrmFormulaArchive
             AggiungiColonneDerivate(archivio)
 
             ' Eventi soppressi durante il rebind della griglia.
-            suppressFiltroChanged = True
+            _aggiornamento_in_corso = True
             ' Finally lowers the flag even when binding throws, so filter events are not left
             ' muted after a failed load.
             Try
-                dgvRisultati.DataSource = archivio
+                dgvElenco.DataSource = archivio
                 BindAnchorSolido(archivio)
                 RestyleOnVisible()
             Finally
-                suppressFiltroChanged = False
+                _aggiornamento_in_corso = False
             End Try
             ' Se la selezione precedente non si ripristina, la selezione viene pulita.
-            If Not RipristinaSelezione(idSelezionato) Then
+            If Not SelezionaFormula(idSelezionato) Then
                 PulisciSelezioneSenzaVerghette()
             End If
 
@@ -299,13 +294,24 @@ Partial Public Class FrmFormulaArchive
     ''' Imposta lo stile della datagrid formule archivio.
     ''' </summary>
     Private Sub ConfiguraDataGrid()
-        dgvRisultati.AutoGenerateColumns = False
-        colCostoTotale.DefaultCellStyle.Format = Testi.cevCellStyleFormatC2
-        colCostoTotale.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-        colCodiceFormula.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+        dgvElenco.AutoGenerateColumns = False
+        ' The columns show the archive query's columns and the ones AggiungiColonneDerivate adds.
+        colId.DataPropertyName = caa.ccm.mq()
+        colAzienda.DataPropertyName = Testi.cevColStatoLabel
+        colFormula.DataPropertyName = caa.ccm.NN()
+        colVariazione.DataPropertyName = caa.ccm.Nn()
+        colFamiglia.DataPropertyName = caa.ccm.nN()
+        colNazione.DataPropertyName = Testi.cevColLimiteVOC
+        colNegozio.DataPropertyName = Testi.cevColDataModifica
+        colStato.DataPropertyName = Testi.cevColTooltip
+        colCategoria.DataPropertyName = FormulaArchivio.cFormCategoria
+        colIndicatoreVoc.DataPropertyName = Testi.cevColIconaVoc
+        colFamiglia.DefaultCellStyle.Format = Testi.cevCellStyleFormatC2
+        colFamiglia.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+        colFormula.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
 
         ' Menu di cambio stato solo con permesso di modifica.
-        If haPermessoModifica Then dgvRisultati.ContextMenuStrip = cmsStato
+        If haPermessoModifica Then dgvElenco.ContextMenuStrip = cmsElenco
     End Sub
 
     ''' <summary>
@@ -314,41 +320,122 @@ Partial Public Class FrmFormulaArchive
     Private Sub CaricaFiltri()
         ' Setting SelectedIndex below raises SelectedIndexChanged. The flag stays raised for the
         ' whole fill and is lowered in Finally even if loading profiles or categories throws.
-        suppressFiltroChanged = True
+        _aggiornamento_in_corso = True
         Try
-            cmbStato.Items.Clear()
+            CmbFiltroFamiglia.Items.Clear()
             ' In every filter list, index 0 is the "all" entry with an empty value. That entry is
             ' the one selected after loading.
-            cmbStato.Items.Add(New VoceFiltro(Traduzioni.Trad(Testi.cevLblFiltroStatoTutti), Testi.cevCemptystring))
-            cmbStato.Items.Add(New VoceFiltro(EtichettaStato(Testi.cevStatoBozza), Testi.cevStatoBozza))
-            cmbStato.Items.Add(New VoceFiltro(EtichettaStato(Testi.cevStatoApprovata), Testi.cevStatoApprovata))
-            cmbStato.Items.Add(New VoceFiltro(EtichettaStato(Testi.cevStatoObsoleta), Testi.cevStatoObsoleta))
-            cmbStato.SelectedIndex = 0
+            CmbFiltroFamiglia.Items.Add(New VoceElenco(Traduzioni.Trad(Testi.cevLblFiltroStatoTutti), Testi.cevCemptystring))
+            CmbFiltroFamiglia.Items.Add(New VoceElenco(EtichettaStato(Testi.cevStatoBozza), Testi.cevStatoBozza))
+            CmbFiltroFamiglia.Items.Add(New VoceElenco(EtichettaStato(Testi.cevStatoApprovata), Testi.cevStatoApprovata))
+            CmbFiltroFamiglia.Items.Add(New VoceElenco(EtichettaStato(Testi.cevStatoObsoleta), Testi.cevStatoObsoleta))
+            CmbFiltroFamiglia.SelectedIndex = 0
 
-            cmbFamiglia.Items.Clear()
-            cmbFamiglia.Items.Add(New VoceFiltro(Traduzioni.Trad(Testi.cevLblFiltroFamigliaTutte), Testi.cevCemptystring))
+            CmbFiltroNazione.Items.Clear()
+            CmbFiltroNazione.Items.Add(New VoceElenco(Traduzioni.Trad(Testi.cevLblFiltroFamigliaTutte), Testi.cevCemptystring))
             For Each cat As FilmProprieta.ProfiloFilm In FilmProprieta.CaricaProfili
-                cmbFamiglia.Items.Add(New VoceFiltro(cat.Nome, cat.Codice))
+                CmbFiltroNazione.Items.Add(New VoceElenco(cat.Nome, cat.Codice))
             Next
-            cmbFamiglia.SelectedIndex = 0
+            CmbFiltroNazione.SelectedIndex = 0
 
-            cmbLimiteVoc.Items.Clear()
-            cmbLimiteVoc.Items.Add(New VoceFiltro(Traduzioni.Trad(Testi.cevLblFiltroVocTutte), Testi.cevCemptystring))
-            cmbLimiteVoc.Items.Add(New VoceFiltro(Traduzioni.Trad(Testi.cevLblFiltroVocSuperano), Testi.cevValFiltroVocSuperano))
+            CmbFiltroNegozio.Items.Clear()
+            CmbFiltroNegozio.Items.Add(New VoceElenco(Traduzioni.Trad(Testi.cevLblFiltroVocTutte), Testi.cevCemptystring))
+            CmbFiltroNegozio.Items.Add(New VoceElenco(Traduzioni.Trad(Testi.cevLblFiltroVocSuperano), Testi.cevValFiltroVocSuperano))
             For Each sc As LimitiVOC.CategoriaVOC In LimitiVOC.Categorie
-                cmbLimiteVoc.Items.Add(New VoceFiltro(sc.Nome, sc.Codice))
+                CmbFiltroNegozio.Items.Add(New VoceElenco(sc.Nome, sc.Codice))
             Next
-            cmbLimiteVoc.SelectedIndex = 0
+            CmbFiltroNegozio.SelectedIndex = 0
             ' Allinea la larghezza del dropdown al minimo operativo
-            cmbLimiteVoc.DropDownWidth = Math.Max(cmbLimiteVoc.Width, 420)
+            CmbFiltroNegozio.DropDownWidth = Math.Max(CmbFiltroNegozio.Width, 420)
 
-            cmbClienteoFornitore.Items.Clear()
+            CmbFiltroAroma.Items.Clear()
             ' Only the "all" entry is added here.
-            cmbClienteoFornitore.Items.Add(New VoceFiltro(Traduzioni.Trad(Testi.cevLblFiltroTutte), Testi.cevCemptystring))
-            cmbClienteoFornitore.SelectedIndex = 0
+            CmbFiltroAroma.Items.Add(New VoceElenco(Traduzioni.Trad(Testi.cevLblFiltroTutte), Testi.cevCemptystring))
+            CmbFiltroAroma.SelectedIndex = 0
         Finally
-            suppressFiltroChanged = False
+            _aggiornamento_in_corso = False
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Styles the buttons that Load does not style and the two comparison grids.
+    ''' </summary>
+    Private Sub ConfiguraStileApp()
+        StileApp.StileBottone(btnCancellaFiltri, TipoBottone.Secondario)
+        StileApp.StileBottone(btnConfronta, TipoBottone.Secondario)
+        StileApp.StileBottone(btnChiudiConfronto, TipoBottone.Secondario)
+        StileApp.StileBottone(btnRigeneraFormula, TipoBottone.Secondario)
+        inizializzaDataGridViewMP()
+    End Sub
+
+    ''' <summary>
+    ''' Runs after the archive is bound to the grid: fills the customer filter and the two
+    ''' comparison pickers from it and applies the current filters to it.
+    ''' </summary>
+    Private Sub BindAnchorSolido(archivio As DataTable)
+        PopolaComboCategoria(archivio)
+        inizializzaComboRaggruppamento(archivio)
+        ApplicaFiltri()
+    End Sub
+
+    ''' <summary>
+    ''' Repaints the grid, so the state and warning badges are drawn for the rows just bound.
+    ''' </summary>
+    Private Sub RestyleOnVisible()
+        dgvElenco.Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' Leaves the grid with no selected row and no current row, so no formula is acted on.
+    ''' </summary>
+    Private Sub PulisciSelezioneSenzaVerghette()
+        dgvElenco.ClearSelection()
+        dgvElenco.CurrentCell = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' Shows the number of loaded formulas after the subtitle.
+    ''' </summary>
+    Private Sub AggiornaTitoloArchivio(archivio As DataTable)
+        lblStileSottotitolo.Text = Traduzioni.Trad(Testi.tcORverdeBoscoPT) & Testi.cevColor & CStr(archivio.Rows.Count) & Testi.cevParChiudi
+    End Sub
+
+    Private Sub btnEsci_Click(sender As Object, e As EventArgs) Handles btnEsci.Click
+        Close()
+    End Sub
+
+    ''' <summary>
+    ''' Empties the search text, puts every filter back on its first entry and clears the checks,
+    ''' with the filter events muted, then filters once.
+    ''' </summary>
+    Private Sub btnCancellaFiltri_Click(sender As Object, e As EventArgs) Handles btnCancellaFiltri.Click
+        _aggiornamento_in_corso = True
+        Try
+            TxtRicerca.Clear()
+            For Each combo As ComboBox In {CmbFiltroFamiglia, CmbFiltroNazione, CmbFiltroNegozio, CmbFiltroAroma}
+                If combo.Items.Count > 0 Then combo.SelectedIndex = 0
+            Next
+            ChkSoloAttivi.Checked = False
+            ChkSoloFamigliaUtente.Checked = False
+            ChkSoloOmologate.Checked = False
+        Finally
+            _aggiornamento_in_corso = False
+        End Try
+        ComboFiltro_Changed(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the comparison tab with the current formula as formula A.
+    ''' </summary>
+    Private Sub btnConfronta_Click(sender As Object, e As EventArgs) Handles btnConfronta.Click
+        If IdFormulaCorrente() > 0 Then
+            ImpostaComboRaggruppamentoSelezionata(cmbFamiglia, IdFormulaCorrente())
+        End If
+        TabMain.SelectedTab = TabDettaglio
+    End Sub
+
+    Private Sub btnChiudiConfronto_Click(sender As Object, e As EventArgs) Handles btnChiudiConfronto.Click
+        TabMain.SelectedTab = TabElenco
     End Sub
 
 End Class

@@ -3,7 +3,6 @@ Imports System.Text.Json
 Imports System.Drawing.Drawing2D
 Imports ClosedXML.Excel
 Imports MacroMix.Dati
-Imports MacroMix.FrmFormulaArchive.GestoreDB
 
 Partial Public Class FrmFormulaArchive
     Inherits System.Windows.Forms.Form
@@ -12,44 +11,40 @@ Partial Public Class FrmFormulaArchive
     ' assegna il SelectedIndex di una combo, scatenando SelectedIndexChanged.
     Private _aggiornamento_in_corso As Boolean
 
-    Private Shared ReadOnly _coloreValore As Color
-    Private Shared ReadOnly _coloreQuantita As Color
-    Private Shared ReadOnly _coloreAvviso As Color
-
     Private Sub PopolaComboCategoria(tabella As DataTable)
         ' Remember the current choice so it can be restored after the list is rebuilt.
-        Dim selezionato As String = ValoreCombo(cmbCategoria)
+        Dim selezionato As String = ValoreCombo(CmbFiltroAroma)
         Dim valori As New List(Of String)
         Dim indice As Integer
         For Each riga As DataRow In tabella.Rows
-            Dim valore As String = Convert.ToString(riga("")).Trim()
+            Dim valore As String = Convert.ToString(riga(Customer.cCustVoc)).Trim()
             ' Duplicates that differ only in case collapse into the first spelling met.
             If valore <> "" AndAlso Not valori.Contains(valore, StringComparer.OrdinalIgnoreCase) Then
                 valori.Add(valore)
             End If
         Next
         valori.Sort(StringComparer.OrdinalIgnoreCase)
-        cmbCategoria.Items.Clear()
-        cmbCategoria.Items.Add(New VoceCombo(Traduzioni.Trad(""), ""))
+        CmbFiltroAroma.Items.Clear()
+        CmbFiltroAroma.Items.Add(New VoceElenco(Traduzioni.Trad(Testi.cevLblFiltroTutte), Testi.cevCemptystring))
         ' If the previous choice no longer exists, the first entry is selected.
         indice = 0
         For Each valore As String In valori
-            cmbCategoria.Items.Add(New VoceCombo(valore, valore))
+            CmbFiltroAroma.Items.Add(New VoceElenco(valore, valore))
             If String.Equals(valore, selezionato, StringComparison.OrdinalIgnoreCase) Then
-                indice = cmbCategoria.Items.Count - 1
+                indice = CmbFiltroAroma.Items.Count - 1
             End If
         Next
         ' Setting SelectedIndex raises SelectedIndexChanged.
-        cmbCategoria.SelectedIndex = indice
+        CmbFiltroAroma.SelectedIndex = indice
     End Sub
 
     Private Shared Function ValoreCombo(combo As ComboBox) As String
-        ' Returns an empty string when nothing, or something other than a VoceCombo, is selected.
-        Dim voce As VoceCombo = TryCast(combo.SelectedItem, VoceCombo)
+        ' Returns an empty string when nothing, or something other than a VoceElenco, is selected.
+        Dim voce As VoceElenco = TryCast(combo.SelectedItem, VoceElenco)
         If voce IsNot Nothing Then
-            Return voce.Valore
+            Return voce.Titolo
         End If
-        Return ""
+        Return Testi.cevCemptystring
     End Function
 
     '──────────────────────────────────────────────────────────────────────────
@@ -64,7 +59,7 @@ Partial Public Class FrmFormulaArchive
     ''' In entrambi i casi aggiorna il dettaglio.
     ''' Evita ricorsione usando un flag anti-rientro.
     ''' </summary>
-    Private Sub ComboFiltro_Changed(sender As Object, e As EventArgs)
+    Private Sub ComboFiltro_Changed(sender As Object, e As EventArgs) Handles TxtRicerca.TextChanged, CmbFiltroFamiglia.SelectedIndexChanged, CmbFiltroNazione.SelectedIndexChanged, CmbFiltroNegozio.SelectedIndexChanged, CmbFiltroAroma.SelectedIndexChanged, ChkSoloAttivi.CheckedChanged, ChkSoloFamigliaUtente.CheckedChanged, ChkSoloOmologate.CheckedChanged
         If Not _aggiornamento_in_corso Then
             Dim idCorrente As Integer = IdFormulaCorrente()
             ' Remember the id before filtering, because changing RowFilter rebinds the grid and
@@ -84,7 +79,7 @@ Partial Public Class FrmFormulaArchive
             If Not SelezionaFormula(idCorrente) Then
                 SelezionaPrimaRiga()
             End If
-            AggiornaDettaglio()
+            OnCambioSelezione()
         End If
     End Sub
 
@@ -97,45 +92,49 @@ Partial Public Class FrmFormulaArchive
     ''' </remarks>
     Private Sub ApplicaFiltri()
         ' Does nothing unless the grid is bound directly to a DataTable.
-        Dim tabella As DataTable = TryCast(dgvFormule.DataSource, DataTable)
+        Dim tabella As DataTable = TryCast(dgvElenco.DataSource, DataTable)
         If tabella IsNot Nothing Then
             Dim condizioni As New List(Of String)
-            Dim testo As String = txtCerca.Text.Trim()
+            Dim testo As String = TxtRicerca.Text.Trim()
             Dim tipo, gruppo, stato, categoria As String
             If testo <> "" Then
                 Dim modello As String = EscapeLike(testo)
-                condizioni.Add("" & modello & "" & modello & "" & modello & "" & modello & "")
+                condizioni.Add("([" & caa.ccm.NN() & "] LIKE '%" & modello & "%' OR [" & caa.ccm.Nn() & "] LIKE '%" & modello & "%' OR [" & FormulaArchivio.cFormNote & "] LIKE '%" & modello & "%' OR [" & Customer.cCustVoc & "] LIKE '%" & modello & "%')")
             End If
-            tipo = ValoreCombo(cmbTipo)
-            If tipo <> "" Then
-                condizioni.Add("" & SqlString(tipo) & "'")
+            tipo = ValoreCombo(CmbFiltroNazione)
+            If tipo <> Testi.cevCemptystring Then
+                condizioni.Add("[" & FormulaArchivio.cFormProfilo & "] = '" & SqlString(tipo) & "'")
             End If
-            gruppo = ValoreCombo(cmbGruppo)
-            If gruppo <> "" Then
-                condizioni.Add("" & SqlString(gruppo) & "'")
+            gruppo = ValoreCombo(CmbFiltroNegozio)
+            If gruppo <> Testi.cevCemptystring Then
+                ' The "exceeding" entry picks the formulas over their VOC limit, any other entry a
+                ' VOC category.
+                condizioni.Add(If(gruppo = Testi.cevValFiltroVocSuperano, "[" & Testi.cevColIconaVoc & "] = 2", "[" & FormulaArchivio.cFormCategoria & "] = '" & SqlString(gruppo) & "'"))
             End If
-            stato = ValoreCombo(cmbStato)
-            If stato = "" Then
-                condizioni.Add("")
-            ElseIf stato <> "" Then
-                condizioni.Add("" & SqlString(stato) & "'")
+            stato = ValoreCombo(CmbFiltroFamiglia)
+            ' "All states" leaves the obsolete formulas out; they show when their state is chosen.
+            If stato = Testi.cevCemptystring Then
+                condizioni.Add("[" & FormulaArchivio.cFormStato & "] <> '" & SqlString(Testi.cevStatoObsoleta) & "'")
+            ElseIf stato <> Testi.cevCemptystring Then
+                condizioni.Add("[" & FormulaArchivio.cFormStato & "] = '" & SqlString(stato) & "'")
             End If
-            categoria = ValoreCombo(cmbCategoria)
-            If categoria <> "" Then
-                condizioni.Add("" & SqlString(categoria) & "'")
+            categoria = ValoreCombo(CmbFiltroAroma)
+            If categoria <> Testi.cevCemptystring Then
+                condizioni.Add("[" & Customer.cCustVoc & "] = '" & SqlString(categoria) & "'")
             End If
-            If chkFiltro1.Checked Then
-                condizioni.Add("")
+            ' The three checks keep only the formulas with the matching warning badge.
+            If ChkSoloAttivi.Checked Then
+                condizioni.Add("[" & FormulaArchivio.cFormFuoriStdIndicec & "] > 0")
             End If
-            If chkFiltro2.Checked Then
-                condizioni.Add("")
+            If ChkSoloFamigliaUtente.Checked Then
+                condizioni.Add("[" & FormulaArchivio.cFormFuoriStdModc & "] > 0")
             End If
-            If chkFiltro3.Checked Then
-                condizioni.Add("")
+            If ChkSoloOmologate.Checked Then
+                condizioni.Add("[" & Testi.cevColIconaVoc & "] > 0")
             End If
-            tabella.DefaultView.RowFilter = String.Join("", condizioni)
+            tabella.DefaultView.RowFilter = String.Join(" AND ", condizioni)
             ' The counter shows visible rows after filtering against all loaded rows.
-            lblContatore.Text = String.Format(Traduzioni.Trad(""), tabella.DefaultView.Count, tabella.Rows.Count)
+            lblRecordCount.Text = String.Format(Traduzioni.Trad(Testi.cevLblConteggio), tabella.DefaultView.Count, tabella.Rows.Count)
         End If
     End Sub
 
@@ -182,10 +181,10 @@ Partial Public Class FrmFormulaArchive
     ''' realmente attivi per quella formula.
     ''' La larghezza di ogni indicatore deriva dal testo reale.
     ''' </summary>
-    Private Sub dgvFormule_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs)
+    Private Sub dgvFormule_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles dgvElenco.CellPainting
         If e.RowIndex >= 0 Then
-            If e.ColumnIndex = colTipo.Index OrElse e.ColumnIndex = colCompilazione.Index Then
-                Dim riga As DataRowView = TryCast(dgvFormule.Rows(e.RowIndex).DataBoundItem, DataRowView)
+            If e.ColumnIndex = colAzienda.Index OrElse e.ColumnIndex = colStato.Index Then
+                Dim riga As DataRowView = TryCast(dgvElenco.Rows(e.RowIndex).DataBoundItem, DataRowView)
                 If riga IsNot Nothing Then
                     ' Paint the background including the selection colour; e.Handled below then
                     ' suppresses the default cell text.
@@ -194,31 +193,31 @@ Partial Public Class FrmFormulaArchive
                     g.SmoothingMode = SmoothingMode.AntiAlias
                     ' The font is created for every painted cell and disposed at the end of the
                     ' block.
-                    Using carattere As New Font(dgvFormule.Font.FontFamily, 7.5F, FontStyle.Bold)
+                    Using carattere As New Font(dgvElenco.Font.FontFamily, 7.5F, FontStyle.Bold)
                         Dim indicatori As New List(Of (String, Color))
-                        If e.ColumnIndex = colTipo.Index Then
-                            Dim tipo As String = Convert.ToString(riga(""))
-                            indicatori.Add((EtichettaTipo(tipo).ToUpper(), ColoreTipo(tipo)))
+                        If e.ColumnIndex = colAzienda.Index Then
+                            Dim tipo As String = Convert.ToString(riga(FormulaArchivio.cFormStato))
+                            indicatori.Add((EtichettaStato(tipo).ToUpper(), Colore(tipo)))
                         Else
-                            Dim valore As Integer = CInt(ValoreNumerico(riga("")))
-                            Dim quantita As Integer = CInt(ValoreNumerico(riga("")))
-                            Dim stato As Integer = CInt(ValoreNumerico(riga("")))
+                            Dim valore As Integer = CInt(NumR(riga(FormulaArchivio.cFormFuoriStdIndicec)))
+                            Dim quantita As Integer = CInt(NumR(riga(FormulaArchivio.cFormFuoriStdModc)))
+                            Dim stato As Integer = CInt(NumR(riga(Testi.cevColIconaVoc)))
                             ' Values are rounded by CInt; zero or negative amounts produce no
                             ' badge.
                             If valore > 0 Then
-                                indicatori.Add((Moneta.Simbolo & "" & CStr(valore), _coloreValore))
+                                indicatori.Add((Moneta.Simbolo & "" & CStr(valore), mClrStileAccentoArancio))
                             End If
                             If quantita > 0 Then
-                                indicatori.Add(("" & CStr(quantita), _coloreQuantita))
+                                indicatori.Add(("" & CStr(quantita), mClrStileAccentoRosso))
                             End If
                             If stato = 2 Then
-                                indicatori.Add(("", _coloreQuantita))
+                                indicatori.Add((Testi.cevVocVerde, mClrStileAccentoRosso))
                             End If
                             If stato = 1 Then
-                                indicatori.Add(("", _coloreValore))
+                                indicatori.Add((Testi.cevVocVerde, mClrStileAccentoArancio))
                             End If
-                            If Convert.ToString(riga("")) = "" Then
-                                indicatori.Add(("", _coloreAvviso))
+                            If Convert.ToString(riga(Customer.cCustVoc)) = Testi.cevCemptystring Then
+                                indicatori.Add((Traduzioni.Trad(Testi.cevMsgFormNonVotata), mClrStileAccentoGrigio))
                             End If
                         End If
 
@@ -230,7 +229,7 @@ Partial Public Class FrmFormulaArchive
                         Dim y As Integer = e.CellBounds.Y + (e.CellBounds.Height - altezza) \ 2
                         ' Only a lone type badge is centred; Math.Max keeps a 4 px left margin
                         ' when the text is wider than the cell.
-                        If e.ColumnIndex = colTipo.Index AndAlso indicatori.Count = 1 Then
+                        If e.ColumnIndex = colAzienda.Index AndAlso indicatori.Count = 1 Then
                             Dim larghezzaTotale As Integer = TextRenderer.MeasureText(indicatori(0).Item1, carattere).Width + 8
                             x = e.CellBounds.X + Math.Max(4, (e.CellBounds.Width - larghezzaTotale) \ 2)
                         End If
@@ -286,11 +285,11 @@ Partial Public Class FrmFormulaArchive
         Return percorso
     End Function
 
-    Private Sub dgvFormule_CellToolTipTextNeeded(sender As Object, e As DataGridViewCellToolTipTextNeededEventArgs)
-        If e.RowIndex >= 0 AndAlso e.ColumnIndex = colCompilazione.Index Then
-            Dim riga As DataRowView = TryCast(dgvFormule.Rows(e.RowIndex).DataBoundItem, DataRowView)
+    Private Sub dgvFormule_CellToolTipTextNeeded(sender As Object, e As DataGridViewCellToolTipTextNeededEventArgs) Handles dgvElenco.CellToolTipTextNeeded
+        If e.RowIndex >= 0 AndAlso e.ColumnIndex = colStato.Index Then
+            Dim riga As DataRowView = TryCast(dgvElenco.Rows(e.RowIndex).DataBoundItem, DataRowView)
             If riga IsNot Nothing Then
-                e.ToolTipText = Convert.ToString(riga(""))
+                e.ToolTipText = Convert.ToString(riga(Testi.cevColTooltip))
             End If
         End If
     End Sub
@@ -300,13 +299,13 @@ Partial Public Class FrmFormulaArchive
         If id <= 0 Then
             Return False
         End If
-        For Each riga As DataGridViewRow In dgvFormule.Rows
+        For Each riga As DataGridViewRow In dgvElenco.Rows
             If Convert.ToInt32(riga.Cells(colId.Index).Value) = id Then
-                dgvFormule.ClearSelection()
+                dgvElenco.ClearSelection()
                 riga.Selected = True
                 ' Setting CurrentCell moves CurrentRow as well, which RigaCorrente and
                 ' IdFormulaCorrente read.
-                dgvFormule.CurrentCell = riga.Cells(colNome.Index)
+                dgvElenco.CurrentCell = riga.Cells(colVariazione.Index)
                 Return True
             End If
         Next
@@ -314,29 +313,29 @@ Partial Public Class FrmFormulaArchive
     End Function
 
     Private Sub SelezionaPrimaRiga()
-        If dgvFormule.Rows.Count <> 0 Then
-            dgvFormule.ClearSelection()
-            dgvFormule.Rows(0).Selected = True
-            dgvFormule.CurrentCell = dgvFormule.Rows(0).Cells(colNome.Index)
+        If dgvElenco.Rows.Count <> 0 Then
+            dgvElenco.ClearSelection()
+            dgvElenco.Rows(0).Selected = True
+            dgvElenco.CurrentCell = dgvElenco.Rows(0).Cells(colVariazione.Index)
         End If
     End Sub
 
     Private Sub SelezionaRigaIndice(indice As Integer)
-        If dgvFormule.Rows.Count <> 0 Then
+        If dgvElenco.Rows.Count <> 0 Then
             ' Clamp into the valid range. Example: index 10 with 4 rows selects row 3; -1 selects
             ' row 0.
-            indice = Math.Max(0, Math.Min(indice, dgvFormule.Rows.Count - 1))
-            dgvFormule.ClearSelection()
-            dgvFormule.Rows(indice).Selected = True
-            dgvFormule.CurrentCell = dgvFormule.Rows(indice).Cells(colNome.Index)
+            indice = Math.Max(0, Math.Min(indice, dgvElenco.Rows.Count - 1))
+            dgvElenco.ClearSelection()
+            dgvElenco.Rows(indice).Selected = True
+            dgvElenco.CurrentCell = dgvElenco.Rows(indice).Cells(colVariazione.Index)
         End If
     End Sub
 
     Private Function IdFormulaCorrente() As Integer
-        If dgvFormule.CurrentRow Is Nothing Then
+        If dgvElenco.CurrentRow Is Nothing Then
             Return 0
         End If
-        Dim valore As Object = dgvFormule.CurrentRow.Cells(colId.Index).Value
+        Dim valore As Object = dgvElenco.CurrentRow.Cells(colId.Index).Value
         ' A missing row or a null id both give 0, which callers treat as no formula.
         If valore Is Nothing OrElse valore Is DBNull.Value Then
             Return 0
@@ -345,15 +344,15 @@ Partial Public Class FrmFormulaArchive
     End Function
 
     Private Function RigaCorrente() As DataRowView
-        If dgvFormule.CurrentRow Is Nothing Then
+        If dgvElenco.CurrentRow Is Nothing Then
             Return Nothing
         End If
-        Return TryCast(dgvFormule.CurrentRow.DataBoundItem, DataRowView)
+        Return TryCast(dgvElenco.CurrentRow.DataBoundItem, DataRowView)
     End Function
 
     Private Function IdSelezionati() As List(Of Integer)
         Dim ids As New List(Of Integer)
-        For Each riga As DataGridViewRow In dgvFormule.SelectedRows
+        For Each riga As DataGridViewRow In dgvElenco.SelectedRows
             Dim valore As Object = riga.Cells(colId.Index).Value
             ' Rows with a null id are skipped.
             If valore IsNot Nothing AndAlso valore IsNot DBNull.Value Then
@@ -368,38 +367,69 @@ Partial Public Class FrmFormulaArchive
         Return ids
     End Function
 
-    Private Sub dgvFormule_SelectionChanged(sender As Object, e As EventArgs)
+    Private Sub dgvFormule_SelectionChanged(sender As Object, e As EventArgs) Handles dgvElenco.SelectionChanged
         ' Muted while filters are applied; ComboFiltro_Changed refreshes the detail itself
         ' afterwards.
         If Not _aggiornamento_in_corso Then
-            AggiornaDettaglio()
+            OnCambioSelezione()
         End If
     End Sub
 
     Private Sub AggiornaDettaglio()
         ' Clear first so no stale note stays on screen when there is no current row.
         PulisciDettaglio()
-        txtNote.Clear()
+        rtbNote.Clear()
         Dim riga As DataRowView = RigaCorrente()
         If riga IsNot Nothing Then
-            Dim note As String = Convert.ToString(riga("")).Trim()
-            txtNote.Text = If(note = "", Traduzioni.Trad(""), note)
+            Dim note As String = Convert.ToString(riga(FormulaArchivio.cFormNote)).Trim()
+            rtbNote.Text = If(note = "", Traduzioni.Trad(""), note)
         End If
     End Sub
+
+    ''' <summary>
+    ''' Runs on a selection change: notes, summary panel and the buttons that need a formula.
+    ''' </summary>
+    Private Sub OnCambioSelezione()
+        AggiornaDettaglio()
+        MostraRiepilogoFormula()
+        Dim haFormula As Boolean = RigaCorrente() IsNot Nothing
+        btnAggiungiElenco.Enabled = haFormula
+        btnModificaElenco.Enabled = haPermessoModifica AndAlso haFormula
+        btnEliminaElenco.Enabled = haFormula
+        btnDuplicaElenco.Enabled = haPermessoModifica AndAlso haFormula
+        btnChiudi.Enabled = haPermessoEliminazione AndAlso haFormula
+    End Sub
+
+    ''' <summary>
+    ''' Empties the notes and puts the summary panel back on its "nothing selected" message.
+    ''' </summary>
+    Private Sub PulisciDettaglio()
+        rtbNote.Clear()
+        ucTotali.MostraMessaggio(Traduzioni.Trad(caa.ccm.pN()), Traduzioni.Trad(caa.ccm.qA()))
+    End Sub
+
+    ''' <summary>
+    ''' The components of a formula, largest dose first.
+    ''' </summary>
+    Private Function ComponentiFormula(idFormula As Integer) As List(Of IngredienteMP)
+        Return LeggiDettagli(idFormula).
+            Select(Function(v) New IngredienteMP With {.Codice = v.Nome, .Descrizione = v.Note, .Tipo = v.Unita, .Dose = v.Valore}).
+            OrderByDescending(Function(i) i.Dose).ToList()
+    End Function
 
     Private Function LeggiDettagli(id As Integer) As List(Of VoceDettaglio)
         Dim voci As New List(Of VoceDettaglio)
         Using connessione As SqliteConnection = ApriConnessione()
-            Using comando As New SqliteCommand("", connessione)
+            Using comando As New SqliteCommand(Testi.cevSqlDettagliFormula, connessione)
                 ' The id is passed as a parameter, not concatenated into the SQL text.
-                comando.Parameters.AddWithValue("", id)
+                comando.Parameters.AddWithValue(caa.ccm.Cr(), id)
                 Using lettore As SqliteDataReader = comando.ExecuteReader()
                     While lettore.Read()
                         voci.Add(New VoceDettaglio With {
-                            .Nome = Convert.ToString(lettore("")),
-                            .Note = Convert.ToString(lettore("")),
-                            .Unita = Convert.ToString(lettore("")),
-                            .Valore = ValoreNumerico(lettore(""))
+                            .Nome = Convert.ToString(lettore(0)),
+                            .Note = Convert.ToString(lettore(1)),
+                            .Unita = Convert.ToString(lettore(2)),
+                            .Valore = NumR(lettore(3))
                         })
                     End While
                 End Using
@@ -408,6 +438,16 @@ Partial Public Class FrmFormulaArchive
         ' Empty list when the query returns no rows.
         Return voci
     End Function
+
+    ''' <summary>
+    ''' One row read by LeggiDettagli.
+    ''' </summary>
+    Private Class VoceDettaglio
+        Public Nome As String
+        Public Note As String
+        Public Unita As String
+        Public Valore As Double
+    End Class
 
     Private Shared Function TraduciCategoria(categoria As String) As String
         If String.IsNullOrWhiteSpace(categoria) Then

@@ -3,13 +3,6 @@ Imports MacroMix.Dati
 Partial Public Class FrmFormulaArchive
     Inherits Form
 
-    Private cla As Boolean
-    Private Shared ReadOnly ckv As Color
-    Private Shared ReadOnly ckw As Color
-    Private Shared ReadOnly ckx As Color
-    Private Shared ReadOnly cky As Color
-    Private Shared ReadOnly ckz As Color
-
 #Region " APERTURA FORMULA NEL RIEPILOGO "
 
     ''' <summary>
@@ -18,9 +11,9 @@ Partial Public Class FrmFormulaArchive
     ''' </summary>
     Private Sub MostraRiepilogoFormula()
         ' Nothing selected: message and return.
-        Dim rigaSel As DataRowView = aN()
+        Dim rigaSel As DataRowView = RigaCorrente()
         If rigaSel Is Nothing Then
-            aD().MostraMessaggio(Traduzioni.Trad(caa.ccm.pN()), Traduzioni.Trad(caa.ccm.qA()))
+            ucTotali.MostraMessaggio(Traduzioni.Trad(caa.ccm.pN()), Traduzioni.Trad(caa.ccm.qA()))
             Return
         End If
 
@@ -29,17 +22,17 @@ Partial Public Class FrmFormulaArchive
             ' otherwise each tile shows the placeholder.
             Dim valoriNascosti As Boolean = Convert.ToString(rigaSel(caa.ccm.Oj())) <> caa.ccm.Bv()
             ' ── Valori numerici dalla DataGridView ───────────────────
-            Dim costoMP As Double = A(rigaSel(caa.ccm.nN()))
-            Dim prezzoFinito As Double = A(rigaSel(caa.ccm.nn()))
-            Dim costoCOGS As Double = A(rigaSel(caa.ccm.Ok()))
-            Dim prezzoMinimo As Double = A(rigaSel(caa.ccm.OL()))
-            Dim utileNetto As Double = A(rigaSel(caa.ccm.Ol()))
-            Dim ebitdaIndustriale As Double = A(rigaSel(caa.ccm.OM()))
+            Dim costoMP As Double = NumR(rigaSel(caa.ccm.nN()))
+            Dim prezzoFinito As Double = NumR(rigaSel(caa.ccm.nn()))
+            Dim costoCOGS As Double = NumR(rigaSel(caa.ccm.Ok()))
+            Dim prezzoMinimo As Double = NumR(rigaSel(caa.ccm.OL()))
+            Dim utileNetto As Double = NumR(rigaSel(caa.ccm.Ol()))
+            Dim ebitdaIndustriale As Double = NumR(rigaSel(caa.ccm.OM()))
             ' CInt rounds the Double to the nearest integer, with halves going to the even one.
-            Dim esitoVoc As Integer = CInt(A(rigaSel(caa.ccm.[On]())))
+            Dim esitoVoc As Integer = CInt(NumR(rigaSel(caa.ccm.[On]())))
             Dim vocCat As LimitiVOC.CategoriaVOC = LimitiVOC.Trova(Convert.ToString(rigaSel(caa.ccm.Op())))
-            Dim vocRelativo As Integer = CInt(A(rigaSel(caa.ccm.nk())))
-            Dim vocAssoluto As Integer = CInt(A(rigaSel(caa.ccm.QA())))
+            Dim vocRelativo As Integer = CInt(NumR(rigaSel(caa.ccm.nk())))
+            Dim vocAssoluto As Integer = CInt(NumR(rigaSel(caa.ccm.QA())))
             Dim placeholder As String = caa.ccm.[on]()
 
             ' ── Riquadro riepilogo ───────────────────────────────────
@@ -47,7 +40,7 @@ Partial Public Class FrmFormulaArchive
         .Titolo = Traduzioni.Trad(caa.ccm.qa()),
         .Valore = If(valoriNascosti, Moneta.Formatta(costoMP, caa.ccm.no()), placeholder),
         .Unita = caa.ccm.qB(),
-        .Colore = ckw
+        .Colore = mClrStileAccentoVerde
     }
             ' The note needs both a positive relative value and a positive price.
             If vocRelativo > 0 AndAlso prezzoFinito > 0 Then
@@ -55,15 +48,15 @@ Partial Public Class FrmFormulaArchive
                 ' gives 0 instead of dividing by zero.
                 Dim markupRif As Double = If(costoMP > 0, (prezzoFinito - costoMP) / costoMP * 100, 0R)
                 bRiepilogo.Nota = Traduzioni.Trad(caa.ccm.qb()) & caa.ccm.dw() & prezzoFinito.ToString(caa.ccm.no()) & caa.ccm.ez() & markupRif.ToString(caa.ccm.nQ()) & caa.ccm.qC()
-                bRiepilogo.ColoreNota = If(markupRif > 0, cky, ckw)
+                bRiepilogo.ColoreNota = If(markupRif > 0, mClrStileAccentoRosso, mClrStileAccentoVerde)
             End If
 
-            ' Outcome 2 wins over outcome 1, and both win over the category check. The ckv colour
+            ' Outcome 2 wins over outcome 1, and both win over the category check. The mClrStileIntestazione colour
             ' applies only when no category was found.
-            Dim statoVoc As Color = If(esitoVoc = 2, cky,
-                                   If(esitoVoc = 1, ckx,
-                                   If(vocCat Is Nothing, ckv,
-                                      ckw)))
+            Dim statoVoc As Color = If(esitoVoc = 2, mClrStileAccentoRosso,
+                                   If(esitoVoc = 1, mClrStileAccentoArancio,
+                                   If(vocCat Is Nothing, mClrStileIntestazione,
+                                      mClrStileAccentoVerde)))
             Dim bVOC As New RiepilogoFormula.Riquadro With {
         .Titolo = caa.ccm.OL(),
         .Valore = If(valoriNascosti, prezzoMinimo.ToString(caa.ccm.[Or]()), placeholder),
@@ -85,12 +78,12 @@ Partial Public Class FrmFormulaArchive
         .Colore = System.Drawing.Color.FromArgb(&H7B, &H61, &HC8)
     }
             If valoriNascosti AndAlso ebitdaIndustriale > 0 Then
-                ' Guarded by ebitdaIndustriale > 0. E.g. 45 over 50 gives 90, shown in ckx; above
-                ' 100 it is cky, below 90 ckz.
+                ' Guarded by ebitdaIndustriale > 0. E.g. 45 over 50 gives 90, shown in mClrStileAccentoArancio; above
+                ' 100 it is mClrStileAccentoRosso, below 90 mClrStileAccentoGrigio.
                 Dim incidenza As Double = utileNetto / ebitdaIndustriale * 100
                 bUtile.Nota = Traduzioni.Trad(caa.ccm.qf()) & caa.ccm.dw() & incidenza.ToString(caa.ccm.[Or]()) & caa.ccm.qF()
-                bUtile.ColoreNota = If(incidenza > 100, cky,
-                                If(incidenza >= 90, ckx, ckz))
+                bUtile.ColoreNota = If(incidenza > 100, mClrStileAccentoRosso,
+                                If(incidenza >= 90, mClrStileAccentoArancio, mClrStileAccentoGrigio))
             End If
 
             Dim riquadri As New List(Of RiepilogoFormula.Riquadro) From {
@@ -99,7 +92,7 @@ Partial Public Class FrmFormulaArchive
             .Titolo = Traduzioni.Trad(caa.ccm.OB()),
             .Valore = If(valoriNascosti, costoCOGS.ToString(caa.ccm.no()), placeholder),
             .Unita = caa.ccm.qG(),
-            .Colore = ckv
+            .Colore = mClrStileIntestazione
         },
         bVOC,
         bUtile
@@ -109,8 +102,8 @@ Partial Public Class FrmFormulaArchive
             Dim sezInfo As New RiepilogoFormula.Sezione With {.Titolo = Traduzioni.Trad(caa.ccm.qg())}
             Dim tipoOperazione As String = Convert.ToString(rigaSel(caa.ccm.NU()))
             Dim infoInserimento As RiepilogoFormula.Riga = inc(Traduzioni.Trad(caa.ccm.nY()), caa.ccm.Bv())
-            infoInserimento.Badge = a(tipoOperazione).ToUpper()
-            infoInserimento.ColoreBadge = B(tipoOperazione)
+            infoInserimento.Badge = EtichettaStato(tipoOperazione).ToUpper()
+            infoInserimento.ColoreBadge = Colore(tipoOperazione)
             sezInfo.Righe.Add(infoInserimento)
             ' The extra row appears only for operations of type caa.ccm.ng().
             If tipoOperazione = caa.ccm.ng() Then
@@ -121,25 +114,25 @@ Partial Public Class FrmFormulaArchive
             Dim rigaAgg As RiepilogoFormula.Riga = inc(Traduzioni.Trad(caa.ccm.qI()),
                             If(valoriNascosti, FormattaData(Convert.ToString(rigaSel(caa.ccm.Oj()))), Traduzioni.Trad(caa.ccm.qi())))
             ' Highlighted when figures are not shown.
-            If Not valoriNascosti Then rigaAgg.Colore = cky
+            If Not valoriNascosti Then rigaAgg.Colore = mClrStileAccentoRosso
             sezInfo.Righe.Add(rigaAgg)
             If vocCat IsNot Nothing Then sezInfo.Righe.Add(inc(Traduzioni.Trad(caa.ccm.Oe()),
                       vocCat.Lettera & caa.ccm.qJ() & vocCat.Tipo & caa.ccm.qj() & vocCat.LimiteGL.ToString(caa.ccm.[Or]()) & caa.ccm.Oc()))
             If vocRelativo > 0 Then
                 Dim rigaVR As RiepilogoFormula.Riga = inc(Traduzioni.Trad(caa.ccm.Qa()), vocRelativo.ToString())
-                rigaVR.Colore = ckx
+                rigaVR.Colore = mClrStileAccentoArancio
                 sezInfo.Righe.Add(rigaVR)
             End If
 
             If vocAssoluto > 0 Then
                 Dim rigaVA As RiepilogoFormula.Riga = inc(Traduzioni.Trad(caa.ccm.QB()), vocAssoluto.ToString())
-                rigaVA.Colore = cky
+                rigaVA.Colore = mClrStileAccentoRosso
                 sezInfo.Righe.Add(rigaVA)
             End If
 
             Dim sezioni As New List(Of RiepilogoFormula.Sezione) From {sezInfo}
 
-            Dim mp As List(Of IngredienteMP) = C(Convert.ToInt32(rigaSel(caa.ccm.mq())))
+            Dim mp As List(Of IngredienteMP) = ComponentiFormula(Convert.ToInt32(rigaSel(caa.ccm.mq())))
             Dim totDose As Double = 0R
             Dim perTipo As New Dictionary(Of String, Double)(StringComparer.OrdinalIgnoreCase)
             For Each ing As IngredienteMP In mp
@@ -164,9 +157,9 @@ Partial Public Class FrmFormulaArchive
                 tipiOrd.Sort(Function(p1, p2) p2.Value.CompareTo(p1.Value))
                 For Each gt As KeyValuePair(Of String, Double) In tipiOrd
                     ' Share of the total dose, e.g. 30 of 120 gives 25 and a bar of 0.25.
-                    Dim barra As RiepilogoFormula.Riga = inc(c(gt.Key), (gt.Value / totDose * 100).ToString(caa.ccm.OS()) & caa.ccm.op())
+                    Dim barra As RiepilogoFormula.Riga = inc(TraduciCategoria(gt.Key), (gt.Value / totDose * 100).ToString(caa.ccm.OS()) & caa.ccm.op())
                     barra.Barra = gt.Value / totDose
-                    barra.ColoreBarra = D(gt.Key)
+                    barra.ColoreBarra = ColoreCategoria(gt.Key)
                     sezMP.Righe.Add(barra)
                 Next
 
@@ -179,20 +172,20 @@ Partial Public Class FrmFormulaArchive
                     Dim ing As IngredienteMP = mp(i)
                     Dim barra As RiepilogoFormula.Riga = inc(ing.Codice & caa.ccm.qH() & ing.Descrizione, (ing.Dose / totDose * 100).ToString(caa.ccm.FA()) & caa.ccm.op())
                     barra.Barra = If(doseMax > 0R, ing.Dose / doseMax, 0R)
-                    barra.ColoreBarra = D(ing.Tipo)
+                    barra.ColoreBarra = ColoreCategoria(ing.Tipo)
                     sezTop.Righe.Add(barra)
                 Next
 
                 sezioni.Add(sezTop)
             End If
             ' ── Imposta il pannello ──
-            aD().Imposta(
+            ucTotali.Imposta(
                 Convert.ToString(rigaSel(caa.ccm.NN())) & caa.ccm.qL() & Convert.ToString(rigaSel(caa.ccm.NS())),
                 riquadri, sezioni)
 
         Catch ex As Exception
             ' Any error shows the message and leaves the panel as it was.
-            aD().MostraMessaggio(Traduzioni.Trad(caa.ccm.pN()), ex.Message)
+            ucTotali.MostraMessaggio(Traduzioni.Trad(caa.ccm.pN()), ex.Message)
         End Try
     End Sub
 
@@ -213,36 +206,36 @@ Partial Public Class FrmFormulaArchive
 #Region " APERTURA DA GRIGLIA "
 
     ''' <summary> Click → apre frmFormule. </summary>
-    Private Sub Griglia_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub Griglia_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAggiungiElenco.Click
         ApriFormulaSelezionata()
     End Sub
 
     ''' <summary> CellDoubleClick come fallback. </summary>
-    Private Sub Griglia_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+    Private Sub Griglia_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvElenco.CellDoubleClick
         ' A negative index is the header row, which opens nothing.
         If e.RowIndex >= 0 Then ApriFormulaSelezionata()
     End Sub
 
     ''' <summary> Enter → apri; Canc (abilitato) → archivia. </summary>
-    Private Sub Griglia_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub Griglia_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles dgvElenco.KeyDown
         If e.KeyCode = Keys.Enter Then
             ' Suppressing the key keeps the grid from moving to the next row before the open.
             e.SuppressKeyPress = True : ApriFormulaSelezionata() : Return
         End If
-        ' Delete archives only when cla is set.
-        If e.KeyCode = Keys.Delete AndAlso cla Then
+        ' Delete archives only when haPermessoEliminazione is set.
+        If e.KeyCode = Keys.Delete AndAlso haPermessoEliminazione Then
             e.SuppressKeyPress = True : ArchiviaFormulaSelezionata()
         End If
     End Sub
 
     Private Sub ApriFormulaSelezionata()
-        Dim idFormula As Integer = am()
+        Dim idFormula As Integer = IdFormulaCorrente()
         If idFormula <> 0 Then
             ' The modal form is disposed when it closes. The following call runs only after that.
             Using frm As New frmFormule()
                 frm.FormulaIDToLoad = idFormula : frm.ShowDialog(Me)
             End Using
-            Me.a(idFormula)
+            CaricaGrigliaFormule(idFormula)
         End If
     End Sub
 
@@ -250,19 +243,19 @@ Partial Public Class FrmFormulaArchive
 
 #Region " LOGICA ARCHIVIAZIONE "
 
-    Private Sub BtnArchivia_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub BtnArchivia_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnChiudi.Click
         ArchiviaFormulaSelezionata()
     End Sub
 
     Private Sub ArchiviaFormulaSelezionata()
         ' Checked here as well, because the button click reaches this method without the key
         ' handler's check.
-        If Not cla Then Return
-        Dim rigaSel As DataRowView = aN() : If rigaSel Is Nothing Then Return
-        Dim idFormula As Integer = am() : If idFormula = 0 Then Return
+        If Not haPermessoEliminazione Then Return
+        Dim rigaSel As DataRowView = RigaCorrente() : If rigaSel Is Nothing Then Return
+        Dim idFormula As Integer = IdFormulaCorrente() : If idFormula = 0 Then Return
         Dim nome As String = Convert.ToString(rigaSel(caa.ccm.NN())), codice As String = Convert.ToString(rigaSel(caa.ccm.Nn()))
         ' Row index is read before the archive, while the archived row is still the current row.
-        Dim indiceRiga As Integer = l().CurrentRow.Index
+        Dim indiceRiga As Integer = dgvElenco.CurrentRow.Index
         ' No is the default button, so pressing Enter does not archive.
         If MessageBox.Show(
            Traduzioni.Trad(caa.ccm.ql()) & nome & Traduzioni.Trad(caa.ccm.qM()) &
@@ -270,7 +263,7 @@ Partial Public Class FrmFormulaArchive
            Traduzioni.Trad(caa.ccm.qn()),
            MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Return
         Try
-            Using conn = aK()
+            Using conn = ApriConnessione()
                 ' All three statements and the log entry share one transaction: either every
                 ' change commits or none does.
                 Using tx = conn.BeginTransaction()
@@ -298,7 +291,7 @@ Partial Public Class FrmFormulaArchive
                 End Using
             End Using
             ' Reload runs only after a successful commit.
-            Me.a(0) : Me.b(indiceRiga) : aO()
+            CaricaGrigliaFormule(0) : SelezionaRigaIndice(indiceRiga) : OnCambioSelezione()
             MessageBox.Show(Traduzioni.Trad(caa.ccm.qq()), Traduzioni.Trad(caa.ccm.qR()), MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
             MessageBox.Show(ex.Message, Traduzioni.Trad(caa.ccm.qr()), MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -311,9 +304,9 @@ Partial Public Class FrmFormulaArchive
     ''' </summary>
     Private Sub RegistraOperazione(ByVal conn As SqliteConnection, ByVal tx As SqliteTransaction, ByVal azione As String, ByVal idRiferimento As Long, ByVal dettaglio As String)
         Using cmd As New SqliteCommand(caa.ccm.qS(), conn, tx)
-            cmd.Parameters.AddWithValue(caa.ccm.bm(), Global.A.g.A())
+            cmd.Parameters.AddWithValue(caa.ccm.bm(), A.DatabaseInit.Adesso())
             ' A Nothing value is replaced by caa.ccm.Bv().
-            cmd.Parameters.AddWithValue(caa.ccm.dx(), If(Global.A.g.dtl, caa.ccm.Bv()))
+            cmd.Parameters.AddWithValue(caa.ccm.dx(), If(A.DatabaseInit.CurrentUser, caa.ccm.Bv()))
             cmd.Parameters.AddWithValue(caa.ccm.bN(), azione)
             cmd.Parameters.AddWithValue(caa.ccm.bO(), idRiferimento)
             cmd.Parameters.AddWithValue(caa.ccm.bo(), dettaglio)

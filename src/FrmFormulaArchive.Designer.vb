@@ -26,10 +26,10 @@ Partial Class FrmFormulaArchive
         Dim DataGridViewCellStyle17 As DataGridViewCellStyle = New DataGridViewCellStyle()
         Dim DataGridViewCellStyle18 As DataGridViewCellStyle = New DataGridViewCellStyle()
         Dim DataGridViewCellStyle19 As DataGridViewCellStyle = New DataGridViewCellStyle()
-        panelHeader = New Panel()
+        pnlStileHeader = New Panel()
         PanelAccentLine = New Panel()
-        lblTitle = New Label()
-        lblSubtitle = New Label()
+        lblStileTitolo = New Label()
+        lblStileSottotitolo = New Label()
         PanelHero = New Panel()
         PanelSearchCard = New Panel()
         lblRicerca = New Label()
@@ -92,10 +92,27 @@ Partial Class FrmFormulaArchive
         mnuLavora = New ToolStripMenuItem()
         mnuOmologa = New ToolStripMenuItem()
         ToolStripMenuItem3 = New ToolStripMenuItem()
+        colNomeProfilo = New DataGridViewTextBoxColumn()
+        colProdotto = New DataGridViewTextBoxColumn()
+        colNoteVersione = New DataGridViewTextBoxColumn()
+        colFile = New DataGridViewTextBoxColumn()
+        colCategoria = New DataGridViewTextBoxColumn()
+        colIndicatoreVoc = New DataGridViewTextBoxColumn()
+        lblStato = New Label()
+        lblProdotto = New Label()
+        lblFiltroVoc = New Label()
+        lblCliente = New Label()
+        lblFiltroTempoAging = New Label()
+        btnCancellaFiltri = New Button()
+        lblConfronto = New Label()
+        lblConfrontoVersioni = New Label()
+        btnConfronta = New Button()
+        btnChiudiConfronto = New Button()
+        btnEsci = New Button()
         CType(dgvElenco, ComponentModel.ISupportInitialize).BeginInit()
         CType(dgvComponenti, ComponentModel.ISupportInitialize).BeginInit()
         CType(dgvComposizione, ComponentModel.ISupportInitialize).BeginInit()
-        panelHeader.SuspendLayout()
+        pnlStileHeader.SuspendLayout()
         PanelHero.SuspendLayout()
         PanelSearchCard.SuspendLayout()
         TabMain.SuspendLayout()
@@ -103,17 +120,17 @@ Partial Class FrmFormulaArchive
         TabDettaglio.SuspendLayout()
         SuspendLayout()
         ' 
-        ' panelHeader
+        ' pnlStileHeader
         ' 
-        panelHeader.BackColor = Color.FromArgb(CByte(25), CByte(65), CByte(105))
-        panelHeader.Controls.Add(PanelAccentLine)
-        panelHeader.Controls.Add(lblTitle)
-        panelHeader.Controls.Add(lblSubtitle)
-        panelHeader.Dock = DockStyle.Top
-        panelHeader.Location = New Point(0, 0)
-        panelHeader.Name = "panelHeader"
-        panelHeader.Size = New Size(1720, 60)
-        panelHeader.TabIndex = 99
+        pnlStileHeader.BackColor = Color.FromArgb(CByte(25), CByte(65), CByte(105))
+        pnlStileHeader.Controls.Add(PanelAccentLine)
+        pnlStileHeader.Controls.Add(lblStileTitolo)
+        pnlStileHeader.Controls.Add(lblStileSottotitolo)
+        pnlStileHeader.Dock = DockStyle.Top
+        pnlStileHeader.Location = New Point(0, 0)
+        pnlStileHeader.Name = "pnlStileHeader"
+        pnlStileHeader.Size = New Size(1720, 60)
+        pnlStileHeader.TabIndex = 99
         ' 
         ' PanelAccentLine
         ' 
@@ -124,29 +141,29 @@ Partial Class FrmFormulaArchive
         PanelAccentLine.Size = New Size(1720, 3)
         PanelAccentLine.TabIndex = 0
         ' 
-        ' lblTitle
+        ' lblStileTitolo
         ' 
-        lblTitle.AutoSize = True
-        lblTitle.BackColor = Color.Transparent
-        lblTitle.Font = New Font("Segoe UI", 15F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
-        lblTitle.ForeColor = Color.White
-        lblTitle.Location = New Point(19, 1)
-        lblTitle.Name = "lblTitle"
-        lblTitle.Size = New Size(219, 35)
-        lblTitle.TabIndex = 1
-        lblTitle.Text = "Archivio Formule"
+        lblStileTitolo.AutoSize = True
+        lblStileTitolo.BackColor = Color.Transparent
+        lblStileTitolo.Font = New Font("Segoe UI", 15F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
+        lblStileTitolo.ForeColor = Color.White
+        lblStileTitolo.Location = New Point(19, 1)
+        lblStileTitolo.Name = "lblStileTitolo"
+        lblStileTitolo.Size = New Size(219, 35)
+        lblStileTitolo.TabIndex = 1
+        lblStileTitolo.Text = "Archivio Formule"
         ' 
-        ' lblSubtitle
+        ' lblStileSottotitolo
         ' 
-        lblSubtitle.AutoSize = True
-        lblSubtitle.BackColor = Color.Transparent
-        lblSubtitle.Font = New Font("Segoe UI", 9F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
-        lblSubtitle.ForeColor = Color.FromArgb(CByte(160), CByte(190), CByte(220))
-        lblSubtitle.Location = New Point(22, 34)
-        lblSubtitle.Name = "lblSubtitle"
-        lblSubtitle.Size = New Size(343, 20)
-        lblSubtitle.TabIndex = 2
-        lblSubtitle.Text = "Explorer delle miscele - gestione e omologazione"
+        lblStileSottotitolo.AutoSize = True
+        lblStileSottotitolo.BackColor = Color.Transparent
+        lblStileSottotitolo.Font = New Font("Segoe UI", 9F, FontStyle.Regular, GraphicsUnit.Point, CByte(0))
+        lblStileSottotitolo.ForeColor = Color.FromArgb(CByte(160), CByte(190), CByte(220))
+        lblStileSottotitolo.Location = New Point(22, 34)
+        lblStileSottotitolo.Name = "lblStileSottotitolo"
+        lblStileSottotitolo.Size = New Size(343, 20)
+        lblStileSottotitolo.TabIndex = 2
+        lblStileSottotitolo.Text = "Explorer delle miscele - gestione e omologazione"
         ' 
         ' PanelHero
         ' 
@@ -183,7 +200,7 @@ Partial Class FrmFormulaArchive
         TxtRicerca.BorderStyle = BorderStyle.FixedSingle
         TxtRicerca.Location = New Point(75, 81)
         TxtRicerca.Name = "TxtRicerca"
-        TxtRicerca.PlaceholderText = "Cerca per ID, formula, variazione, note..."
+        TxtRicerca.AccessibleDescription = "Cerca per ID, formula, variazione, note..."
         TxtRicerca.Size = New Size(330, 27)
         TxtRicerca.TabIndex = 7
         ' 
@@ -314,6 +331,8 @@ Partial Class FrmFormulaArchive
         TabDettaglio.Controls.Add(dgvComponenti)
         TabDettaglio.Controls.Add(lblComposizione)
         TabDettaglio.Controls.Add(dgvComposizione)
+        TabDettaglio.Controls.Add(lblConfronto)
+        TabDettaglio.Controls.Add(lblConfrontoVersioni)
         TabDettaglio.Location = New Point(4, 29)
         TabDettaglio.Name = "TabDettaglio"
         TabDettaglio.Padding = New Padding(3)
@@ -343,7 +362,7 @@ Partial Class FrmFormulaArchive
         DataGridViewCellStyle2.SelectionForeColor = Color.FromArgb(CByte(25), CByte(65), CByte(105))
         dgvElenco.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle2
         dgvElenco.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        dgvElenco.Columns.AddRange(New DataGridViewColumn() {colId, colAzienda, colFormula, colVariazione, colAroma, colFamiglia, colNazione, colNegozio, colTipologia, colStato})
+        dgvElenco.Columns.AddRange(New DataGridViewColumn() {colId, colAzienda, colFormula, colVariazione, colAroma, colFamiglia, colNazione, colNegozio, colTipologia, colStato, colNomeProfilo, colProdotto, colNoteVersione, colFile, colCategoria, colIndicatoreVoc})
         DataGridViewCellStyle3.Alignment = DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle3.BackColor = SystemColors.Window
         DataGridViewCellStyle3.Font = New Font("Segoe UI", 9F)
@@ -476,6 +495,54 @@ Partial Class FrmFormulaArchive
         colStato.ReadOnly = True
         colStato.SortMode = DataGridViewColumnSortMode.NotSortable
         colStato.Width = 190
+        ' 
+        ' colNomeProfilo
+        ' 
+        colNomeProfilo.MinimumWidth = 6
+        colNomeProfilo.Name = "colNomeProfilo"
+        colNomeProfilo.ReadOnly = True
+        colNomeProfilo.SortMode = DataGridViewColumnSortMode.NotSortable
+        colNomeProfilo.Width = 110
+        ' 
+        ' colProdotto
+        ' 
+        colProdotto.MinimumWidth = 6
+        colProdotto.Name = "colProdotto"
+        colProdotto.ReadOnly = True
+        colProdotto.SortMode = DataGridViewColumnSortMode.NotSortable
+        colProdotto.Width = 110
+        ' 
+        ' colNoteVersione
+        ' 
+        colNoteVersione.MinimumWidth = 6
+        colNoteVersione.Name = "colNoteVersione"
+        colNoteVersione.ReadOnly = True
+        colNoteVersione.SortMode = DataGridViewColumnSortMode.NotSortable
+        colNoteVersione.Width = 150
+        ' 
+        ' colFile
+        ' 
+        colFile.MinimumWidth = 6
+        colFile.Name = "colFile"
+        colFile.ReadOnly = True
+        colFile.SortMode = DataGridViewColumnSortMode.NotSortable
+        colFile.Width = 60
+        ' 
+        ' colCategoria
+        ' 
+        colCategoria.MinimumWidth = 6
+        colCategoria.Name = "colCategoria"
+        colCategoria.ReadOnly = True
+        colCategoria.SortMode = DataGridViewColumnSortMode.NotSortable
+        colCategoria.Width = 90
+        ' 
+        ' colIndicatoreVoc
+        ' 
+        colIndicatoreVoc.MinimumWidth = 6
+        colIndicatoreVoc.Name = "colIndicatoreVoc"
+        colIndicatoreVoc.ReadOnly = True
+        colIndicatoreVoc.SortMode = DataGridViewColumnSortMode.NotSortable
+        colIndicatoreVoc.Width = 60
         ' 
         ' lblNote
         ' 
@@ -919,6 +986,119 @@ Partial Class FrmFormulaArchive
         ToolStripMenuItem3.Size = New Size(180, 24)
         ToolStripMenuItem3.Text = "🗑️ Rimuovi"
         ' 
+        ' lblStato
+        ' 
+        lblStato.AutoSize = True
+        lblStato.BackColor = Color.White
+        lblStato.Font = New Font("Segoe UI", 9F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
+        lblStato.ForeColor = Color.FromArgb(CByte(25), CByte(65), CByte(105))
+        lblStato.Location = New Point(420, 60)
+        lblStato.Name = "lblStato"
+        lblStato.Size = New Size(60, 20)
+        lblStato.TabIndex = 62
+        ' 
+        ' lblProdotto
+        ' 
+        lblProdotto.AutoSize = True
+        lblProdotto.BackColor = Color.White
+        lblProdotto.Font = New Font("Segoe UI", 9F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
+        lblProdotto.ForeColor = Color.FromArgb(CByte(25), CByte(65), CByte(105))
+        lblProdotto.Location = New Point(618, 60)
+        lblProdotto.Name = "lblProdotto"
+        lblProdotto.Size = New Size(60, 20)
+        lblProdotto.TabIndex = 63
+        ' 
+        ' lblFiltroVoc
+        ' 
+        lblFiltroVoc.AutoSize = True
+        lblFiltroVoc.BackColor = Color.White
+        lblFiltroVoc.Font = New Font("Segoe UI", 9F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
+        lblFiltroVoc.ForeColor = Color.FromArgb(CByte(25), CByte(65), CByte(105))
+        lblFiltroVoc.Location = New Point(856, 60)
+        lblFiltroVoc.Name = "lblFiltroVoc"
+        lblFiltroVoc.Size = New Size(60, 20)
+        lblFiltroVoc.TabIndex = 64
+        ' 
+        ' lblCliente
+        ' 
+        lblCliente.AutoSize = True
+        lblCliente.BackColor = Color.White
+        lblCliente.Font = New Font("Segoe UI", 9F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
+        lblCliente.ForeColor = Color.FromArgb(CByte(25), CByte(65), CByte(105))
+        lblCliente.Location = New Point(1124, 60)
+        lblCliente.Name = "lblCliente"
+        lblCliente.Size = New Size(60, 20)
+        lblCliente.TabIndex = 65
+        ' 
+        ' lblFiltroTempoAging
+        ' 
+        lblFiltroTempoAging.AutoSize = True
+        lblFiltroTempoAging.BackColor = Color.White
+        lblFiltroTempoAging.Font = New Font("Segoe UI", 9F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
+        lblFiltroTempoAging.ForeColor = Color.FromArgb(CByte(25), CByte(65), CByte(105))
+        lblFiltroTempoAging.Location = New Point(620, 124)
+        lblFiltroTempoAging.Name = "lblFiltroTempoAging"
+        lblFiltroTempoAging.Size = New Size(60, 20)
+        lblFiltroTempoAging.TabIndex = 66
+        ' 
+        ' btnCancellaFiltri
+        ' 
+        btnCancellaFiltri.Anchor = AnchorStyles.Top Or AnchorStyles.Left
+        btnCancellaFiltri.Location = New Point(1302, 80)
+        btnCancellaFiltri.Name = "btnCancellaFiltri"
+        btnCancellaFiltri.Size = New Size(130, 28)
+        btnCancellaFiltri.TabIndex = 67
+        btnCancellaFiltri.UseVisualStyleBackColor = False
+        ' 
+        ' lblConfronto
+        ' 
+        lblConfronto.AutoSize = True
+        lblConfronto.BackColor = Color.White
+        lblConfronto.Font = New Font("Segoe UI", 9F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
+        lblConfronto.ForeColor = Color.FromArgb(CByte(25), CByte(65), CByte(105))
+        lblConfronto.Location = New Point(1090, 12)
+        lblConfronto.Name = "lblConfronto"
+        lblConfronto.Size = New Size(60, 20)
+        lblConfronto.TabIndex = 68
+        ' 
+        ' lblConfrontoVersioni
+        ' 
+        lblConfrontoVersioni.AutoSize = True
+        lblConfrontoVersioni.BackColor = Color.White
+        lblConfrontoVersioni.Font = New Font("Segoe UI", 9F, FontStyle.Bold, GraphicsUnit.Point, CByte(0))
+        lblConfrontoVersioni.ForeColor = Color.FromArgb(CByte(25), CByte(65), CByte(105))
+        lblConfrontoVersioni.Location = New Point(1090, 40)
+        lblConfrontoVersioni.Name = "lblConfrontoVersioni"
+        lblConfrontoVersioni.Size = New Size(60, 20)
+        lblConfrontoVersioni.TabIndex = 69
+        ' 
+        ' btnConfronta
+        ' 
+        btnConfronta.Anchor = AnchorStyles.Left Or AnchorStyles.Bottom
+        btnConfronta.Location = New Point(919, 916)
+        btnConfronta.Name = "btnConfronta"
+        btnConfronta.Size = New Size(140, 32)
+        btnConfronta.TabIndex = 70
+        btnConfronta.UseVisualStyleBackColor = False
+        ' 
+        ' btnChiudiConfronto
+        ' 
+        btnChiudiConfronto.Anchor = AnchorStyles.Left Or AnchorStyles.Bottom
+        btnChiudiConfronto.Location = New Point(1065, 916)
+        btnChiudiConfronto.Name = "btnChiudiConfronto"
+        btnChiudiConfronto.Size = New Size(140, 32)
+        btnChiudiConfronto.TabIndex = 71
+        btnChiudiConfronto.UseVisualStyleBackColor = False
+        ' 
+        ' btnEsci
+        ' 
+        btnEsci.Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
+        btnEsci.Location = New Point(1419, 916)
+        btnEsci.Name = "btnEsci"
+        btnEsci.Size = New Size(140, 32)
+        btnEsci.TabIndex = 72
+        btnEsci.UseVisualStyleBackColor = False
+        ' 
         ' FrmFormulaArchive
         ' 
         AutoScaleDimensions = New SizeF(8F, 20F)
@@ -945,9 +1125,18 @@ Partial Class FrmFormulaArchive
         Controls.Add(btnEsportaExcel)
         Controls.Add(btnStoricoModifiche)
         Controls.Add(btnChiudi)
+        Controls.Add(lblStato)
+        Controls.Add(lblProdotto)
+        Controls.Add(lblFiltroVoc)
+        Controls.Add(lblCliente)
+        Controls.Add(lblFiltroTempoAging)
+        Controls.Add(btnCancellaFiltri)
+        Controls.Add(btnConfronta)
+        Controls.Add(btnChiudiConfronto)
+        Controls.Add(btnEsci)
         Controls.Add(PanelHero)
         Controls.Add(PanelSearchCard)
-        Controls.Add(panelHeader)
+        Controls.Add(pnlStileHeader)
         StartPosition = FormStartPosition.CenterScreen
         Name = "FrmFormulaArchive"
         Text = "Archivio Formule"
@@ -964,8 +1153,8 @@ Partial Class FrmFormulaArchive
         PanelSearchCard.PerformLayout()
         PanelHero.ResumeLayout(False)
         PanelHero.PerformLayout()
-        panelHeader.ResumeLayout(False)
-        panelHeader.PerformLayout()
+        pnlStileHeader.ResumeLayout(False)
+        pnlStileHeader.PerformLayout()
         ResumeLayout(False)
         PerformLayout()
     End Sub

@@ -17,26 +17,26 @@ Partial Public Class FrmFormulaArchive
 
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents colCcCodice As DataGridViewTextBoxColumn
-    Friend WithEvents colCcDescr As DataGridViewTextBoxColumn
-    Friend WithEvents colCcA As DataGridViewTextBoxColumn
-    Friend WithEvents colCcB As DataGridViewTextBoxColumn
-    Friend WithEvents colCcDiff As DataGridViewTextBoxColumn
-    Friend WithEvents lblStileDid1 As Label
-    Friend WithEvents ctlValori As RiepilogoFormula
+    Friend WithEvents colIdCoinvolto As DataGridViewTextBoxColumn
+    Friend WithEvents colNomeCoinvolto As DataGridViewTextBoxColumn
+    Friend WithEvents colValore As DataGridViewTextBoxColumn
+    Friend WithEvents colTipoValore As DataGridViewTextBoxColumn
+    Friend WithEvents colTotale As DataGridViewTextBoxColumn
+    Friend WithEvents lblValoreTotale As Label
+    Friend WithEvents ucTotali As RiepilogoFormula
 
-    Friend WithEvents btnOpen As Button
-    Friend WithEvents btnDuplica As Button
-    Friend WithEvents btnVersioni As Button
-    Friend WithEvents btnStato As Button
-    Friend WithEvents btnAggiornaPrezzi As Button
-    Friend WithEvents btnEsporta As Button
-    Friend WithEvents btnDelete As Button
+    Friend WithEvents btnAggiungiElenco As Button
+    Friend WithEvents btnModificaElenco As Button
+    Friend WithEvents btnEliminaElenco As Button
+    Friend WithEvents btnDuplicaElenco As Button
+    Friend WithEvents btnEsportaExcel As Button
+    Friend WithEvents btnStoricoModifiche As Button
+    Friend WithEvents btnChiudi As Button
 
-    Friend WithEvents cmsStato As ContextMenuStrip
-    Friend WithEvents mnuStatoBozza As ToolStripMenuItem
-    Friend WithEvents mnuStatoApprovata As ToolStripMenuItem
-    Friend WithEvents mnuStatoObsoleta As ToolStripMenuItem
+    Friend WithEvents cmsElenco As ContextMenuStrip
+    Friend WithEvents mnuLavora As ToolStripMenuItem
+    Friend WithEvents mnuOmologa As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As ToolStripMenuItem
 
     Private Const mDEBUG_ATTIVA_UI_SCHEDE As Boolean = False
 
@@ -50,17 +50,17 @@ Partial Public Class FrmFormulaArchive
     Private Shared ReadOnly mClrStileAccentoGrigio As Color = Color.FromArgb(120, 130, 145)
 
     Private mAbilitaEventiTab As Boolean
-    Private mPuoModificare As Boolean
     Private mAbilitaEventiFiltri As Boolean
 
     Public Sub New()
         InitializeComponent()
     End Sub
 
-    Private Sub btnDuplica_Click(sender As Object, e As EventArgs)
-        If mPuoModificare Then
-            Dim riga As DataRowView = RigaSelezionata()
-            If riga IsNot Nothing AndAlso Permessi.Consentito(Permessi.Area.Formule, 1, 0) Then
+    Private Sub btnDuplica_Click(sender As Object, e As EventArgs) Handles btnModificaElenco.Click
+        If haPermessoModifica Then
+            Dim riga As DataRowView = RigaCorrente()
+            ' Formulas count under the licence's Raccolte limit.
+            If riga IsNot Nothing AndAlso A.Licenza.PuoAggiungere(A.Licenza.TipoLimite.Raccolte, 1, 0) Then
                 Dim idOrigine As Integer = Convert.ToInt32(riga(caa.ccm.mq()))
                 Dim codiceOrigine As String = Convert.ToString(riga(caa.ccm.NN()))
                 Dim nomeOrigine As String = Convert.ToString(riga(caa.ccm.Nn()))
@@ -111,8 +111,8 @@ Partial Public Class FrmFormulaArchive
                                         Using cmdInserisci As New SqliteCommand(caa.ccm.Nv() & elenco & caa.ccm.NW() & elenco & caa.ccm.Nw(), conn, tran)
                                             cmdInserisci.Parameters.AddWithValue(caa.ccm.CV(), nuovoCodice)
                                             cmdInserisci.Parameters.AddWithValue(caa.ccm.Cv(), nuovoNome)
-                                            cmdInserisci.Parameters.AddWithValue(caa.ccm.NX(), If(Sessione.Utente, caa.ccm.Bv()))
-                                            cmdInserisci.Parameters.AddWithValue(caa.ccm.Nx(), Sessione.Adesso())
+                                            cmdInserisci.Parameters.AddWithValue(caa.ccm.NX(), If(A.DatabaseInit.CurrentUser, caa.ccm.Bv()))
+                                            cmdInserisci.Parameters.AddWithValue(caa.ccm.Nx(), A.DatabaseInit.Adesso())
                                             cmdInserisci.Parameters.AddWithValue(caa.ccm.NY(), idOrigine)
                                             cmdInserisci.ExecuteNonQuery()
                                         End Using
@@ -134,7 +134,7 @@ Partial Public Class FrmFormulaArchive
                                         ' transaction, so a failure in either undoes the whole
                                         ' duplicate.
                                         VersioniFormule.RegistraVersione(conn, tran, nuovoId, Traduzioni.Trad(caa.ccm.nA()) & caa.ccm.dw() & codiceOrigine, caa.ccm.Bv(), Nothing)
-                                        RegistraLog(conn, tran, caa.ccm.bi(), nuovoId, caa.ccm.cC() & nuovoCodice & caa.ccm.bK() & nuovoNome & caa.ccm.na() & codiceOrigine & caa.ccm.bH())
+                                        RegistraOperazione(conn, tran, caa.ccm.bi(), nuovoId, caa.ccm.cC() & nuovoCodice & caa.ccm.bK() & nuovoNome & caa.ccm.na() & codiceOrigine & caa.ccm.bH())
                                         tran.Commit()
                                     Catch ex As Exception
                                         ' Rolling back and rethrowing leaves no partial copy
@@ -146,8 +146,8 @@ Partial Public Class FrmFormulaArchive
                             End Using
                             ' This only runs after the commit, so a failed duplicate leaves the
                             ' search text unchanged.
-                            txtSearch.Text = caa.ccm.Bv()
-                            CaricaFormule(nuovoId)
+                            TxtRicerca.Text = caa.ccm.Bv()
+                            CaricaGrigliaFormule(nuovoId)
                         Catch ex As Exception
                             MessageBox.Show(ex.Message, Traduzioni.Trad(caa.ccm.nB()), MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try
@@ -191,54 +191,54 @@ Partial Public Class FrmFormulaArchive
         End If
     End Sub
 
-    Private Sub btnVersioni_Click(sender As Object, e As EventArgs)
-        Dim riga As DataRowView = RigaSelezionata()
+    Private Sub btnVersioni_Click(sender As Object, e As EventArgs) Handles btnEliminaElenco.Click
+        Dim riga As DataRowView = RigaCorrente()
         If riga IsNot Nothing Then
             Dim idFormula As Integer = Convert.ToInt32(riga(caa.ccm.mq()))
             ' The edit permission is passed along, so the dialog gets the same rights as this
             ' form.
-            Using frm As New FrmVersioniFormula(idFormula, Convert.ToString(riga(caa.ccm.NN())) & caa.ccm.bK() & Convert.ToString(riga(caa.ccm.Nn())), mPuoModificare)
+            Using frm As New FrmVersioniFormula(idFormula, Convert.ToString(riga(caa.ccm.NN())) & caa.ccm.bK() & Convert.ToString(riga(caa.ccm.Nn())), haPermessoModifica)
                 frm.ShowDialog(Me)
             End Using
             ' Reloads whatever way the dialog closed, keeping this formula selected.
-            CaricaFormule(idFormula)
+            CaricaGrigliaFormule(idFormula)
         End If
     End Sub
 
-    Private Sub btnStato_Click(sender As Object, e As EventArgs)
+    Private Sub btnStato_Click(sender As Object, e As EventArgs) Handles btnDuplicaElenco.Click
         ' Opens the menu just under the button, lined up with its left edge.
-        cmsStato.Show(btnStato, New Point(0, btnStato.Height))
+        cmsElenco.Show(btnDuplicaElenco, New Point(0, btnDuplicaElenco.Height))
     End Sub
 
-    Private Sub dgvFormulas_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub dgvFormulas_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgvElenco.CellMouseDown
         ' A right-click on a row that is not selected makes it the only selection, so the menu
         ' acts on it. A right-click on a row already selected keeps a multi-selection. RowIndex -1
         ' is the header.
-        If e.Button = MouseButtons.Right AndAlso e.RowIndex >= 0 AndAlso Not dgvFormulas.Rows(e.RowIndex).Selected Then
-            dgvFormulas.ClearSelection()
-            dgvFormulas.Rows(e.RowIndex).Selected = True
-            dgvFormulas.CurrentCell = dgvFormulas.Rows(e.RowIndex).Cells(colCodice.Index)
+        If e.Button = MouseButtons.Right AndAlso e.RowIndex >= 0 AndAlso Not dgvElenco.Rows(e.RowIndex).Selected Then
+            dgvElenco.ClearSelection()
+            dgvElenco.Rows(e.RowIndex).Selected = True
+            dgvElenco.CurrentCell = dgvElenco.Rows(e.RowIndex).Cells(colFormula.Index)
         End If
     End Sub
 
-    Private Sub cmsStato_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub cmsStato_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles cmsElenco.Opening
         ' Cancelling here means the menu never shows without edit rights or a selection.
-        If Not mPuoModificare OrElse IdSelezionati().Count = 0 Then
+        If Not haPermessoModifica OrElse IdSelezionati().Count = 0 Then
             e.Cancel = True
         End If
     End Sub
 
-    Private Sub mnuStato_Click(sender As Object, e As EventArgs)
+    Private Sub mnuStato_Click(sender As Object, e As EventArgs) Handles mnuLavora.Click, mnuOmologa.Click, ToolStripMenuItem3.Click
         ' Any sender other than the approved and obsolete items falls through to the third state.
-        Dim stato As String = If(sender Is mnuStatoApprovata, caa.ccm.ng(), If(sender Is mnuStatoObsoleta, caa.ccm.ms(), caa.ccm.nG()))
+        Dim stato As String = If(sender Is mnuOmologa, caa.ccm.ng(), If(sender Is ToolStripMenuItem3, caa.ccm.ms(), caa.ccm.nG()))
         ImpostaStato(IdSelezionati(), stato)
     End Sub
 
     Private Sub ImpostaStato(ids As List(Of Integer), stato As String)
         ' The permission check is repeated here because this runs apart from the menu's Opening
         ' check.
-        If mPuoModificare AndAlso ids.Count <> 0 Then
-            Dim tabella As DataTable = TryCast(dgvFormulas.DataSource, DataTable)
+        If haPermessoModifica AndAlso ids.Count <> 0 Then
+            Dim tabella As DataTable = TryCast(dgvElenco.DataSource, DataTable)
             ' Confirmation applies only to approval, and only when the grid is bound to a
             ' DataTable. Otherwise approval goes ahead without asking.
             If stato = caa.ccm.ng() AndAlso tabella IsNot Nothing Then
@@ -265,13 +265,13 @@ Partial Public Class FrmFormulaArchive
                             For Each idFormula As Integer In ids
                                 Using cmd As New SqliteCommand(caa.ccm.nj(), conn, tran)
                                     cmd.Parameters.AddWithValue(caa.ccm.CS(), stato)
-                                    cmd.Parameters.AddWithValue(caa.ccm.dx(), If(Sessione.Utente, caa.ccm.Bv()))
-                                    cmd.Parameters.AddWithValue(caa.ccm.bm(), Sessione.Adesso())
+                                    cmd.Parameters.AddWithValue(caa.ccm.dx(), If(A.DatabaseInit.CurrentUser, caa.ccm.Bv()))
+                                    cmd.Parameters.AddWithValue(caa.ccm.bm(), A.DatabaseInit.Adesso())
                                     cmd.Parameters.AddWithValue(caa.ccm.Cr(), idFormula)
                                     ' The log is written only when a row was actually updated. An
                                     ' id that no longer exists is skipped silently.
                                     If cmd.ExecuteNonQuery() > 0 Then
-                                        RegistraLog(conn, tran, caa.ccm.br(), idFormula, caa.ccm.nK() & stato)
+                                        RegistraOperazione(conn, tran, caa.ccm.br(), idFormula, caa.ccm.nK() & stato)
                                     End If
                                 End Using
                             Next
@@ -283,7 +283,7 @@ Partial Public Class FrmFormulaArchive
                     End Using
                 End Using
                 ' Reloads keeping the current selection.
-                CaricaFormule(IdSelezionato())
+                CaricaGrigliaFormule(IdFormulaCorrente())
             Catch ex As Exception
                 MessageBox.Show(ex.Message, Traduzioni.Trad(caa.ccm.nB()), MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try

@@ -183,7 +183,7 @@ Partial Class FrmFornitori
         txtSearch.BorderStyle = BorderStyle.FixedSingle
         txtSearch.Location = New Point(78, 84)
         txtSearch.Name = "txtSearch"
-        txtSearch.PlaceholderText = "Cerca..."
+        txtSearch.AccessibleDescription = "Cerca..."
         txtSearch.Size = New Size(300, 27)
         txtSearch.TabIndex = 7
         ' 

@@ -69,7 +69,7 @@ Partial Public Class FrmFornitori
         CaricaLista(0)
     End Sub
     Private Sub TestoTabella()
-        txtSearch.PlaceholderText = Traduzioni.Trad(caa.ccm.Wr())
+        txtSearch.AccessibleDescription = Traduzioni.Trad(caa.ccm.Wr())
         Label2.Text = Traduzioni.Trad(caa.ccm.WS())
 
         btnNew.Text = Traduzioni.Trad(caa.ccm.Ws())
@@ -114,8 +114,8 @@ Partial Public Class FrmFornitori
         dgvMateriali.AutoGenerateColumns = False
         ' The row height is scaled from the 96 DPI design value; for example, at 144 DPI, 48
         ' becomes 72.
-        dgvSuppliers.RowTemplate.Height = CInt(48 * dgvSuppliers.DeviceDpi / 96.0R)
-        dgvMateriali.RowTemplate.Height = CInt(42 * dgvMateriali.DeviceDpi / 96.0R)
+        dgvSuppliers.RowTemplate.Height = CInt(48 * dgvSuppliers.CreateGraphics().DpiX / 96.0R)
+        dgvMateriali.RowTemplate.Height = CInt(42 * dgvMateriali.CreateGraphics().DpiX / 96.0R)
         colFMat.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         colMpFormule.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         colMpPrezzo.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
@@ -160,7 +160,7 @@ Partial Public Class FrmFornitori
     ''' the connection and disposes it with Using.
     ''' </summary>
     Private Function ApriConnessione() As SqliteConnection
-        Dim connessione As New SqliteConnection(Global.A.g.D)
+        Dim connessione As New SqliteConnection(Global.A.DatabaseInit.ConnectionString)
         connessione.Open()
         Using comando As New SqliteCommand(caa.ccm.dr(), connessione)
             comando.ExecuteNonQuery()
@@ -1025,8 +1025,8 @@ Partial Public Class FrmFornitori
         Dim scontoPct As Integer
         If Not ValidaDati(scontoPct) Then Return False
 
-        Dim codice As String = txtNome.Text.Trim()
-        Dim email As String = txtCodice.Text.Trim()
+        Dim codice As String = txtCodice.Text.Trim()
+        Dim email As String = txtNome.Text.Trim()
         Dim idMemoria As Integer = _idFornitoreCorrente
         Try
             Using connessione = ApriConnessione()
@@ -1052,7 +1052,7 @@ Partial Public Class FrmFornitori
                         Using comando As New SqliteCommand(caa.ccm.Xw(), connessione, transazione)
                             ParametriFornitore(comando, codice, email, scontoPct)
                             ' Falls back to Bv() when dtl is Nothing.
-                            comando.Parameters.AddWithValue(caa.ccm.NX(), If(Global.A.g.dtl, caa.ccm.Bv()))
+                            comando.Parameters.AddWithValue(caa.ccm.NX(), If(Global.A.DatabaseInit.CurrentUser, caa.ccm.Bv()))
                             idMemoria = Convert.ToInt32(comando.ExecuteScalar())
                         End Using
                         ' The audit entry is written on the same connection and transaction as the
@@ -1108,7 +1108,7 @@ Partial Public Class FrmFornitori
         comando.Parameters.AddWithValue(caa.ccm.xe(), txtNote.Text.Trim())
         ' The active flag is stored as 1 or 0, and every text value is trimmed.
         comando.Parameters.AddWithValue(caa.ccm.xF(), If(chkAttivo.Checked, 1, 0))
-        comando.Parameters.AddWithValue(caa.ccm.xf(), Global.A.g.A())
+        comando.Parameters.AddWithValue(caa.ccm.xf(), Global.A.DatabaseInit.Adesso())
     End Sub
 
     Private Sub btnDelete_Click(sender As Object, e As EventArgs) Handles btnDelete.Click
@@ -1164,8 +1164,8 @@ Partial Public Class FrmFornitori
     ''' </summary>
     Private Sub Log(ByVal connessione As SqliteConnection, transazione As SqliteTransaction, ByVal azione As String, ByVal id As Integer, ByVal affidabilita As String)
         Using comando As New SqliteCommand(caa.ccm.xk(), connessione, transazione)
-            comando.Parameters.AddWithValue(caa.ccm.bm(), Global.A.g.A())
-            comando.Parameters.AddWithValue(caa.ccm.dx(), If(Global.A.g.dtl, caa.ccm.Bv()))
+            comando.Parameters.AddWithValue(caa.ccm.bm(), Global.A.DatabaseInit.Adesso())
+            comando.Parameters.AddWithValue(caa.ccm.dx(), If(Global.A.DatabaseInit.CurrentUser, caa.ccm.Bv()))
             comando.Parameters.AddWithValue(caa.ccm.bN(), azione)
             comando.Parameters.AddWithValue(caa.ccm.bO(), id)
             comando.Parameters.AddWithValue(caa.ccm.bo(), affidabilita)

@@ -18,7 +18,7 @@ Public Class FrmGestioneUtenti
     End Sub
 
     Private Sub FrmGestioneUtenti_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        If Not String.Equals(Globali.RuoloUtente, caa.ccm.Yl, StringComparison.OrdinalIgnoreCase) Then
+        If Not String.Equals(A.DatabaseInit.CurrentRole, caa.ccm.Yl, StringComparison.OrdinalIgnoreCase) Then
             System.Windows.Forms.MessageBox.Show(Traduzioni.Trad(caa.ccm.YM), Traduzioni.Trad(caa.ccm.Ne), MessageBoxButtons.OK, MessageBoxIcon.Warning)
             ' Close is deferred until Load returns, because the form is still being shown.
             Me.BeginInvoke(New Action(Sub() Me.Close()))
@@ -79,7 +79,7 @@ Public Class FrmGestioneUtenti
     Private Function ApriConnessione() As SqliteConnection
         ' Each call opens a new connection and runs caa.ccm.dr on it, so every caller gets the
         ' same setup. The caller owns the connection and must dispose it.
-        Dim conn As New SqliteConnection(Globali.StringaConnessione)
+        Dim conn As New SqliteConnection(A.DatabaseInit.ConnectionString)
         conn.Open()
         Using wPRAGMA As New SqliteCommand(caa.ccm.dr, conn)
 
@@ -392,9 +392,9 @@ Public Class FrmGestioneUtenti
 
         End If
 
-        ' This runs only when saving as active. A False result stops the save, and no message is
-        ' shown here.
-        If wAttivo AndAlso Not Manager_utenti.VerificaDisabilitazione(Manager_utenti.TipoLimite.Utenti, 1, CInt(_idUtenteSelezionato)) Then
+        ' This runs only when saving as active. A False result stops the save; PuoAggiungere shows
+        ' its own message. Users are the trial's per-parent limit, hence TipoLimite.Elementi.
+        If wAttivo AndAlso Not A.Licenza.PuoAggiungere(A.Licenza.TipoLimite.Elementi, 1, CInt(_idUtenteSelezionato)) Then
             Exit Sub
         End If
 
@@ -433,7 +433,7 @@ Public Class FrmGestioneUtenti
                         Using wIns As New SqliteCommand(caa.ccm.yh, wConn, wTran)
 
                             wIns.Parameters.AddWithValue(caa.ccm.dx, wUsername)
-                            wIns.Parameters.AddWithValue(caa.ccm.yI, Globali.HashPassword(wPassword))
+                            wIns.Parameters.AddWithValue(caa.ccm.yI, A.DatabaseInit.HashSha256(wPassword))
                             wIns.Parameters.AddWithValue(caa.ccm.bo, wNome)
                             wIns.Parameters.AddWithValue(caa.ccm.bO, wRuolo)
                             wIns.Parameters.AddWithValue(caa.ccm.bq, If(wAttivo, 1, 0))
@@ -468,7 +468,7 @@ Public Class FrmGestioneUtenti
                             wUpd.Parameters.AddWithValue(caa.ccm.Cr, _idUtenteSelezionato)
 
                             If wPassword.Length > 0 Then
-                                wUpd.Parameters.AddWithValue(caa.ccm.yI, Globali.HashPassword(wPassword))
+                                wUpd.Parameters.AddWithValue(caa.ccm.yI, A.DatabaseInit.HashSha256(wPassword))
 
                             End If
                             wUpd.ExecuteNonQuery()
@@ -576,7 +576,7 @@ Public Class FrmGestioneUtenti
         End If
 
         ' The logged-in user cannot delete their own account.
-        If String.Equals(wUsername, Globali.NomeUtente, StringComparison.OrdinalIgnoreCase) Then
+        If String.Equals(wUsername, A.DatabaseInit.CurrentUser, StringComparison.OrdinalIgnoreCase) Then
 
             MostraErrore(Traduzioni.Trad(caa.ccm.yp))
             Exit Sub
@@ -659,7 +659,7 @@ Public Class FrmGestioneUtenti
             ' The timestamp uses local time, formatted with caa.ccm.bP.
             wCmd.Parameters.AddWithValue(caa.ccm.bm, Date.Now.ToString(caa.ccm.bP))
             ' A null NomeUtente is logged as caa.ccm.Bv.
-            wCmd.Parameters.AddWithValue(caa.ccm.dx, If(Globali.NomeUtente, caa.ccm.Bv))
+            wCmd.Parameters.AddWithValue(caa.ccm.dx, If(A.DatabaseInit.CurrentUser, caa.ccm.Bv))
             wCmd.Parameters.AddWithValue(caa.ccm.bN, tipo)
             wCmd.Parameters.AddWithValue(caa.ccm.bO, idEntita)
             wCmd.Parameters.AddWithValue(caa.ccm.bo, descrizione)

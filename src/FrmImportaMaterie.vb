@@ -142,7 +142,7 @@ Public Class FrmImportaMaterie
                 ' If reading or analysing throws, none of voci, nomeFile or lblFile is changed
                 ' here. The catch then clears the list.
                 voci = ScambioMaterie.Analizza(pacchetto)
-                nomeFile = IO.Path.GetFileName(ofd.FileName)
+                nomeFile = System.IO.Path.GetFileName(ofd.FileName)
                 lblFile.Text = nomeFile & Traduzioni.Trad(caa.ccm.ZD()) &
                     If(pacchetto.EsportatoDa = caa.ccm.Bv(), Traduzioni.Trad(caa.ccm.Zd()), pacchetto.EsportatoDa) &
                     If(pacchetto.EsportatoIl = caa.ccm.Bv(), caa.ccm.Bv(), Traduzioni.Trad(caa.ccm.ZE()) & pacchetto.EsportatoIl) &
@@ -258,12 +258,12 @@ Public Class FrmImportaMaterie
     End Sub
 
     Private Sub AggiornaRiepilogo()
-        Dim nuove = voci.Count(Function(v) v.Stato = ScambioMaterie.StatoImport.Nuova)
-        Dim diverse = voci.Count(Function(v) v.Stato = ScambioMaterie.StatoImport.Diversa)
-        Dim identiche = voci.Count(Function(v) v.Stato = ScambioMaterie.StatoImport.Identica)
-        Dim nonValide = voci.Count(Function(v) v.Stato = ScambioMaterie.StatoImport.NonValida)
+        Dim nuove = Enumerable.Count(voci, Function(v) v.Stato = ScambioMaterie.StatoImport.Nuova)
+        Dim diverse = Enumerable.Count(voci, Function(v) v.Stato = ScambioMaterie.StatoImport.Diversa)
+        Dim identiche = Enumerable.Count(voci, Function(v) v.Stato = ScambioMaterie.StatoImport.Identica)
+        Dim nonValide = Enumerable.Count(voci, Function(v) v.Stato = ScambioMaterie.StatoImport.NonValida)
         ' Only new or differing items count, whatever action identical or invalid items carry.
-        Dim daImportare = voci.Count(Function(v) v.Azione <> ScambioMaterie.AzioneImport.Salta AndAlso (v.Stato = ScambioMaterie.StatoImport.Nuova OrElse v.Stato = ScambioMaterie.StatoImport.Diversa))
+        Dim daImportare = Enumerable.Count(voci, Function(v) v.Azione <> ScambioMaterie.AzioneImport.Salta AndAlso (v.Stato = ScambioMaterie.StatoImport.Nuova OrElse v.Stato = ScambioMaterie.StatoImport.Diversa))
         lblRiepilogo.Text = nuove.ToString() & Traduzioni.Trad(caa.ccm.ZJ()) & diverse.ToString() &
             Traduzioni.Trad(caa.ccm.Zj()) & identiche.ToString() & Traduzioni.Trad(caa.ccm.ZK()) &
             nonValide.ToString() & Traduzioni.Trad(caa.ccm.Zk()) & daImportare.ToString()
@@ -275,8 +275,9 @@ Public Class FrmImportaMaterie
     Private Sub btnImporta_Click(sender As Object, e As EventArgs)
         ' Counts only actions that create records, so overwrites are excluded. For example, 3
         ' imports, 2 overwrites and 1 copy give 4.
-        Dim conteggio As Integer = voci.Count(Function(v) (v.Stato = ScambioMaterie.StatoImport.Nuova OrElse v.Stato = ScambioMaterie.StatoImport.Diversa) AndAlso (v.Azione = ScambioMaterie.AzioneImport.Importa OrElse v.Azione = ScambioMaterie.AzioneImport.CopiaNuovoCodice))
-        If Not Sicurezza.VerificaOperazione(Sicurezza.Operazione.ScritturaMaterie, Math.Max(conteggio, 0), 0) Then Return
+        Dim conteggio As Integer = Enumerable.Count(voci, Function(v) (v.Stato = ScambioMaterie.StatoImport.Nuova OrElse v.Stato = ScambioMaterie.StatoImport.Diversa) AndAlso (v.Azione = ScambioMaterie.AzioneImport.Importa OrElse v.Azione = ScambioMaterie.AzioneImport.CopiaNuovoCodice))
+        ' Materials count under the licence's Altri limit.
+        If Not A.Licenza.PuoAggiungere(A.Licenza.TipoLimite.Altri, Math.Max(conteggio, 0), 0) Then Return
         If MessageBox.Show(Traduzioni.Trad(caa.ccm.ZL()), aziImporta, MessageBoxButtons.YesNo,
             MessageBoxIcon.Question) <> DialogResult.Yes Then Return
         Try

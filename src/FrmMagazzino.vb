@@ -67,7 +67,7 @@ Public Class FrmMagazzino
         lblStileSottotitolo.Text = Traduzioni.Trad(caa.ccm.aAP)
 
         lblCerca.Text = Traduzioni.Trad(caa.ccm.aAp)
-        txtCerca.PlaceholderText = Traduzioni.Trad(caa.ccm.aAQ)
+        txtCerca.AccessibleDescription = Traduzioni.Trad(caa.ccm.aAQ)
         chkSottoScorta.Text = Traduzioni.Trad(caa.ccm.aAq)
         chkMostraEsauriti.Text = Traduzioni.Trad(caa.ccm.aAR)
         tabGiacenze.Text = Traduzioni.Trad(caa.ccm.aAr)
@@ -183,7 +183,7 @@ Public Class FrmMagazzino
     ''' </summary>
     Private Shared Sub ConfiguraGriglia(vdgv As DataGridView, ParamArray elenco() As (Nome As String, Intestazione As String, Peso As Integer, Formato As String))
         vdgv.Columns.Clear()
-        For Each r In elenco
+        For Each r As (Nome As String, Intestazione As String, Peso As Integer, Formato As String) In elenco
             Dim colonna = vdgv.Columns(vdgv.Columns.Add(r.Nome, r.Intestazione))
             colonna.SortMode = DataGridViewColumnSortMode.NotSortable
             If r.Peso <= 0 Then
@@ -830,7 +830,7 @@ Public Class FrmMagazzino
             r += 1
             ' The headers follow the order of the five columns written for each consumption.
             Dim intestazioni = {Traduzioni.Trad(caa.ccm.sb), Traduzioni.Trad(caa.ccm.sC), Traduzioni.Trad(caa.ccm.aae), Traduzioni.Trad(caa.ccm.aah), caa.ccm.aaN}
-            For c = 0 To intestazioni.Length - 1
+            For c As Integer = 0 To intestazioni.Length - 1
                 Dim cella = ws.Cell(r, c + 1)
                 cella.Value = intestazioni(c)
                 cella.Style.Font.Bold = True

@@ -3,17 +3,15 @@ Imports MacroMix.Dati
 Partial Public Class FrmMateriePrime
     Inherits System.Windows.Forms.Form
 
-    Private _haPermessiModifica As Boolean
-    Private ReadOnly _coloreBlu As Color
-    Private _tabellaMaterie As DataTable
-    Private _inAggiornamentoGriglia As Boolean
+    Private ReadOnly _coloreBlu As Color = StileApp.TemaAccento
 
 #Region "UI"
     Private Sub AssegnaTestiUI()
         ' The permission is read once here. The button logic reuses this cached value.
-        _haPermessiModifica = Permessi.HaPermesso("MateriePrime", Permessi.AzionePermesso.Modifica)
+        puoModificare = Permessi.HaPermesso(caa.ccm.bJ(), Permessi.AzionePermesso.Modifica)
 
         lblPrezziTitolo.Text = Traduzioni.Trad("Prezzi fornitori")
+        TabPage7.Text = lblPrezziTitolo.Text
         lblPrezziInfo.Text = Traduzioni.Trad("Info")
         lblPrezziStato.Text = Traduzioni.Trad("Seleziona una materia prima")
 
@@ -36,7 +34,7 @@ Partial Public Class FrmMateriePrime
 
         ' Each call adds another handler, so this method must run only once per form.
         AddHandler dgvPricings.SelectionChanged, Sub(msc, mec)
-                                                     SelezionePrezzoCambiata()
+                                                     AggiornaPulsantiPrezzi()
                                                  End Sub
     End Sub
 
@@ -45,14 +43,14 @@ Partial Public Class FrmMateriePrime
     Private Sub CaricaPrezzi()
         ' Cleared first so that a missing or invalid material leaves the grid empty.
         dgvPricings.Rows.Clear()
-        Dim materia As DataRowView = MateriaSelezionata()
-        Dim idMateria As Integer = If(materia Is Nothing, 0, IdMateriaSelezionata())
+        Dim materia As DataRowView = RigaSelezionata()
+        Dim idMateria As Integer = If(materia Is Nothing, 0, IdSelezionato())
         If materia IsNot Nothing AndAlso idMateria > 0 Then
             Try
                 Dim costoMateria As Double = 0.0
                 ' The Costo column may be absent from the materials table. A null cost counts as
                 ' 0, which disables the variation.
-                If _tabellaMaterie.Columns.Contains("Costo") AndAlso materia("Costo") IsNot DBNull.Value Then
+                If dtMaterie.Columns.Contains("Costo") AndAlso materia("Costo") IsNot DBNull.Value Then
                     costoMateria = Convert.ToDouble(materia("Costo"))
                 End If
                 Using conn As SqliteConnection = ApriConnessione()
@@ -142,10 +140,64 @@ Partial Public Class FrmMateriePrime
     End Function
 
     Private Sub AggiornaPulsantiPrezzi()
-        Dim materiaValida As Boolean = MateriaSelezionata() IsNot Nothing AndAlso IdMateriaSelezionata() > 0
+        Dim materiaValida As Boolean = RigaSelezionata() IsNot Nothing AndAlso IdSelezionato() > 0
         Dim prezzoValido As Boolean = IdPrezzoSelezionato() > 0
-        btnAggiungiPrezzo.Enabled = _inAggiornamentoGriglia AndAlso materiaValida
-        btnEliminaPrezzo.Enabled = _inAggiornamentoGriglia AndAlso prezzoValido
-        btnImpostaAttivo.Enabled = prezzoValido AndAlso _haPermessiModifica
+        btnAggiungiPrezzo.Enabled = puoModificare AndAlso materiaValida
+        btnEliminaPrezzo.Enabled = puoModificare AndAlso prezzoValido
+        btnImpostaAttivo.Enabled = prezzoValido AndAlso puoModificare
+    End Sub
+
+    ''' <summary>
+    ''' Adds a supplier price for the selected material: the supplier (the material's own is
+    ''' proposed) and the price are asked in turn. The new price starts inactive.
+    ''' </summary>
+    Private Sub btnAggiungiPrezzo_Click(sender As Object, e As EventArgs) Handles btnAggiungiPrezzo.Click
+        Dim materia As DataRowView = RigaSelezionata()
+        Dim idMateria As Integer = IdSelezionato()
+        If Not puoModificare OrElse materia Is Nothing OrElse idMateria <= 0 Then Return
+        Dim fornitoreMateria As String = If(dtMaterie.Columns.Contains(caa.ccm.mA()), Convert.ToString(materia(caa.ccm.mA())), "")
+        Dim fornitore As String = InputBox(colFornitore.HeaderText, lblPrezziTitolo.Text, fornitoreMateria).Trim()
+        Dim prezzo As Double
+        If fornitore = "" OrElse Not ProvaConvertiNumero(InputBox(colCosto.HeaderText, lblPrezziTitolo.Text, ""), prezzo) OrElse prezzo < 0 Then Return
+        EseguiComandoPrezzi("INSERT INTO PrezziFornitori (IdMateria, Fornitore, CodiceFornitore, Unita, DataAggiornamento, Prezzo, Attivo) VALUES (@id, @fornitore, '', '', @data, @prezzo, 0)",
+                            ("@id", idMateria), ("@fornitore", fornitore), ("@data", Global.A.DatabaseInit.Adesso()), ("@prezzo", prezzo))
+    End Sub
+
+    Private Sub btnEliminaPrezzo_Click(sender As Object, e As EventArgs) Handles btnEliminaPrezzo.Click
+        Dim idPrezzo As Integer = IdPrezzoSelezionato()
+        If Not puoModificare OrElse idPrezzo <= 0 Then Return
+        ' No is the default button, so pressing Enter does not delete the price.
+        If MessageBox.Show(Traduzioni.Trad("Eliminare il prezzo selezionato?"), lblPrezziTitolo.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Return
+        EseguiComandoPrezzi("DELETE FROM PrezziFornitori WHERE Id = @id", ("@id", idPrezzo))
+    End Sub
+
+    ''' <summary>
+    ''' Makes the selected price the only active one of its material.
+    ''' </summary>
+    Private Sub btnImpostaAttivo_Click(sender As Object, e As EventArgs) Handles btnImpostaAttivo.Click
+        Dim idPrezzo As Integer = IdPrezzoSelezionato()
+        If Not puoModificare OrElse idPrezzo <= 0 Then Return
+        EseguiComandoPrezzi("UPDATE PrezziFornitori SET Attivo = CASE WHEN Id = @id THEN 1 ELSE 0 END WHERE IdMateria = @idMateria",
+                            ("@id", idPrezzo), ("@idMateria", IdSelezionato()))
+    End Sub
+
+    ''' <summary>
+    ''' Runs one statement on the supplier prices and reloads the grid. An error is shown in the
+    ''' status label, as CaricaPrezzi does.
+    ''' </summary>
+    Private Sub EseguiComandoPrezzi(sql As String, ParamArray parametri() As (Nome As String, Valore As Object))
+        Try
+            Using conn As SqliteConnection = ApriConnessione()
+                Using cmd As New SqliteCommand(sql, conn)
+                    For Each parametro In parametri
+                        cmd.Parameters.AddWithValue(parametro.Nome, parametro.Valore)
+                    Next
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Using
+            CaricaPrezzi()
+        Catch ex As Exception
+            lblPrezziStato.Text = ex.Message
+        End Try
     End Sub
 End Class

@@ -3,23 +3,16 @@ Imports System.IO
 Partial Public Class FrmMateriePrime
     Inherits Form
 
-    Private dee As Boolean
     Private def As DataTable
     Private deg As Integer
-    Private deh As Image
     Private dei As Boolean
-    Private deq As DataTable
-    Private der As Boolean
-    Private des As Boolean
-    Private ReadOnly dew As String()
-    Private Shared ReadOnly dek As List(Of (String(), String()))
 
 #Region "MATERIE ALTERNATIVE"
 
     'Collega una materia alternativa alla materia selezionata e registra la voce storica.
-    Private Sub AggiungiAlternativa(sender As Object, e As EventArgs) Handles Me.FormClosing
-        If der Then
-            Dim idMateria = BH()
+    Private Sub AggiungiAlternativa(sender As Object, e As EventArgs) Handles btnXFornStampaUso.Click
+        If puoModificare Then
+            Dim idMateria = IdSelezionato()
             If idMateria > 0 Then
                 Using selezione As New FrmSelectRawMaterial()
                     If selezione.ShowDialog(Me) <> DialogResult.OK Then Return
@@ -31,7 +24,7 @@ Partial Public Class FrmMateriePrime
                         Return
                     End If
                     Try
-                        Using connessione = BE()
+                        Using connessione = ApriConnessione()
                             ' The duplicate check runs before the transaction. If the pair is
                             ' already linked, the method returns without inserting and without a
                             ' history entry.
@@ -50,16 +43,16 @@ Partial Public Class FrmMateriePrime
                                 Using inserimento As New Dati.SqliteCommand(caa.ccm.acE(), connessione, transazione)
                                     inserimento.Parameters.AddWithValue(caa.ccm.bq(), idMateria)
                                     inserimento.Parameters.AddWithValue(caa.ccm.bR(), idAlternativa)
-                                    inserimento.Parameters.AddWithValue(caa.ccm.bm(), Global.A.g.A())
+                                    inserimento.Parameters.AddWithValue(caa.ccm.bm(), Global.A.DatabaseInit.Adesso())
                                     inserimento.ExecuteNonQuery()
                                 End Using
-                                A(connessione, transazione, caa.ccm.br(), idMateria, caa.ccm.bS() & selezione.SelectedCode & caa.ccm.bK() & selezione.SelectedDescription)
+                                RegistraAzione(connessione, transazione, caa.ccm.br(), idMateria, caa.ccm.bS() & selezione.SelectedCode & caa.ccm.bK() & selezione.SelectedDescription)
                                 transazione.Commit()
                             End Using
                         End Using
                         ' Reached only after a successful commit; any exception skips the refresh
                         ' and goes to the message box.
-                        aR()
+                        CaricaAlternative()
                     Catch ex As Exception
                         MessageBox.Show(ex.Message, Traduzioni.Trad(caa.ccm.ace()), MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
@@ -69,29 +62,29 @@ Partial Public Class FrmMateriePrime
     End Sub
 
     'Rimuove il collegamento con la materia alternativa selezionata e registra la voce storica.
-    Private Sub RimuoviAlternativa(sender As Object, e As EventArgs)
-        If der Then
-            Dim idMateria = BH()
-            Dim idAlternativa = ar()
+    Private Sub RimuoviAlternativa(sender As Object, e As EventArgs) Handles btnXFornApriArticolo.Click
+        If puoModificare Then
+            Dim idMateria = IdSelezionato()
+            Dim idAlternativa = IdAlternativaSelezionata()
             If idMateria > 0 AndAlso idAlternativa > 0 Then
                 ' The description is read before the delete so the history entry can still name
                 ' the removed alternative.
-                Dim descrizione = Convert.ToString(o().SelectedRows(0).Cells(p().Index).Value)
+                Dim descrizione = Convert.ToString(dgvUso.SelectedRows(0).Cells(colXFornUsoDescrizione.Index).Value)
                 ' No is the default button, so pressing Enter does not remove the link.
                 If MessageBox.Show(Traduzioni.Trad(caa.ccm.acF()) & descrizione & Traduzioni.Trad(caa.ccm.acf()), Traduzioni.Trad(caa.ccm.acG()), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
                     Try
-                        Using connessione = BE()
+                        Using connessione = ApriConnessione()
                             Using transazione = connessione.BeginTransaction()
                                 Using eliminazione As New Dati.SqliteCommand(caa.ccm.acg(), connessione, transazione)
                                     eliminazione.Parameters.AddWithValue(caa.ccm.bq(), idMateria)
                                     eliminazione.Parameters.AddWithValue(caa.ccm.bR(), idAlternativa)
                                     eliminazione.ExecuteNonQuery()
                                 End Using
-                                A(connessione, transazione, caa.ccm.br(), idMateria, caa.ccm.acH() & descrizione)
+                                RegistraAzione(connessione, transazione, caa.ccm.br(), idMateria, caa.ccm.acH() & descrizione)
                                 transazione.Commit()
                             End Using
                         End Using
-                        aR()
+                        CaricaAlternative()
                     Catch ex As Exception
                         MessageBox.Show(ex.Message, Traduzioni.Trad(caa.ccm.ace()), MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
@@ -101,24 +94,24 @@ Partial Public Class FrmMateriePrime
     End Sub
 
     'Porta la selezione sulla materia della riga; se non è visibile azzera i filtri e riprova.
-    Private Sub VaiAMateriaAlternativa(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub VaiAMateriaAlternativa(sender As Object, e As DataGridViewCellEventArgs) Handles dgvUso.CellDoubleClick
         If e.RowIndex < 0 Then Return
-        Dim idMateria = Convert.ToInt32(o().Rows(e.RowIndex).Cells(P().Index).Value)
+        Dim idMateria = Convert.ToInt32(dgvUso.Rows(e.RowIndex).Cells(colXFornUsoId.Index).Value)
         ' If the target row cannot be selected, filters are reset and selection is tried once
         ' more. The second result is not checked.
-        If Not C(idMateria) Then
+        If Not SelezionaId(idMateria) Then
             AzzeraFiltri()
-            C(idMateria)
+            SelezionaId(idMateria)
         End If
-        BI()
+        AggiornaStatoPulsanti()
     End Sub
 
     'Sostituisce la materia selezionata con la materia alternativa nelle formule.
-    Private Sub SostituisciMateria(sender As Object, e As EventArgs)
-        If dee Then
-            Dim riga = Bg()
-            Dim idMateria = BH()
-            Dim idAlternativa = ar()
+    Private Sub SostituisciMateria(sender As Object, e As EventArgs) Handles btnXFornDuplica.Click
+        If _formInizializzata Then
+            Dim riga = RigaSelezionata()
+            Dim idMateria = IdSelezionato()
+            Dim idAlternativa = IdAlternativaSelezionata()
             If riga IsNot Nothing AndAlso idMateria > 0 AndAlso idAlternativa > 0 Then
                 Dim formuleAggiornate As Integer
                 Using sostituzione As New FrmSostituisciMateria(idMateria, idAlternativa)
@@ -128,35 +121,79 @@ Partial Public Class FrmMateriePrime
                     formuleAggiornate = sostituzione.FormuleAggiornate
                 End Using
                 ' Runs only when the dialog returned OK.
-                BJ()
+                CaricaMateriePrime()
                 ' The conditions short-circuit left to right, so the question is asked only when
                 ' at least one formula changed and every earlier check passes.
-                If formuleAggiornate > 0 AndAlso der AndAlso Not A(riga) AndAlso d(idMateria).Count = 0 AndAlso MessageBox.Show(Traduzioni.Trad(caa.ccm.ach()), Traduzioni.Trad(caa.ccm.aCw()), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                    A(riga, idMateria)
+                If formuleAggiornate > 0 AndAlso puoModificare AndAlso Not SchedaRegistrata(riga) AndAlso FormuleConMateria(idMateria).Count = 0 AndAlso MessageBox.Show(Traduzioni.Trad(caa.ccm.ach()), Traduzioni.Trad(caa.ccm.aCw()), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
+                    ConfermaSchedaRegistrata(riga, idMateria)
                 End If
             End If
         End If
     End Sub
+
+    'Fills the grid with the alternatives of the selected material.
+    ''' <summary>
+    ''' The query is the one FrmOttimizzaCosto reads, by position: ID, code, description, price.
+    ''' Category, supplier and state come from the loaded materials table; the difference is the
+    ''' alternative's price minus the selected material's cost.
+    ''' </summary>
+    Private Sub CaricaAlternative()
+        dgvUso.Rows.Clear()
+        Dim idMateria As Integer = IdSelezionato()
+        If idMateria <= 0 Then Return
+        Try
+            Dim costoMateria As Double = 0.0
+            If dtMaterie.Columns.Contains(caa.ccm.nN()) AndAlso Not IsDBNull(RigaSelezionata()(caa.ccm.nN())) Then costoMateria = Convert.ToDouble(RigaSelezionata()(caa.ccm.nN()))
+            Using connessione = ApriConnessione()
+                Using comando As New Dati.SqliteCommand(caa.ccm.aFz(), connessione)
+                    comando.Parameters.AddWithValue(caa.ccm.Cr(), idMateria)
+                    Using lettore = comando.ExecuteReader()
+                        While lettore.Read()
+                            Dim idAlternativa As Integer = Convert.ToInt32(lettore.GetValue(0))
+                            Dim prezzo As Double = If(lettore.IsDBNull(3), 0.0, lettore.GetDouble(3))
+                            Dim datiAlternativa As DataRow = dtMaterie.Rows.Cast(Of DataRow)().FirstOrDefault(Function(voce) voce.RowState <> DataRowState.Deleted AndAlso Not IsDBNull(voce(caa.ccm.mq())) AndAlso Convert.ToInt32(voce(caa.ccm.mq())) = idAlternativa)
+                            Dim leggi = Function(colonna As String) If(datiAlternativa Is Nothing OrElse Not dtMaterie.Columns.Contains(colonna), caa.ccm.Bv(), Convert.ToString(datiAlternativa(colonna)))
+                            dgvUso.Rows.Add(idAlternativa,
+                                                    If(lettore.IsDBNull(1), caa.ccm.Bv(), lettore.GetString(1)),
+                                                    If(lettore.IsDBNull(2), caa.ccm.Bv(), lettore.GetString(2)),
+                                                    leggi(caa.ccm.Qu()), leggi(caa.ccm.mA()), prezzo, prezzo - costoMateria, leggi(caa.ccm.ms()))
+                        End While
+                    End Using
+                End Using
+            End Using
+            dgvUso.ClearSelection()
+        Catch ex As Exception
+            Label12.Text = ex.Message
+        End Try
+    End Sub
+
+    'Id of the selected alternative material; 0 when none.
+    Private Function IdAlternativaSelezionata() As Integer
+        If dgvUso.SelectedRows.Count = 0 Then Return 0
+        Dim valore As Object = dgvUso.SelectedRows(0).Cells(colXFornUsoId.Index).Value
+        If valore Is Nothing OrElse valore Is DBNull.Value Then Return 0
+        Return Convert.ToInt32(valore)
+    End Function
 
 #End Region
 
 #Region "FILE DELLA MATERIA"
 
     Private Sub ImpostaTabFile()
-        StileApp.StileGriglia(w())
-        StileApp.StileBottone(Y(), TipoBottone.Primario)
-        StileApp.StileBottone(y(), TipoBottone.Secondario)
-        StileApp.StileBottone(Z(), TipoBottone.Secondario)
-        StileApp.StileBottone(z(), TipoBottone.Pericolo)
-        AddHandler w().SelectionChanged, AddressOf FileSelezionato
-        AddHandler w().CellDoubleClick, Sub(sender As Object, e As DataGridViewCellEventArgs)
-                                            dfb()
+        StileApp.StileGriglia(dgvXFornImmagini)
+        StileApp.StileBottone(btnXFornAggiungiImmagine, TipoBottone.Primario)
+        StileApp.StileBottone(btnXFornCaricaImmagine, TipoBottone.Secondario)
+        StileApp.StileBottone(btnXFornModificaImmagine, TipoBottone.Secondario)
+        StileApp.StileBottone(btnXFornEliminaImmagine, TipoBottone.Pericolo)
+        AddHandler dgvXFornImmagini.SelectionChanged, AddressOf FileSelezionato
+        AddHandler dgvXFornImmagini.CellDoubleClick, Sub(sender As Object, e As DataGridViewCellEventArgs)
+                                            ApriFile(Nothing, EventArgs.Empty)
                                         End Sub
-        AddHandler w().CellEndEdit, AddressOf DescrizioneFileModificata
-        AddHandler w().CellFormatting, Sub(sender As Object, e As DataGridViewCellFormattingEventArgs)
+        AddHandler dgvXFornImmagini.CellEndEdit, AddressOf DescrizioneFileModificata
+        AddHandler dgvXFornImmagini.CellFormatting, Sub(sender As Object, e As DataGridViewCellFormattingEventArgs)
                                            ' Only the size column is reformatted. Null or DBNull
                                            ' values keep their default formatting.
-                                           If e.RowIndex >= 0 AndAlso w().Columns(e.ColumnIndex).Name = caa.ccm.ro() AndAlso e.Value IsNot Nothing AndAlso Not IsDBNull(e.Value) Then
+                                           If e.RowIndex >= 0 AndAlso dgvXFornImmagini.Columns(e.ColumnIndex).Name = caa.ccm.ro() AndAlso e.Value IsNot Nothing AndAlso Not IsDBNull(e.Value) Then
                                                e.Value = FileMaterie.DimensioneLeggibile(Convert.ToInt64(e.Value))
                                                e.FormattingApplied = True
                                            End If
@@ -171,14 +208,14 @@ Partial Public Class FrmMateriePrime
     Private Function MateriaCorrenteSicura() As Integer
         Dim idMateria As Integer = 0
         Try
-            idMateria = BH()
+            idMateria = IdSelezionato()
         Catch ex As Exception
         End Try
         Return idMateria
     End Function
 
     Private Sub CaricaFile()
-        If w() IsNot Nothing Then
+        If dgvXFornImmagini IsNot Nothing Then
             Dim idMateria As Integer = MateriaCorrenteSicura()
             ' deg remembers which material the grid shows. Adding and deleting files use deg, not
             ' the current selection.
@@ -187,16 +224,16 @@ Partial Public Class FrmMateriePrime
             ' screen.
             MostraAnteprima(Nothing, Nothing)
             If idMateria <= 0 Then
-                w().DataSource = Nothing
+                dgvXFornImmagini.DataSource = Nothing
                 ' The label distinguishes no selected row from a row without a valid id.
-                aA().Text = If(Bg() Is Nothing, Traduzioni.Trad(caa.ccm.aci()), Traduzioni.Trad(caa.ccm.acI()))
+                lblXFornImgContatore.Text = If(RigaSelezionata() Is Nothing, Traduzioni.Trad(caa.ccm.aci()), Traduzioni.Trad(caa.ccm.acI()))
                 AggiornaPulsantiFile()
                 Return
             End If
             Try
                 def = FileMaterie.ElencoFile(idMateria)
-                w().DataSource = def
-                Dim colonne As DataGridViewColumnCollection = w().Columns
+                dgvXFornImmagini.DataSource = def
+                Dim colonne As DataGridViewColumnCollection = dgvXFornImmagini.Columns
                 ' The id and extension columns are hidden but stay in the bound table;
                 ' LeggiFileCorrente reads them from there.
                 If colonne.Contains(caa.ccm.mq()) Then colonne(caa.ccm.mq()).Visible = False
@@ -204,15 +241,15 @@ Partial Public Class FrmMateriePrime
                 ImpostaColonnaFile(caa.ccm.rn(), Traduzioni.Trad(caa.ccm.rO()), 28.0F, True)
                 ImpostaColonnaFile(caa.ccm.ro(), Traduzioni.Trad(caa.ccm.rP()), 9.0F, True)
                 ' Only the description column is editable. AggiornaPulsantiFile makes the whole
-                ' grid read-only when der is False.
+                ' grid read-only when puoModificare is False.
                 ImpostaColonnaFile(caa.ccm.mS(), Traduzioni.Trad(caa.ccm.rp()), 30.0F, False)
                 ImpostaColonnaFile(caa.ccm.rQ(), Traduzioni.Trad(caa.ccm.rq()), 12.0F, True)
                 ImpostaColonnaFile(caa.ccm.rR(), Traduzioni.Trad(caa.ccm.rr()), 15.0F, True)
                 If colonne.Contains(caa.ccm.ro()) Then colonne(caa.ccm.ro()).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                aA().Text = def.Rows.Count.ToString() & Traduzioni.Trad(caa.ccm.rS()) & caa.ccm.qH() & Traduzioni.Trad(caa.ccm.rs())
+                lblXFornImgContatore.Text = def.Rows.Count.ToString() & Traduzioni.Trad(caa.ccm.rS()) & caa.ccm.qH() & Traduzioni.Trad(caa.ccm.rs())
             Catch ex As Exception
-                w().DataSource = Nothing
-                aA().Text = Traduzioni.Trad(caa.ccm.rT()) & ex.Message
+                dgvXFornImmagini.DataSource = Nothing
+                lblXFornImgContatore.Text = Traduzioni.Trad(caa.ccm.rT()) & ex.Message
             End Try
             AggiornaPulsantiFile()
             ' Refreshes buttons and preview for whatever row is current after rebinding.
@@ -221,8 +258,8 @@ Partial Public Class FrmMateriePrime
     End Sub
 
     Private Sub ImpostaColonnaFile(nome As String, intestazione As String, peso As Single, solaLettura As Boolean)
-        If w().Columns.Contains(nome) Then
-            Dim colonna As DataGridViewColumn = w().Columns(nome)
+        If dgvXFornImmagini.Columns.Contains(nome) Then
+            Dim colonna As DataGridViewColumn = dgvXFornImmagini.Columns(nome)
             colonna.HeaderText = intestazione
             colonna.FillWeight = peso
             colonna.ReadOnly = solaLettura
@@ -231,13 +268,13 @@ Partial Public Class FrmMateriePrime
 
     Private Sub AggiornaPulsantiFile()
         Dim materiaValida As Boolean = deg > 0
-        Dim rigaValida As Boolean = materiaValida AndAlso w().CurrentRow IsNot Nothing
-        Y().Enabled = materiaValida AndAlso der
-        y().Enabled = rigaValida
-        Z().Enabled = rigaValida
-        ' Deleting needs des in addition to a valid row.
-        z().Enabled = rigaValida AndAlso des
-        w().ReadOnly = Not der
+        Dim rigaValida As Boolean = materiaValida AndAlso dgvXFornImmagini.CurrentRow IsNot Nothing
+        btnXFornAggiungiImmagine.Enabled = materiaValida AndAlso puoModificare
+        btnXFornCaricaImmagine.Enabled = rigaValida
+        btnXFornModificaImmagine.Enabled = rigaValida
+        ' Deleting needs puoEliminare in addition to a valid row.
+        btnXFornEliminaImmagine.Enabled = rigaValida AndAlso puoEliminare
+        dgvXFornImmagini.ReadOnly = Not puoModificare
     End Sub
 
     ''' <summary>
@@ -245,8 +282,8 @@ Partial Public Class FrmMateriePrime
     ''' bound to a DataRowView.
     ''' </summary>
     Private Function LeggiFileCorrente(ByRef idFile As Integer, ByRef nome As String, ByRef estensione As String) As Boolean
-        If w().CurrentRow Is Nothing Then Return False
-        Dim riga As DataRowView = TryCast(w().CurrentRow.DataBoundItem, DataRowView)
+        If dgvXFornImmagini.CurrentRow Is Nothing Then Return False
+        Dim riga As DataRowView = TryCast(dgvXFornImmagini.CurrentRow.DataBoundItem, DataRowView)
         If riga Is Nothing Then Return False
         idFile = Convert.ToInt32(riga(caa.ccm.mq()))
         nome = Convert.ToString(riga(caa.ccm.rn()))
@@ -289,19 +326,19 @@ Partial Public Class FrmMateriePrime
     Private Sub MostraAnteprima(immagine As Image, Optional messaggio As String = Nothing)
         If messaggio Is Nothing Then messaggio = Traduzioni.Trad(caa.ccm.rv())
         ' The picture box is detached before disposal so it never paints a disposed image.
-        X().Image = Nothing
-        If deh IsNot Nothing Then
-            deh.Dispose()
-            deh = Nothing
+        picXFornImg1.Image = Nothing
+        If currentAnteprimaImmagine IsNot Nothing Then
+            currentAnteprimaImmagine.Dispose()
+            currentAnteprimaImmagine = Nothing
         End If
-        deh = immagine
-        X().Image = immagine
-        x().Text = If(immagine Is Nothing, messaggio, caa.ccm.Bv())
-        x().Visible = immagine Is Nothing
+        currentAnteprimaImmagine = immagine
+        picXFornImg1.Image = immagine
+        lblXFornImg1.Text = If(immagine Is Nothing, messaggio, caa.ccm.Bv())
+        lblXFornImg1.Visible = immagine Is Nothing
     End Sub
 
-    Private Sub AggiungiFile(sender As Object, e As EventArgs)
-        If deg > 0 AndAlso der Then
+    Private Sub AggiungiFile(sender As Object, e As EventArgs) Handles btnXFornAggiungiImmagine.Click
+        If deg > 0 AndAlso puoModificare Then
             Using dialogo As New OpenFileDialog() With {.Filter = caa.ccm.rW(), .Multiselect = True, .Title = Traduzioni.Trad(caa.ccm.acJ())}
                 If dialogo.ShowDialog(Me) <> DialogResult.OK Then Return
                 Dim aggiunti As Integer = 0
@@ -326,7 +363,7 @@ Partial Public Class FrmMateriePrime
         End If
     End Sub
 
-    Private Sub ApriFile(sender As Object, e As EventArgs)
+    Private Sub ApriFile(sender As Object, e As EventArgs) Handles btnXFornCaricaImmagine.Click
         Dim idFile As Integer
         Dim nome As String = caa.ccm.Bv()
         Dim estensione As String = caa.ccm.Bv()
@@ -353,7 +390,7 @@ Partial Public Class FrmMateriePrime
         End If
     End Sub
 
-    Private Sub EsportaFile(sender As Object, e As EventArgs)
+    Private Sub EsportaFile(sender As Object, e As EventArgs) Handles btnXFornModificaImmagine.Click
         Dim idFile As Integer
         Dim nome As String = caa.ccm.Bv()
         Dim estensione As String = caa.ccm.Bv()
@@ -369,9 +406,9 @@ Partial Public Class FrmMateriePrime
         End If
     End Sub
 
-    Private Sub EliminaFileSelezionato(sender As Object, e As EventArgs)
+    Private Sub EliminaFileSelezionato(sender As Object, e As EventArgs) Handles btnXFornEliminaImmagine.Click
         Dim idFile As Integer
-        If des Then
+        If puoEliminare Then
             Dim nome As String = caa.ccm.Bv()
             Dim estensione As String = caa.ccm.Bv()
             If LeggiFileCorrente(idFile, nome, estensione) AndAlso MessageBox.Show(Traduzioni.Trad(caa.ccm.SA()) & nome & Traduzioni.Trad(caa.ccm.Sa()), Traduzioni.Trad(caa.ccm.SB()), MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
@@ -388,14 +425,14 @@ Partial Public Class FrmMateriePrime
 
     Private Sub DescrizioneFileModificata(sender As Object, e As DataGridViewCellEventArgs)
         Dim idFile As Integer
-        ' Only edits to the description column are saved, and only when der is set. At CellEndEdit
+        ' Only edits to the description column are saved, and only when puoModificare is set. At CellEndEdit
         ' the edited row is the current row read by LeggiFileCorrente.
-        If e.RowIndex >= 0 AndAlso der AndAlso w().Columns(e.ColumnIndex).Name = caa.ccm.mS() Then
+        If e.RowIndex >= 0 AndAlso puoModificare AndAlso dgvXFornImmagini.Columns(e.ColumnIndex).Name = caa.ccm.mS() Then
             Dim nome As String = caa.ccm.Bv()
             Dim estensione As String = caa.ccm.Bv()
             If LeggiFileCorrente(idFile, nome, estensione) Then
                 Try
-                    FileMaterie.AggiornaDescrizione(idFile, Convert.ToString(w().Rows(e.RowIndex).Cells(e.ColumnIndex).Value))
+                    FileMaterie.AggiornaDescrizione(idFile, Convert.ToString(dgvXFornImmagini.Rows(e.RowIndex).Cells(e.ColumnIndex).Value))
                 Catch ex As Exception
                     MessageBox.Show(Traduzioni.Trad(caa.ccm.SC()) & ex.Message, Traduzioni.Trad(caa.ccm.rY()), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
@@ -426,19 +463,19 @@ Partial Public Class FrmMateriePrime
 
     'Allestisce il tab: etichette e filtro per utilizzo.
     Private Sub ImpostaTabAlternative()
-        V().Text = Traduzioni.Trad(caa.ccm.acp())
-        W().Text = Traduzioni.Trad(caa.ccm.acQ())
+        Label11.Text = Traduzioni.Trad(caa.ccm.acp())
+        chkXFornVisualizzaStorico.Text = Traduzioni.Trad(caa.ccm.acQ())
         CaricaFiltroUtilizzo()
-        AddHandler v().SelectedIndexChanged, AddressOf FiltroAlternativeCambiato
-        AddHandler W().CheckedChanged, AddressOf FiltroAlternativeCambiato
-        AddHandler a().CellFormatting, AddressOf A
+        AddHandler cmbXFornStato.SelectedIndexChanged, AddressOf FiltroAlternativeCambiato
+        AddHandler chkXFornVisualizzaStorico.CheckedChanged, AddressOf FiltroAlternativeCambiato
+        AddHandler dgvMateriePrime.CellFormatting, AddressOf DisegnaColonnaSchedaRegistrata
     End Sub
 
     'Utilizzo scelto nel filtro; la prima voce significa nessun filtro.
     Private Function UtilizzoFiltro() As String
         ' Index 0, or -1 with no selection, returns the empty value meaning no filter.
-        If v().SelectedIndex <= 0 Then Return caa.ccm.Bv()
-        Return Convert.ToString(v().SelectedItem)
+        If cmbXFornStato.SelectedIndex <= 0 Then Return caa.ccm.Bv()
+        Return Convert.ToString(cmbXFornStato.SelectedItem)
     End Function
 
     'Riempie il filtro con gli utilizzi noti più quelli presenti nei dati caricati.
@@ -448,11 +485,11 @@ Partial Public Class FrmMateriePrime
         Dim selezionato As String = UtilizzoFiltro()
         ' Known usages come first. Values found in the data are appended only if not already
         ' present, ignoring case.
-        Dim utilizzi As New List(Of String)(dew)
+        Dim utilizzi As New List(Of String)(unitaMisura)
         Dim riga As DataRow
         Dim utilizzo As String
-        If deq IsNot Nothing AndAlso deq.Columns.Contains(caa.ccm.Qu()) Then
-            For Each riga In deq.Rows
+        If dtMaterie IsNot Nothing AndAlso dtMaterie.Columns.Contains(caa.ccm.Qu()) Then
+            For Each riga In dtMaterie.Rows
                 If riga.RowState <> DataRowState.Deleted Then
                     utilizzo = Convert.ToString(riga(caa.ccm.Qu())).Trim()
                     If utilizzo <> caa.ccm.Bv() AndAlso Not utilizzi.Contains(utilizzo, StringComparer.OrdinalIgnoreCase) Then utilizzi.Add(utilizzo)
@@ -464,39 +501,39 @@ Partial Public Class FrmMateriePrime
         dei = True
         Dim indice As Integer
         Try
-            v().BeginUpdate()
-            v().Items.Clear()
-            v().Items.Add(Traduzioni.Trad(caa.ccm.acq()))
+            cmbXFornStato.BeginUpdate()
+            cmbXFornStato.Items.Clear()
+            cmbXFornStato.Items.Add(Traduzioni.Trad(caa.ccm.acq()))
             For Each voce As String In utilizzi
-                v().Items.Add(voce)
+                cmbXFornStato.Items.Add(voce)
             Next
             ' If the previous choice no longer exists, selection falls back to index 0, meaning no
             ' filter.
             indice = 0
             If selezionato <> caa.ccm.Bv() Then
-                For i As Integer = 1 To v().Items.Count - 1
-                    If String.Equals(Convert.ToString(v().Items(i)), selezionato, StringComparison.OrdinalIgnoreCase) Then
+                For i As Integer = 1 To cmbXFornStato.Items.Count - 1
+                    If String.Equals(Convert.ToString(cmbXFornStato.Items(i)), selezionato, StringComparison.OrdinalIgnoreCase) Then
                         indice = i
                         Exit For
                     End If
                 Next
             End If
-            v().SelectedIndex = indice
+            cmbXFornStato.SelectedIndex = indice
         Finally
-            v().EndUpdate()
+            cmbXFornStato.EndUpdate()
             dei = False
         End Try
     End Sub
 
     Private Sub FiltroAlternativeCambiato(sender As Object, e As EventArgs)
         ' Ignores changes made during a rebuild or before the alternatives table is loaded.
-        If dei OrElse deq Is Nothing Then Return
+        If dei OrElse dtMaterie Is Nothing Then Return
         Try
-            BK()
-            Bj()
+            ForzaChiusuraEdit()
+            ApplicaFiltroRicerca()
             AggiornaColonneVisibili()
-            Bh()
-            BI()
+            AggiornaSelezioneDopoFiltro()
+            AggiornaStatoPulsanti()
         Catch ex As Exception
             MessageBox.Show(ex.Message, Traduzioni.Trad(caa.ccm.acR()), MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
@@ -508,8 +545,8 @@ Partial Public Class FrmMateriePrime
         Dim utilizzo As String = UtilizzoFiltro()
         ' QK closes the value in the condition. It is replaced inside the value first so it cannot
         ' appear there unescaped. The condition is added only when the usage column exists.
-        If utilizzo <> caa.ccm.Bv() AndAlso deq.Columns.Contains(caa.ccm.Qu()) Then condizioni.Add(caa.ccm.acr() & utilizzo.Replace(caa.ccm.QK(), caa.ccm.QP()) & caa.ccm.QK())
-        If W().Checked AndAlso deq.Columns.Contains(caa.ccm.ms()) Then condizioni.Add(caa.ccm.acS())
+        If utilizzo <> caa.ccm.Bv() AndAlso dtMaterie.Columns.Contains(caa.ccm.Qu()) Then condizioni.Add(caa.ccm.acr() & utilizzo.Replace(caa.ccm.QK(), caa.ccm.QP()) & caa.ccm.QK())
+        If chkXFornVisualizzaStorico.Checked AndAlso dtMaterie.Columns.Contains(caa.ccm.ms()) Then condizioni.Add(caa.ccm.acS())
         Return condizioni
     End Function
 
@@ -518,35 +555,35 @@ Partial Public Class FrmMateriePrime
         dei = True
         Try
             ' Guards the empty combo box, where setting index 0 would throw.
-            If v().Items.Count > 0 Then v().SelectedIndex = 0
-            W().Checked = False
+            If cmbXFornStato.Items.Count > 0 Then cmbXFornStato.SelectedIndex = 0
+            chkXFornVisualizzaStorico.Checked = False
         Finally
             dei = False
         End Try
         AggiornaColonneVisibili()
-        If aj().Text <> caa.ccm.Bv() Then
-            aj().Clear()
+        If txtXFornInserisciNota.Text <> caa.ccm.Bv() Then
+            txtXFornInserisciNota.Clear()
         Else
-            Bj()
+            ApplicaFiltroRicerca()
         End If
     End Sub
 
     'Mostra solo i gruppi di colonne pertinenti all'utilizzo scelto nel filtro.
     Private Sub AggiornaColonneVisibili()
         Dim utilizzo As String = UtilizzoFiltro()
-        ' Columns are narrowed only for a usage in dew other than abC. Usages found only in the
+        ' Columns are narrowed only for a usage in unitaMisura other than abC. Usages found only in the
         ' data show every group.
-        Dim filtroAttivo As Boolean = utilizzo <> caa.ccm.Bv() AndAlso dew.Contains(utilizzo, StringComparer.OrdinalIgnoreCase) AndAlso Not String.Equals(utilizzo, caa.ccm.abC(), StringComparison.OrdinalIgnoreCase)
-        For Each gruppo In dek
+        Dim filtroAttivo As Boolean = utilizzo <> caa.ccm.Bv() AndAlso unitaMisura.Contains(utilizzo, StringComparer.OrdinalIgnoreCase) AndAlso Not String.Equals(utilizzo, caa.ccm.abC(), StringComparison.OrdinalIgnoreCase)
+        For Each gruppo In securityCatalogFields
             ' A group is visible when no filter is active or its usage list contains the chosen
             ' usage, ignoring case.
             Dim visibile As Boolean = Not filtroAttivo OrElse gruppo.Item2.Contains(utilizzo, StringComparer.OrdinalIgnoreCase)
             For Each nomeColonna In gruppo.Item1
-                If a().Columns.Contains(nomeColonna) Then
-                    Dim colonna = a().Columns(nomeColonna)
+                If dgvMateriePrime.Columns.Contains(nomeColonna) Then
+                    Dim colonna = dgvMateriePrime.Columns(nomeColonna)
                     ' Before hiding the column that holds the current cell, the current cell moves
                     ' to the mr column so it does not stay in a hidden column.
-                    If Not visibile AndAlso a().CurrentCell IsNot Nothing AndAlso a().CurrentCell.OwningColumn Is colonna AndAlso a().Columns.Contains(caa.ccm.mr()) Then a().CurrentCell = a().CurrentRow.Cells(caa.ccm.mr())
+                    If Not visibile AndAlso dgvMateriePrime.CurrentCell IsNot Nothing AndAlso dgvMateriePrime.CurrentCell.OwningColumn Is colonna AndAlso dgvMateriePrime.Columns.Contains(caa.ccm.mr()) Then dgvMateriePrime.CurrentCell = dgvMateriePrime.CurrentRow.Cells(caa.ccm.mr())
                     colonna.Visible = visibile
                 End If
             Next

@@ -6,7 +6,7 @@ Partial Public Class FrmMateriePrime
 
 #Region "Variabili di classe - Tag di riga"
     ' Colore del testo delle righe con scheda di sicurezza registrata
-    Private ReadOnly _coloreTestoSchedaRegistrata As Color
+    Private ReadOnly _coloreTestoSchedaRegistrata As Color = Color.FromArgb(39, 128, 72)
 
     ' Tabella delle frasi CLP mostrata nella griglia della scheda
     Private _vistaFrasiClp As DataTable
@@ -17,8 +17,6 @@ Partial Public Class FrmMateriePrime
     Private _schedaModificata As Boolean
     Private _caricamentoScheda As Boolean
     Private _permessoCronologiaCosti As Boolean
-    Private _tabellaMagazzino As DataTable
-    Private _permessoModificaSchedaSicurezza As Boolean
 #End Region
 
 #Region "Metodi di classe - Tag di riga"
@@ -26,7 +24,7 @@ Partial Public Class FrmMateriePrime
     Private Sub AggiungiColonnaSchedaRegistrata()
         ' Runs only when binding generated the column. That column is replaced by a checkbox
         ' mapped to 1L and 0L, the Int64 values SQLite returns.
-        If Not VistaMagazzino.Columns.Contains(NomeColonnaSchedaRegistrata) Then Return
+        If Not dgvMateriePrime.Columns.Contains(NomeColonnaSchedaRegistrata) Then Return
 
         Dim CheckboxCol = New DataGridViewCheckBoxColumn With {
             .Name = NomeColonnaSchedaRegistrata,
@@ -39,12 +37,12 @@ Partial Public Class FrmMateriePrime
         }
 
         ' Spostiamo la colonna subito dopo il nome commerciale
-        Call VistaMagazzino.Columns.Remove(NomeColonnaSchedaRegistrata)
+        Call dgvMateriePrime.Columns.Remove(NomeColonnaSchedaRegistrata)
         ' Add puts the column last. DisplayIndex then moves it next to the commercial name when
         ' that column exists.
-        Call VistaMagazzino.Columns.Add(CheckboxCol)
-        If VistaMagazzino.Columns.Contains(NomeColonnaNomeCommerciale) Then
-            CheckboxCol.DisplayIndex = VistaMagazzino.Columns(NomeColonnaNomeCommerciale).DisplayIndex + 1
+        Call dgvMateriePrime.Columns.Add(CheckboxCol)
+        If dgvMateriePrime.Columns.Contains(NomeColonnaNomeCommerciale) Then
+            CheckboxCol.DisplayIndex = dgvMateriePrime.Columns(NomeColonnaNomeCommerciale).DisplayIndex + 1
         End If
     End Sub
 
@@ -61,7 +59,7 @@ Partial Public Class FrmMateriePrime
     Private Sub ConfermaSchedaRegistrata(ByVal Riga As DataRowView,
                                          ByVal IdMateria As Integer)
         ' Nothing is written without a valid id and a bound registration column.
-        If Riga Is Nothing OrElse IdMateria <= 0 OrElse Not _tabellaMagazzino.Columns.Contains(NomeColonnaSchedaRegistrata) Then Return
+        If Riga Is Nothing OrElse IdMateria <= 0 OrElse Not dtMaterie.Columns.Contains(NomeColonnaSchedaRegistrata) Then Return
 
         Try
             Using Connessione = ApriConnessione()
@@ -90,7 +88,7 @@ Partial Public Class FrmMateriePrime
             VistaSottostante(NomeColonnaSchedaRegistrata) = 1L
             If EraNonModificata Then Call VistaSottostante.AcceptChanges()
             ' Repaints so the formatting handler recolours the row.
-            Call VistaMagazzino.Invalidate()
+            Call dgvMateriePrime.Invalidate()
 
         Catch Ecc As Exception
             Call MessageBox.Show(Ecc.Message, Trad(TitoloErrore), MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -101,9 +99,9 @@ Partial Public Class FrmMateriePrime
     Private Sub DisegnaColonnaSchedaRegistrata(ByVal sender As Object,
                                                ByVal e As DataGridViewCellFormattingEventArgs)
         ' Skips the header row (-1) and indexes outside the grid.
-        If e.RowIndex < 0 OrElse e.RowIndex >= VistaMagazzino.Rows.Count Then Return
+        If e.RowIndex < 0 OrElse e.RowIndex >= dgvMateriePrime.Rows.Count Then Return
 
-        Dim Riga = TryCast(VistaMagazzino.Rows(e.RowIndex).DataBoundItem, DataRowView)
+        Dim Riga = TryCast(dgvMateriePrime.Rows(e.RowIndex).DataBoundItem, DataRowView)
         If Not SchedaRegistrata(Riga) Then Return
 
         e.CellStyle.ForeColor = _coloreTestoSchedaRegistrata
@@ -120,43 +118,43 @@ Partial Public Class FrmMateriePrime
 
         Try
             ' Elenco delle parole di avvertenza
-            cmb_clp.Items.Clear()
+            cmbXFornFornitore.Items.Clear()
             ' Index 0 is the "none" entry, so combo index = ParoleDiAvvertenza index + 1.
             ' CaricaScheda and SalvaSchedaSicurezza both rely on this offset.
-            cmb_clp.Items.Add(Trad(VoceNessunaAvvertenza))
-            Call cmb_clp.Items.AddRange(FrasiCLP.ParoleDiAvvertenza.Select(Function(Parola) Trad(Parola)).ToArray)
-            cmb_clp.SelectedIndex = 0
+            cmbXFornFornitore.Items.Add(Trad(VoceNessunaAvvertenza))
+            Call cmbXFornFornitore.Items.AddRange(FrasiCLP.ParoleDiAvvertenza.Select(Function(Parola) Trad(Parola)).ToArray)
+            cmbXFornFornitore.SelectedIndex = 0
 
             ' Elenco dei Pittogrammi per lista di controllo
-            Call list_pitt.Items.Clear()
-            Call list_pitt.Items.AddRange(FrasiCLP.Pittogrammi.Select(Function(Pittogramma) Trad(Pittogramma)).ToArray)
+            Call clbXFornCertificazioni.Items.Clear()
+            Call clbXFornCertificazioni.Items.AddRange(FrasiCLP.Pittogrammi.Select(Function(Pittogramma) Trad(Pittogramma)).ToArray)
 
             ' Inizializza combo del filtro per tipo di frase
-            Call cmb_filtroFrasi.Items.Clear()
+            Call cmbXFornFiltra.Items.Clear()
             ' The order of these entries must match the Select Case in AggiornaFiltroScheda. Index
             ' 0 adds no condition.
-            Call cmb_filtroFrasi.Items.AddRange(New Object() {
+            Call cmbXFornFiltra.Items.AddRange(New Object() {
                 Trad(VoceFiltroFrasiTutte),
                 Trad(VoceFiltroFrasiTipo1),
                 Trad(VoceFiltroFrasiTipo2),
                 Trad(VoceFiltroFrasiTipo3)
             })
-            cmb_filtroFrasi.SelectedIndex = 0
+            cmbXFornFiltra.SelectedIndex = 0
 
             ' Inizializzazione griglia frasi
             Call PopolaViewFrasiClp()
 
             ' Columns are built once and reused on later calls.
-            If colP_gridFrasi Is Nothing OrElse colCodice_gridFrasi Is Nothing OrElse colTesto_gridFrasi Is Nothing Then
-                Call gridFrasiClp.Columns.Clear()
-                colP_gridFrasi = New DataGridViewCheckBoxColumn With {
+            If colClpSel Is Nothing OrElse colClpCodice Is Nothing OrElse colClpTesto Is Nothing Then
+                Call dgvFornitoreXMP.Columns.Clear()
+                colClpSel = New DataGridViewCheckBoxColumn With {
                     .DataPropertyName = NomeColonnaFrasiCLPP,
                     .FillWeight = 7.0F,
                     .HeaderText = Trad(TitoloColonnaFrasiP),
                     .MinimumWidth = 6,
                     .Name = NomeColonnaGridFrasiP
                 }
-                colCodice_gridFrasi = New DataGridViewTextBoxColumn With {
+                colClpCodice = New DataGridViewTextBoxColumn With {
                     .DataPropertyName = NomeColonnaFrasiCLPC,
                     .FillWeight = 14.0F,
                     .HeaderText = Trad(TitoloColonnaFrasiCodice),
@@ -164,7 +162,7 @@ Partial Public Class FrmMateriePrime
                     .Name = NomeColonnaGridFrasiCodice,
                     .ReadOnly = True
                 }
-                colTesto_gridFrasi = New DataGridViewTextBoxColumn With {
+                colClpTesto = New DataGridViewTextBoxColumn With {
                     .DataPropertyName = NomeColonnaTestoFraseCLP,
                     .FillWeight = 79.0F,
                     .HeaderText = Trad(TitoloColonnaFrasiTesto),
@@ -172,25 +170,25 @@ Partial Public Class FrmMateriePrime
                     .Name = NomeColonnaGridFrasiTesto,
                     .ReadOnly = True
                 }
-                Call gridFrasiClp.Columns.AddRange(New DataGridViewColumn() {colP_gridFrasi, colCodice_gridFrasi, colTesto_gridFrasi})
+                Call dgvFornitoreXMP.Columns.AddRange(New DataGridViewColumn() {colClpSel, colClpCodice, colClpTesto})
             End If
 
             ' Stops the type and order columns of the table from appearing as extra grid columns.
-            gridFrasiClp.AutoGenerateColumns = False
-            gridFrasiClp.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
+            dgvFornitoreXMP.AutoGenerateColumns = False
+            dgvFornitoreXMP.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
 
             ' Adatta l'altezza delle righe al testo della frase
-            colTesto_gridFrasi.DefaultCellStyle.WrapMode = DataGridViewTriState.True
+            colClpTesto.DefaultCellStyle.WrapMode = DataGridViewTriState.True
             ' Bound to DefaultView, so its Sort and RowFilter decide the rows shown.
-            gridFrasiClp.DataSource = _vistaFrasiClp.DefaultView
+            dgvFornitoreXMP.DataSource = _vistaFrasiClp.DefaultView
 
 
             ' UI
             ' Abilita o disabilita la modifica della scheda in base alle impostazioni utente
-            txt_note.ReadOnly = Not _permessoModificaSchedaSicurezza
-            gridFrasiClp.ReadOnly = Not _permessoModificaSchedaSicurezza
-            cmb_clp.Enabled = _permessoModificaSchedaSicurezza
-            btn_salvaSDS.Visible = _permessoModificaSchedaSicurezza
+            txtXFornNote.ReadOnly = Not puoModificare
+            dgvFornitoreXMP.ReadOnly = Not puoModificare
+            cmbXFornFornitore.Enabled = puoModificare
+            btnXFornGiacenze.Visible = puoModificare
 
         Catch Ecc As Exception
             Call MessageBox.Show(Ecc.Message, Trad(TitoloSchedaSicurezza), MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -238,20 +236,20 @@ Partial Public Class FrmMateriePrime
     ' Chiede di salvare le modifiche in sospeso e carica la scheda della materia selezionata
     Private Sub ApplicaModificheSchedaSicurezza()
         If _vistaFrasiClp Is Nothing Then Return
-        Dim IdSelezionato = IdMateriaSelezionata()
+        Dim IdCorrente = IdSelezionato()
         ' Reselecting the material already shown keeps its unsaved edits. An id of 0 still
         ' reloads, which clears the panel.
-        If IdSelezionato > 0 AndAlso IdSelezionato = _idUltimaMateriaCaricata Then Return
+        If IdCorrente > 0 AndAlso IdCorrente = _idUltimaMateriaCaricata Then Return
 
         ' The prompt appears only if the material still exists. Otherwise, or on No, the edits are
         ' discarded by the following load, which runs whatever the answer or the save outcome.
-        If _schedaModificata AndAlso _idUltimaMateriaCaricata > 0 AndAlso _permessoModificaSchedaSicurezza AndAlso
+        If _schedaModificata AndAlso _idUltimaMateriaCaricata > 0 AndAlso puoModificare AndAlso
            MateriaPrimaEsistente(_idUltimaMateriaCaricata) AndAlso
            MessageBox.Show(Trad(TestoConfermaSalvataggioScheda), Trad(TitoloSchedaSicurezza), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
             Call SalvaSchedaSicurezza()
         End If
 
-        Call CaricaScheda(IdSelezionato)
+        Call CaricaScheda(IdCorrente)
     End Sub
 
     ' Verifica che la materia prima sia ancora presente in archivio
@@ -278,22 +276,22 @@ Partial Public Class FrmMateriePrime
             For Each RigaFrase As DataRow In _vistaFrasiClp.Rows
                 RigaFrase(NomeColonnaFrasiCLPP) = False
             Next
-            cmb_clp.SelectedIndex = 0
-            For Pos = 0 To list_pitt.Items.Count - 1
-                Call list_pitt.SetItemChecked(Pos, False)
+            cmbXFornFornitore.SelectedIndex = 0
+            For Pos = 0 To clbXFornCertificazioni.Items.Count - 1
+                Call clbXFornCertificazioni.SetItemChecked(Pos, False)
             Next
-            Call txt_note.Clear()
+            Call txtXFornNote.Clear()
 
             ' With no material, the id stays 0 or less, so the save button remains disabled and
             ' nothing is read from the database.
             If IdMateria <= 0 Then
-                pnl_schedaSicurezza.Enabled = False
-                lbl_statoScheda.ForeColor = SystemColors.GrayText
-                lbl_statoScheda.Text = Trad(TestoNessunaMateriaSelezionata)
+                pnlDettaglioFornitore.Enabled = False
+                lblXFornGiacenze.ForeColor = SystemColors.GrayText
+                lblXFornGiacenze.Text = Trad(TestoNessunaMateriaSelezionata)
                 Return
             End If
 
-            pnl_schedaSicurezza.Enabled = True
+            pnlDettaglioFornitore.Enabled = True
             Using Connessione = ApriConnessione()
                 Scheda = FrasiCLP.LeggiSchedaSicurezza(Connessione, IdMateria)
             End Using
@@ -301,12 +299,12 @@ Partial Public Class FrmMateriePrime
             ' IndexOf returns -1 for an empty or unknown signal word, so the combo lands on index
             ' 0, the "none" entry. A word at array position 1 selects combo index 2.
             Dim PosAvvertenza = Array.IndexOf(FrasiCLP.ParoleDiAvvertenza, Scheda.SignalWord)
-            cmb_clp.SelectedIndex = PosAvvertenza + 1
-            For Pos = 0 To list_pitt.Items.Count - 1
+            cmbXFornFornitore.SelectedIndex = PosAvvertenza + 1
+            For Pos = 0 To clbXFornCertificazioni.Items.Count - 1
                 ' The first five characters of each entry are read as the pictogram code, here and
                 ' when saving. The translated entry text must keep that prefix.
-                Dim CodicePittogramma = Convert.ToString(list_pitt.Items(Pos)).Substring(0, 5)
-                Call list_pitt.SetItemChecked(Pos, Scheda.Pittogrammi.Contains(CodicePittogramma))
+                Dim CodicePittogramma = Convert.ToString(clbXFornCertificazioni.Items(Pos)).Substring(0, 5)
+                Call clbXFornCertificazioni.SetItemChecked(Pos, Scheda.Pittogrammi.Contains(CodicePittogramma))
             Next
 
             For Each Frase As FraseCLP In Scheda.Frasi
@@ -319,9 +317,9 @@ Partial Public Class FrmMateriePrime
                 End If
             Next
 
-            txt_note.Text = Scheda.Note
-            lbl_statoScheda.ForeColor = If(Scheda.Registrata, SystemColors.GrayText, Color.Firebrick)
-            lbl_statoScheda.Text = If(Scheda.Registrata, TestoVuoto, Trad(StatoSchedaNonRegistrata))
+            txtXFornNote.Text = Scheda.Note
+            lblXFornGiacenze.ForeColor = If(Scheda.Registrata, SystemColors.GrayText, Color.Firebrick)
+            lblXFornGiacenze.Text = If(Scheda.Registrata, TestoVuoto, Trad(StatoSchedaNonRegistrata))
 
         Catch Ecc As Exception
             Call MessageBox.Show(Ecc.Message, Trad(TitoloSchedaSicurezza), MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -338,35 +336,35 @@ Partial Public Class FrmMateriePrime
         If _caricamentoScheda Then Return
 
         _schedaModificata = True
-        lbl_statoScheda.ForeColor = Color.Firebrick
-        lbl_statoScheda.Text = Trad(StatoSchedaModificata)
+        lblXFornGiacenze.ForeColor = Color.Firebrick
+        lblXFornGiacenze.Text = Trad(StatoSchedaModificata)
         Call AbilitaPulsanteSalvataggioScheda()
     End Sub
 
     ' Abilita il salvataggio solo se ci sono modifiche e l'utente ha il permesso
     Private Sub AbilitaPulsanteSalvataggioScheda()
         ' The same condition as SchedaConModifiche, which should stay in step with it.
-        btn_salvaSDS.Enabled = _permessoModificaSchedaSicurezza AndAlso _schedaModificata AndAlso _idUltimaMateriaCaricata > 0
+        btnXFornGiacenze.Enabled = puoModificare AndAlso _schedaModificata AndAlso _idUltimaMateriaCaricata > 0
     End Sub
 
     ' Modifica del testo Note
     Private Sub ModificaNoteScheda(ByVal sender As Object,
-                                   ByVal e As EventArgs)
+                                   ByVal e As EventArgs) Handles txtXFornNote.TextChanged
         AvvisaModificheScheda()
     End Sub
     Private Sub ModificaSelezioneLista(ByVal sender As Object,
-                                       ByVal e As EventArgs)
+                                       ByVal e As EventArgs) Handles cmbXFornFornitore.SelectedIndexChanged
         AvvisaModificheScheda()
     End Sub
 
 
     ' Registra solo le modifiche reali della lista dei pittogrammi
     Private Sub ApplicaModificheSelezionePittogrammi(ByVal sender As Object,
-                                                     ByVal e As ItemCheckEventArgs)
+                                                     ByVal e As ItemCheckEventArgs) Handles clbXFornCertificazioni.ItemCheck
         ' Without permission, the check is undone by keeping the current value, since the list has
         ' no read-only mode.
         If _caricamentoScheda Then Return
-        If Not _permessoModificaSchedaSicurezza Then
+        If Not puoModificare Then
             e.NewValue = e.CurrentValue
             Return
         End If
@@ -374,20 +372,20 @@ Partial Public Class FrmMateriePrime
         AvvisaModificheScheda()
     End Sub
 
-    Private Sub ConfermaCheckGrid(sender As Object, e As EventArgs)
+    Private Sub ConfermaCheckGrid(sender As Object, e As EventArgs) Handles dgvFornitoreXMP.CurrentCellDirtyStateChanged
         ' Conferma subito il valore della casella di spunta
-        If gridFrasiClp.IsCurrentCellDirty Then Call gridFrasiClp.CommitEdit(DataGridViewDataErrorContexts.Commit)
+        If dgvFornitoreXMP.IsCurrentCellDirty Then Call dgvFornitoreXMP.CommitEdit(DataGridViewDataErrorContexts.Commit)
     End Sub
     Private Sub ModificaSelezioneGrid(ByVal sender As Object,
-                                      ByVal e As DataGridViewCellEventArgs)
+                                      ByVal e As DataGridViewCellEventArgs) Handles dgvFornitoreXMP.CellValueChanged
         ' Only the check column counts as a change. The header row has index -1.
-        If e.RowIndex < 0 OrElse e.ColumnIndex <> colP_gridFrasi.Index Then Return
+        If e.RowIndex < 0 OrElse e.ColumnIndex <> colClpSel.Index Then Return
         AvvisaModificheScheda()
     End Sub
 
     ' Filtra la griglia delle frasi con criteri multipli
     Private Sub FiltraGridScheda(ByVal sender As Object,
-                                 ByVal e As EventArgs)
+                                 ByVal e As EventArgs) Handles cmbXFornFiltra.SelectedIndexChanged, txtXFornCerca.TextChanged, chkXFornPrincipale.CheckedChanged
         AggiornaFiltroScheda()
     End Sub
     ' Costruisce il filtro combinato delle frasi: tipo, ricerca testuale e sole frasi selezionate
@@ -397,21 +395,21 @@ Partial Public Class FrmMateriePrime
         Dim Condizioni As New List(Of String)
 
         ' Filtro per tipo di frase
-        Select Case cmb_filtroFrasi.SelectedIndex
+        Select Case cmbXFornFiltra.SelectedIndex
             Case 1 : Condizioni.Add(FiltroTipoFrasi1)
             Case 2 : Condizioni.Add(FiltroTipoFrasi2)
             Case 3 : Condizioni.Add(FiltroTipoFrasi3)
         End Select
 
         ' Filtro ricerca testuale con escape dei caratteri speciali LIKE
-        Dim Ricerca = TrovaFrase_txtBox.Text.Trim()
+        Dim Ricerca = txtXFornCerca.Text.Trim()
         If Ricerca <> TestoVuoto Then
             Dim RicercaEsc = EscapeLike(Ricerca)
             Condizioni.Add(FiltroRicercaInizio & RicercaEsc & FiltroRicercaCentro & RicercaEsc & FiltroRicercaFine)
         End If
 
         ' Filtro delle sole frasi selezionate
-        If FiltroSelezionate_chBox.Checked Then
+        If chkXFornPrincipale.Checked Then
             Condizioni.Add(FiltroSoloFrasiSelezionate)
         End If
 
@@ -421,34 +419,34 @@ Partial Public Class FrmMateriePrime
 
     ' Salva la scheda e ne mostra l'esito
     Private Sub SalvaSchedaSicurezzaClick(ByVal sender As Object,
-                                          ByVal e As EventArgs)
+                                          ByVal e As EventArgs) Handles btnXFornGiacenze.Click
         ' On failure the error was already shown and the status label is left unchanged.
         If SalvaSchedaSicurezza() Then
-            lbl_statoScheda.ForeColor = Color.DarkGreen
-            lbl_statoScheda.Text = Trad(StatoSchedaSalvata)
+            lblXFornGiacenze.ForeColor = Color.DarkGreen
+            lblXFornGiacenze.Text = Trad(StatoSchedaSalvata)
         End If
     End Sub
 
     ' Salva frasi, pittogrammi, parola di avvertenza e note della scheda corrente
     Private Function SalvaSchedaSicurezza() As Boolean
         ' Returns True when nothing needs saving, so callers treat that case as success.
-        If Not _permessoModificaSchedaSicurezza Then Return True
+        If Not puoModificare Then Return True
         If _idUltimaMateriaCaricata <= 0 OrElse Not _schedaModificata Then Return True
 
         Try
             ' Pushes a pending grid edit into the table before the checked rows are read.
-            gridFrasiClp.EndEdit()
+            dgvFornitoreXMP.EndEdit()
             ' Codici delle frasi selezionate
             Dim FrasiColonna = _vistaFrasiClp.Rows.Cast(Of DataRow).
                                Where(Function(Riga) CBool(Riga(NomeColonnaFrasiCLPP))).
                                Select(Function(Riga) CStr(Riga(NomeColonnaFrasiCLPC))).
                                ToList
             ' Codici dei pittogrammi selezionati
-            Dim PitogrammiColonna = list_pitt.CheckedItems.Cast(Of Object).
+            Dim PitogrammiColonna = clbXFornCertificazioni.CheckedItems.Cast(Of Object).
                                     Select(Function(Voce) Convert.ToString(Voce).Substring(0, 5)).
                                     ToList
             ' Ricava la Parola di Avvertenza dalla scelta Utente
-            Dim RifAvvertenza = If(cmb_clp.SelectedIndex > 0, FrasiCLP.ParoleDiAvvertenza(cmb_clp.SelectedIndex - 1), TestoVuoto)
+            Dim RifAvvertenza = If(cmbXFornFornitore.SelectedIndex > 0, FrasiCLP.ParoleDiAvvertenza(cmbXFornFornitore.SelectedIndex - 1), TestoVuoto)
 
             Using Connessione As SqliteConnection = ApriConnessione()
 
@@ -486,7 +484,7 @@ Partial Public Class FrmMateriePrime
                             Call ComandoUpdate.Parameters.AddWithValue(ParametroIdMateria, _idUltimaMateriaCaricata)
                             Call ComandoUpdate.Parameters.AddWithValue(ParametroParolaAvvertenzaDB, RifAvvertenza)
                             Call ComandoUpdate.Parameters.AddWithValue(ParametroPittogrammiDB, String.Join(SeparatorePittogrammi, PitogrammiColonna))
-                            Call ComandoUpdate.Parameters.AddWithValue(ParametroNoteScheda, txt_note.Text.Trim())
+                            Call ComandoUpdate.Parameters.AddWithValue(ParametroNoteScheda, txtXFornNote.Text.Trim())
                             Call ComandoUpdate.ExecuteNonQuery()
                         End Using
 
@@ -515,7 +513,7 @@ Partial Public Class FrmMateriePrime
 
     ' Indica se la scheda corrente ha modifiche da salvare
     Private Function SchedaConModifiche() As Boolean
-        Return _permessoModificaSchedaSicurezza AndAlso _schedaModificata AndAlso _idUltimaMateriaCaricata > 0
+        Return puoModificare AndAlso _schedaModificata AndAlso _idUltimaMateriaCaricata > 0
     End Function
 
     ' Mostra la scheda della cronologia costi solo agli utenti autorizzati
@@ -525,16 +523,16 @@ Partial Public Class FrmMateriePrime
         If Not _permessoCronologiaCosti Then
             ' Once the tab is removed, the False flag makes CaricaCronologiaCosti return
             ' immediately.
-            scheda_tab.TabPages.Remove(tab_cronologiaCosti)
+            TabControl1.TabPages.Remove(tpStatistiche)
             Return
         End If
 
-        tab_cronologiaCosti.Text = Trad(TitoloTabCronologiaCosti)
-        lbl_titoloGraficoCosti.Text = Trad(TitoloGraficoCosti)
-        lbl_titoloRiepilogoCosti.Text = Trad(TitoloRiepilogoCosti)
-        colDataCronologia.HeaderText = Trad(TitoloColonnaDataCronologia)
-        colCostoCronologia.HeaderText = Trad(TitoloColonnaCostoCronologia) & PrefissoSimboloMoneta & Moneta.Simbolo & SuffissoSimboloMoneta
-        colVariazioneCronologia.HeaderText = Trad(TitoloColonnaVariazioneCronologia)
+        tpStatistiche.Text = Trad(TitoloTabCronologiaCosti)
+        lblXFornNessunoStorico.Text = Trad(TitoloGraficoCosti)
+        lblXFornGrafico.Text = Trad(TitoloRiepilogoCosti)
+        colXFornData.HeaderText = Trad(TitoloColonnaDataCronologia)
+        colXFornVecchio.HeaderText = Trad(TitoloColonnaCostoCronologia) & PrefissoSimboloMoneta & Moneta.Simbolo & SuffissoSimboloMoneta
+        colXFornNuovo.HeaderText = Trad(TitoloColonnaVariazioneCronologia)
     End Sub
 #End Region
 
@@ -544,36 +542,36 @@ Partial Public Class FrmMateriePrime
         If Not _permessoCronologiaCosti Then Return
 
         ' Pulisci la griglia della cronologia
-        gridCronologiaCosti.Rows.Clear()
+        dgvStorico.Rows.Clear()
 
         txt_riepilogoCosti.Text = TestoVuoto
         Dim IdMateria = 0
         ' The id is read only when a warehouse row is selected.
-        If RigaMateriaSelezionata() IsNot Nothing Then IdMateria = IdMateriaSelezionata()
+        If RigaSelezionata() IsNot Nothing Then IdMateria = IdSelezionato()
 
         ' Nessuna riga selezionata nel magazzino
-        If RigaMateriaSelezionata() Is Nothing Then
+        If RigaSelezionata() Is Nothing Then
             ' No row selected clears the chart with no text. A row without a valid id shows a
             ' message instead.
-            grafCostiMateria.Svuota(TestoVuoto)
+            GraficoCosti1.Svuota(TestoVuoto)
             Return
         End If
 
         ' Nessuna materia prima selezionata
         If IdMateria <= 0 Then
-            grafCostiMateria.Svuota(Trad(GraficoNessunaMateriaPrimaSelezionata))
+            GraficoCosti1.Svuota(Trad(GraficoNessunaMateriaPrimaSelezionata))
             Return
         End If
 
         ' Carica la cronologia costi della materia prima selezionata
         Try
-            Dim ValoriCosti = CaricaStoricoCostiMateriaPrima(IdMateria)
+            Dim ValoriCosti = CaricaSerieCosti(IdMateria)
             If ValoriCosti.Count = 0 Then
-                grafCostiMateria.Svuota(Trad(GraficoNessunDatoCostoDisponibile))
+                GraficoCosti1.Svuota(Trad(GraficoNessunDatoCostoDisponibile))
                 Return
             End If
 
-            grafCostiMateria.ImpostaDati(ValoriCosti, Moneta.Simbolo)
+            GraficoCosti1.ImpostaDati(ValoriCosti, Moneta.Simbolo)
             ' Values run oldest to newest, and the grid lists them newest first. Each change
             ' compares with the previous cost: 2.00 to 2.50 gives +25.
             For Pos = ValoriCosti.Count - 1 To 0 Step -1
@@ -596,12 +594,12 @@ Partial Public Class FrmMateriePrime
                 End If
 
                 ' Inserisci il punto nella lista
-                Dim PosNuovoPunto = gridCronologiaCosti.Rows.Add(New Object() {ValoriCosti(Pos).Data.ToString(FormatoDataCorto, CultureInfo.CurrentCulture),
+                Dim PosNuovoPunto = dgvStorico.Rows.Add(New Object() {ValoriCosti(Pos).Data.ToString(FormatoDataCorto, CultureInfo.CurrentCulture),
                                                                                ValoriCosti(Pos).Costo,
                                                                                Variazione})
-                gridCronologiaCosti.Rows(PosNuovoPunto).Cells(colVariazioneCronologia.Index).Style.ForeColor = ColoreVariazione
+                dgvStorico.Rows(PosNuovoPunto).Cells(colXFornNuovo.Index).Style.ForeColor = ColoreVariazione
             Next
-            gridCronologiaCosti.ClearSelection()
+            dgvStorico.ClearSelection()
 
             Dim CostoUltimo = ValoriCosti.Last.Costo
             Dim CostoPrimo = ValoriCosti.First.Costo
@@ -618,7 +616,7 @@ Partial Public Class FrmMateriePrime
             txt_riepilogoCosti.Text = String.Join(RigaMin, RiepilogoCosto)
         Catch Ecc As Exception
             ' Load errors are shown in the chart area, not in a message box.
-            grafCostiMateria.Svuota(Ecc.Message)
+            GraficoCosti1.Svuota(Ecc.Message)
         End Try
     End Sub
 #End Region

@@ -1,37 +1,39 @@
 Imports System.Text
 Imports MacroMix.Dati
-Imports Licenze
 
 Partial Public Class FrmMateriePrime
     Inherits Form
 
-    Private _dtMP As DataTable
     Private _formInizializzata As Boolean
-    Private ReadOnly _colCompKeysFix() As String
+    ''' <summary>
+    ''' Composition columns that must lie between 0 and 100: the weight and volume solids
+    ''' percentages, the columns frmFormule reads as solids.
+    ''' </summary>
+    Private ReadOnly _colCompKeysFix() As String = {caa.ccm.qt(), caa.ccm.qU()}
 
     Private Sub CaricaMateriePrime()
         ' ResumeLayout sits in Finally so layout resumes after the early returns and after errors.
-        dgvFormule.SuspendLayout()
+        dgvFornitori.SuspendLayout()
         Try
-            dgvFormule.Rows.Clear()
+            dgvFornitori.Rows.Clear()
 
-            If GridGetCurrRow() Is Nothing Then
+            If RigaSelezionata() Is Nothing Then
                 If dgvMateriePrime.Rows.Count = 0 Then
-                    MostraMessaggioPostit(If(txtCercaMateria.Text.Trim() <> Costanti.Vuoto, Traduzioni.Trad(Costanti.MSG_NESSUNA_MP_CERCA), Traduzioni.Trad(Costanti.MSG_NESSUNA_MP_INSERISCI)))
+                    MostraMessaggioPostit(If(txtXFornInserisciNota.Text.Trim() <> Costanti.Vuoto, Traduzioni.Trad(Costanti.MSG_NESSUNA_MP_CERCA), Traduzioni.Trad(Costanti.MSG_NESSUNA_MP_INSERISCI)))
                 Else
                     MostraMessaggioPostit(Costanti.Vuoto)
                 End If
                 Return
             End If
 
-            Dim selectedMpId As Integer = GetSelectedMateriaPrimaId()
+            Dim selectedMpId As Integer = IdSelezionato()
             ' A row without a positive id has no formulas to look up.
             If selectedMpId <= 0 Then
                 MostraMessaggioPostit(Traduzioni.Trad(Costanti.MSG_SELEZIONARE_MP))
                 Return
             End If
 
-            Using conn As SqliteConnection = GetOpenConnection()
+            Using conn As SqliteConnection = ApriConnessione()
                 Dim sqlKeysStr As String = Costanti.SQL_QUERY_MATERIE_PRIME_FOR_FORMULA
 
                 Using cmdKeys As New SqliteCommand(sqlKeysStr, conn)
@@ -50,7 +52,7 @@ Partial Public Class FrmMateriePrime
                             ' percentage of 0 or less gives 0.
                             Dim prezzoTotaleFormula As Double = If(percentualeMP > 0, leggiDouble(7) / percentualeMP, 0)
                             Dim deltaPrezzoFormula As Double = leggiDouble(8)
-                            Dim rowIdx As Integer = dgvFormule.Rows.Add(
+                            Dim rowIdx As Integer = dgvFornitori.Rows.Add(
                                 Convert.ToInt32(rKey.GetInt64(0)),
                                 If(rKey.IsDBNull(1), Costanti.Vuoto, rKey.GetString(1)),
                                 If(rKey.IsDBNull(2), Costanti.Vuoto, rKey.GetString(2)),
@@ -58,30 +60,48 @@ Partial Public Class FrmMateriePrime
                                 incidenzaAttuale,
                                 Costanti.Vuoto
                             )
-                            ColoraCellaIncidenza(dgvFormule.Rows(rowIdx), deltaIncidenza, incidenzaAttuale, prezzoTotaleFormula, deltaPrezzoFormula)
+                            ColoraCellaIncidenza(dgvFornitori.Rows(rowIdx), deltaIncidenza, incidenzaAttuale, prezzoTotaleFormula, deltaPrezzoFormula)
                         End While
                     End Using
                 End Using
             End Using
 
-            If dgvFormule.Rows.Count = 0 Then
+            If dgvFornitori.Rows.Count = 0 Then
                 MostraMessaggioPostit(Traduzioni.Trad(Costanti.MSG_NESSUNA_FORMULA))
             Else
                 MostraMessaggioPostit(Costanti.Vuoto)
-                dgvFormule.ClearSelection()
+                dgvFornitori.ClearSelection()
             End If
 
         Catch ex As Exception
             ' A partly filled grid is cleared so a failed read never shows an incomplete list.
-            dgvFormule.Rows.Clear()
+            dgvFornitori.Rows.Clear()
             MostraMessaggioPostit(ex.Message)
         Finally
-            dgvFormule.ResumeLayout()
+            dgvFornitori.ResumeLayout()
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Ids of the formulas that use the material, read with the same query as the "used in" grid.
+    ''' </summary>
+    Private Function FormuleConMateria(idMateria As Integer) As List(Of Integer)
+        Dim formule As New List(Of Integer)
+        Using conn As SqliteConnection = ApriConnessione()
+            Using cmd As New SqliteCommand(Costanti.SQL_QUERY_MATERIE_PRIME_FOR_FORMULA, conn)
+                cmd.Parameters.AddWithValue(Costanti.PARAM_ID_MP, idMateria)
+                Using lettore As SqliteDataReader = cmd.ExecuteReader()
+                    While lettore.Read()
+                        formule.Add(Convert.ToInt32(lettore.GetInt64(0)))
+                    End While
+                End Using
+            End Using
+        End Using
+        Return formule
+    End Function
+
     Private Sub ColoraCellaIncidenza(rowGrid As DataGridViewRow, deltaIncidenza As Double, incidenzaFormulaAttuale As Double, prezzoTotaleFormula As Double, DeltaDietrePrezzoFormula As Double)
-        Dim cell As DataGridViewCell = rowGrid.Cells(colDeltaIncidenzaFormula.Index)
+        Dim cell As DataGridViewCell = rowGrid.Cells(colUltimoAggiornamento.Index)
         ' Differences below 0.0000005 count as floating-point noise and are shown as unchanged.
         If Math.Abs(deltaIncidenza) < 0.0000005 Then
             cell.Value = Costanti.INCIDENZA_INALTERATA
@@ -109,30 +129,30 @@ Partial Public Class FrmMateriePrime
     End Sub
 
     Private Sub MostraMessaggioPostit(messaggio As String)
-        lblNoFormula.Text = messaggio
+        lblSelezionaMP.Text = messaggio
         ' The label shows only for a non-empty message and is brought to the front so the grid
         ' does not cover it.
-        lblNoFormula.Visible = If(messaggio <> Costanti.Vuoto, True, False)
-        If lblNoFormula.Visible Then lblNoFormula.BringToFront()
+        lblSelezionaMP.Visible = If(messaggio <> Costanti.Vuoto, True, False)
+        If lblSelezionaMP.Visible Then lblSelezionaMP.BringToFront()
     End Sub
 
-    Private Sub dgvFormule_CellContentClick(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub dgvFormule_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvFornitori.CellContentClick
         If e.RowIndex >= 0 Then
             AprireFormulaSelezionata(e.RowIndex)
         End If
     End Sub
 
-    Private Sub dgvFormule_KeyDown(sender As Object, e As KeyEventArgs)
-        If e.KeyCode = Keys.Enter AndAlso dgvFormule.CurrentRow IsNot Nothing Then
+    Private Sub dgvFormule_KeyDown(sender As Object, e As KeyEventArgs) Handles dgvFornitori.KeyDown
+        If e.KeyCode = Keys.Enter AndAlso dgvFornitori.CurrentRow IsNot Nothing Then
             ' Suppressing the key press stops Enter from also being handled as a normal keystroke
             ' by the grid.
             e.SuppressKeyPress = True
-            AprireFormulaSelezionata(dgvFormule.CurrentRow.Index)
+            AprireFormulaSelezionata(dgvFornitori.CurrentRow.Index)
         End If
     End Sub
 
     Private Sub AprireFormulaSelezionata(rowIndex As Integer)
-        Dim formulaIdValue = dgvFormule.Rows(rowIndex).Cells(colRifFormula.Index).Value
+        Dim formulaIdValue = dgvFornitori.Rows(rowIndex).Cells(colForXMPId.Index).Value
         If formulaIdValue Is Nothing OrElse formulaIdValue Is DBNull.Value Then Exit Sub
 
         Dim formulaId As Integer = Convert.ToInt32(formulaIdValue)
@@ -156,7 +176,7 @@ Partial Public Class FrmMateriePrime
     ''' An invalid filter expression throws when RowFilter is assigned; it is shown as a warning
     ''' instead of ending the event.
     ''' </summary>
-    Private Sub txtCercaMateria_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtCercaMateria_TextChanged(sender As Object, e As EventArgs) Handles txtXFornInserisciNota.TextChanged, BCerca.Click
         Try
             ApplicaFiltroRicerca()
             AggiornaSelezioneDopoFiltro()
@@ -167,8 +187,8 @@ Partial Public Class FrmMateriePrime
     End Sub
 
     Private Sub ApplicaFiltroRicerca()
-        If _dtMP IsNot Nothing Then
-            Dim testoDiRicerca As String = txtCercaMateria.Text.Trim()
+        If dtMaterie IsNot Nothing Then
+            Dim testoDiRicerca As String = txtXFornInserisciNota.Text.Trim()
             Dim cols As New List(Of String)
             If testoDiRicerca <> Costanti.Vuoto Then
                 ' Con escape apici
@@ -176,7 +196,7 @@ Partial Public Class FrmMateriePrime
                 Dim condSottoStringa As New List(Of String)
                 For Each col As String In {Costanti.COL_COD_MP_INTERNAL, Costanti.COL_NOME_MP, Costanti.COL_NOTE_MP, Costanti.COL_NOME_ABBR_MP, Costanti.COL_DESC_CORTA_MP, Costanti.COL_FORNITORE_MP, Costanti.COL_RIFERIMENTO_MP}
                     ' Verifica per sicurezza nel caso la colonna manchi
-                    If _dtMP.Columns.Contains(col) Then
+                    If dtMaterie.Columns.Contains(col) Then
                         condSottoStringa.Add(Costanti.ARG_LIKE_COL_APERTA & col & Costanti.ARG_LIKE_SX & testoCercaConEscape & Costanti.ARG_LIKE_SX_FINALE)
                     End If
                 Next
@@ -185,8 +205,8 @@ Partial Public Class FrmMateriePrime
                 ' the RowFilter is empty and every row is shown.
                 cols.Add(Costanti.ARG_PARENTESI_APERTA & String.Join(Costanti.QO, condSottoStringa) & Costanti.ARG_PARENTESI_CHIUSA)
             End If
-            cols.AddRange(GetFiltriAvanzati())
-            _dtMP.DefaultView.RowFilter = String.Join(Costanti.QU, cols)
+            cols.AddRange(CondizioniFiltro())
+            dtMaterie.DefaultView.RowFilter = String.Join(Costanti.QU, cols)
         End If
     End Sub
 
@@ -236,20 +256,21 @@ Partial Public Class FrmMateriePrime
     End Sub
 
     Private Function ControllaRigheModificatePresenti() As Boolean
-        If _dtMP Is Nothing Then Return False
+        If dtMaterie Is Nothing Then Return False
         ForzaChiusuraEdit()
         ' Deleted rows do not count as pending changes here.
-        Return _dtMP.Rows.Cast(Of DataRow).Any(Function(r) r.RowState = DataRowState.Added OrElse r.RowState = DataRowState.Modified)
+        Return dtMaterie.Rows.Cast(Of DataRow).Any(Function(r) r.RowState = DataRowState.Added OrElse r.RowState = DataRowState.Modified)
     End Function
 
-    Private Sub btnAggiungiMateria_Click(sender As Object, e As EventArgs)
-        If _formInizializzata AndAlso _dtMP IsNot Nothing Then
+    Private Sub btnAggiungiMateria_Click(sender As Object, e As EventArgs) Handles BtnNuovaMP.Click
+        If _formInizializzata AndAlso dtMaterie IsNot Nothing Then
             ForzaChiusuraEdit()
-            If TilesLicenza.IsAttivabile(TilesLicenza.Funzione.Modifica, 1, 0) Then
+            ' Raw materials count under the licence's Altri limit.
+            If Global.A.Licenza.PuoAggiungere(Global.A.Licenza.TipoLimite.Altri, 1, 0) Then
                 ' Filters are cleared first so the new row, whose placeholder values may not match
                 ' them, is visible and can be selected.
                 AzzeraFiltri()
-                Dim nuovaRiga As DataRow = _dtMP.NewRow()
+                Dim nuovaRiga As DataRow = dtMaterie.NewRow()
                 ' The code comes from the current time, so two rows added within the same
                 ' FORMATO_DATA_COD interval share a code and are rejected as duplicates when
                 ' saved.
@@ -268,7 +289,7 @@ Partial Public Class FrmMateriePrime
                 nuovaRiga(Costanti.COL_RIFERIMENTO_MP) = Costanti.Vuoto
                 ' Columns left null get a default for their type; the id stays null until the
                 ' insert assigns it.
-                For Each col As DataColumn In _dtMP.Columns
+                For Each col As DataColumn In dtMaterie.Columns
                     If col.ColumnName <> Costanti.COL_ID_MP AndAlso nuovaRiga.IsNull(col) Then
                         If col.DataType = GetType(String) Then
                             nuovaRiga(col) = Costanti.Vuoto
@@ -279,34 +300,34 @@ Partial Public Class FrmMateriePrime
                         End If
                     End If
                 Next
-                _dtMP.Rows.Add(nuovaRiga)
-                GridPosizionaRiga(nuovaRiga)
+                dtMaterie.Rows.Add(nuovaRiga)
+                SelezionaDataRow(nuovaRiga)
                 AggiornaStatoPulsanti()
             End If
         End If
     End Sub
 
-    Private Sub btnAnnullaModifiche_Click(sender As Object, e As EventArgs)
+    Private Sub btnAnnullaModifiche_Click(sender As Object, e As EventArgs) Handles btnXFornTrova.Click
         If _formInizializzata AndAlso ControllaRigheModificatePresenti() Then
             If MessageBox.Show(Traduzioni.Trad(Costanti.MSG_CONFERMA_ANNULLA_MODIFICHE),
                                Traduzioni.Trad(Costanti.CAPTION_ANNULLA_MODIFICHE), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then
                 Exit Sub
             End If
         End If
-        VaiMateriaPrimaById(GetSelectedMateriaPrimaId())
+        CaricaMaterie(IdSelezionato())
     End Sub
 
-    Private Sub btnSalvaMaterie_Click(sender As Object, e As EventArgs)
+    Private Sub btnSalvaMaterie_Click(sender As Object, e As EventArgs) Handles BtnSalvaMP.Click, BSalvaNota.Click
         If Not _formInizializzata Then Exit Sub
         Dim righeModificate As Boolean = ControllaRigheModificatePresenti()
         ' Saving needs either modified rows or the other changes. When only the other changes are
         ' pending, no rows are written and only the licence label is updated.
-        If Not righeModificate AndAlso Not ControllaAltreModifichePresenti() Then
+        If Not righeModificate AndAlso Not SchedaConModifiche() Then
             MessageBox.Show(Traduzioni.Trad(Costanti.MSG_DATI_GIA_ALLINEATI),
                             Traduzioni.Trad(Costanti.CAPTION_SALVATAGGIO), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
-        If VerificaAbbonamento() Then
+        If Global.A.Licenza.Attiva() Then
             If righeModificate Then
                 SalvaModificheMateriePrimeSuDB()
                 Exit Sub
@@ -341,14 +362,14 @@ Partial Public Class FrmMateriePrime
     Private Function ValidaProgressiviMPRows() As Boolean
         Dim conteggiCodici As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
 
-        For Each rowMP As DataRow In _dtMP.Rows
+        For Each rowMP As DataRow In dtMaterie.Rows
             If rowMP.RowState <> DataRowState.Deleted Then
                 Dim cod As String = GetStringSicuro(rowMP, Costanti.COL_COD_MP_INTERNAL)
                 conteggiCodici(cod) = If(conteggiCodici.ContainsKey(cod), conteggiCodici(cod) + 1, 1)
             End If
         Next
 
-        For Each rowMP As DataRow In _dtMP.Rows
+        For Each rowMP As DataRow In dtMaterie.Rows
             If rowMP.RowState = DataRowState.Added OrElse rowMP.RowState = DataRowState.Modified Then
                 Dim cod As String = GetStringSicuro(rowMP, Costanti.COL_COD_MP_INTERNAL)
                 Dim msg As String = Costanti.Vuoto
@@ -381,10 +402,10 @@ Partial Public Class FrmMateriePrime
                 ' Messaggio vuoto se nessun errore trovato
                 If msg <> Costanti.Vuoto Then
                     ' Returns false when the row is hidden by the filters.
-                    If Not GridPosizionaRiga(rowMP) Then
+                    If Not SelezionaDataRow(rowMP) Then
                         ' Riga non visibile: riprovo dopo aver azzerato i filtri
                         AzzeraFiltri()
-                        GridPosizionaRiga(rowMP)
+                        SelezionaDataRow(rowMP)
                     End If
                     MessageBox.Show(Traduzioni.Trad(Costanti.MSG_VAL_MP_PREFIX) &
                                     If(cod = Costanti.Vuoto, Traduzioni.Trad(Costanti.MSG_RIGA_NOVA), cod) &
@@ -437,7 +458,7 @@ Partial Public Class FrmMateriePrime
         ForzaChiusuraEdit()
 
         ' Prendo solo le righe aggiunte o modificate
-        Dim rowsToProcess = _dtMP.Rows.Cast(Of DataRow) _
+        Dim rowsToProcess = dtMaterie.Rows.Cast(Of DataRow) _
                          .Where(Function(r) r.RowState = DataRowState.Added OrElse r.RowState = DataRowState.Modified) _
                          .ToList()
 
@@ -449,7 +470,7 @@ Partial Public Class FrmMateriePrime
         ' The id column is excluded from both statements: the database assigns it on insert, and
         ' on update it appears only in the WHERE clause. Column names go directly into the SQL
         ' text, and parameters are named after them.
-        Dim colComp = _dtMP.Columns.Cast(Of DataColumn) _
+        Dim colComp = dtMaterie.Columns.Cast(Of DataColumn) _
                        .Where(Function(c) c.ColumnName <> Costanti.COL_ID_MP).ToList()
 
         Dim sqlInsert As String = Costanti.SQL_INSERT_MATERIA_PRIMA &
@@ -461,17 +482,17 @@ Partial Public Class FrmMateriePrime
                       Costanti.SQL_WHERE_ID_UPDATE
 
         ' Id riga corrente prima del salvataggio, verrà ripristinato
-        Dim idRigaCorrente As Integer = GetSelectedMateriaPrimaId()
+        Dim idRigaCorrente As Integer = IdSelezionato()
         ' New rows have no id yet, so the current DataRow is kept to find its generated id after
         ' the save.
-        Dim currRow As DataRow = GridGetCurrRow()?.Row
+        Dim currRow As DataRow = RigaSelezionata()?.Row
         Dim materiePrimeAdded As New Dictionary(Of DataRow, Integer)
 
         Dim countInsert As Integer = 0
         Dim countUpdate As Integer = 0
 
         Try
-            Using conn As SqliteConnection = GetOpenConnection()
+            Using conn As SqliteConnection = ApriConnessione()
                 Using trans As SqliteTransaction = conn.BeginTransaction()
                     Try
                         Using cmdInsert As New SqliteCommand(sqlInsert, conn, trans)
@@ -507,7 +528,7 @@ Partial Public Class FrmMateriePrime
                                         If GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP) > 0 Then
                                             Me.AggiungiStoricoPrezzo(conn, trans, newId, GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP))
                                         End If
-                                        AggiungiImportExport(conn, trans, Costanti.DB_IMPORT, newId, idxOrd)
+                                        RegistraAzione(conn, trans, Costanti.DB_IMPORT, newId, idxOrd)
                                         countInsert += 1
 
                                     Else ' Modified
@@ -530,10 +551,10 @@ Partial Public Class FrmMateriePrime
                                         End If
 
                                         ' Prezzo modificato dalla griglia: registro la variazione nello storico
-                                        If _dtMP.Columns.Contains(Costanti.COL_PREZZO_1KG_MP) AndAlso Math.Abs(Convert.ToDouble(r(Costanti.COL_PREZZO_1KG_MP, DataRowVersion.Original)) - GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP)) > 0.0000001 Then
+                                        If dtMaterie.Columns.Contains(Costanti.COL_PREZZO_1KG_MP) AndAlso Math.Abs(Convert.ToDouble(r(Costanti.COL_PREZZO_1KG_MP, DataRowVersion.Original)) - GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP)) > 0.0000001 Then
                                             Me.AggiungiStoricoPrezzo(conn, trans, idMP, GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP))
                                         End If
-                                        AggiungiImportExport(conn, trans, Costanti.DB_UPDATE, idMP, idxOrd)
+                                        RegistraAzione(conn, trans, Costanti.DB_UPDATE, idMP, idxOrd)
                                         countUpdate += 1
 
                                     End If
@@ -559,7 +580,7 @@ Partial Public Class FrmMateriePrime
                 idNewRow = materiePrimeAdded(currRow)
             End If
             ' Ricarica griglia
-            VaiMateriaPrimaById(idNewRow)
+            CaricaMaterie(idNewRow)
             MessageBox.Show(Traduzioni.Trad(Costanti.MSG_REPORT_SALVATAGGIO) & Environment.NewLine & Environment.NewLine &
                        Traduzioni.Trad(Costanti.MSG_REPORT_INSERITE) & countInsert & Environment.NewLine &
                        Traduzioni.Trad(Costanti.MSG_REPORT_AGGIORNATE) & countUpdate,

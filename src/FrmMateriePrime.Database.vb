@@ -14,7 +14,8 @@ Partial Public Class FrmMateriePrime
     '   COSTANTI: UNITÀ DI MISURA
     ' =========================================================================
 
-    Private ReadOnly unitaMisura As String()   ' valori predefiniti della colonna unità di misura
+    ' The usages named by the column groups of CreaColonnePerUtilizzo, then abC, which shows every group.
+    Private ReadOnly unitaMisura As String() = {ccm.u, ccm.x, ccm.abb, ccm.aS, ccm.bD, ccm.BV, ccm.aI, ccm.al, ccm.sm, ccm.abC}   ' valori predefiniti della colonna unità di misura
 
     ' =========================================================================
     '   GRAFICO COSTI: SERIE PER MATERIA E PERIODO
@@ -71,54 +72,56 @@ Partial Public Class FrmMateriePrime
         AutoScroll = True
         WindowState = FormWindowState.Maximized
         ' ── Stili bottoni base ──────────────────────
-        StileApp.StileBottone(BGestisciScorte, TipoBottone.Primario)
+        StileApp.StileBottone(btnXFornAggiungiAFornitori, TipoBottone.Primario)
         StileApp.StileBottone(BSalvaNota, TipoBottone.Secondario)
         StileApp.StileBottone(BApriScheda, TipoBottone.Secondario)
-        StileApp.StileBottone(BElimina, TipoBottone.Pericolo)
+        StileApp.StileBottone(BtnEliminaMP, TipoBottone.Pericolo)
         StileApp.StileBottone(BResetFiltri, TipoBottone.Secondario)
         StileApp.StileBottone(BCerca, TipoBottone.Secondario)
-        StileApp.StileBottone(BImportaFogli, TipoBottone.Secondario)
-        StileApp.StileBottone(BEsportaXLS, TipoBottone.Primario)
+        StileApp.StileBottone(btnXFornSalva, TipoBottone.Secondario)
+        StileApp.StileBottone(btnXFornNuovo, TipoBottone.Primario)
         ' ── Placeholder ricerca ──────────────────────
-        TB_Ricerca.PlaceholderText = Traduzioni.Trad(ccm.aDt)
+        txtXFornInserisciNota.AccessibleDescription = Traduzioni.Trad(ccm.aDt)
 
         ' ── Header Card ─────────────────────────────
-        StileApp.CreaCard(Me, New Control() {GB_Foto, TB_Ricerca}) ' sticky top
-        StileApp.CreaCard(Me, New Control() {BApriScheda, BGestisciScorte, BElimina, BSalvaNota, BResetFiltri}) ' sticky bottom: azioni
+        StileApp.CreaCard(Me, New Control() {pnlSpacer, txtXFornInserisciNota}) ' sticky top
+        StileApp.CreaCard(Me, New Control() {BApriScheda, btnXFornAggiungiAFornitori, BtnEliminaMP, BSalvaNota, BResetFiltri}) ' sticky bottom: azioni
 
-        MC_GB_01.Text = Traduzioni.Trad(ccm.aDU)
+        tpCartella.Text = Traduzioni.Trad(ccm.aDU)
 
-        RL_Ricerca.Text = Traduzioni.Trad(ccm.aDu)
-        RL_Prodotti.Text = Traduzioni.Trad(ccm.aDV)
-        RL_Fornitori.Text = Traduzioni.Trad(ccm.SX)
-        MC_GB_02.Text = Traduzioni.Trad(ccm.aDv)
+        Label10.Text = Traduzioni.Trad(ccm.aDu)
+        lbl_Utilizzo.Text = Traduzioni.Trad(ccm.aDV)
+        lbl_Link.Text = Traduzioni.Trad(ccm.SX)
+        tpNote.Text = Traduzioni.Trad(ccm.aDv)
         ' ── Intestazioni colonne DataGridView ──────
 
-        ColCodice.HeaderText = Traduzioni.Trad(ccm.sb)
-        ColNome.HeaderText = Traduzioni.Trad(ccm.sC)
-        ColRiferimento.HeaderText = ccm.qF
-        ColPrezzo.HeaderText = Traduzioni.Trad(ccm.aDW) & ccm.ez & Moneta.Simbolo & ccm.bH
-        ColGiacenza.HeaderText = Traduzioni.Trad(ccm.aDw)
+        colUsoCodice.HeaderText = Traduzioni.Trad(ccm.sb)
+        colUsoFormula.HeaderText = Traduzioni.Trad(ccm.sC)
+        colCostoKg.HeaderText = ccm.qF
+        colPrincipale.HeaderText = Traduzioni.Trad(ccm.aDW) & ccm.ez & Moneta.Simbolo & ccm.bH
+        colUltimoAggiornamento.HeaderText = Traduzioni.Trad(ccm.aDw)
 
-        GB_Info_Prodotto.Text = Traduzioni.Trad(ccm.aDX)
-        GB_Foto.Text = Traduzioni.Trad(ccm.aDx)
+        pnlBottm.Text = Traduzioni.Trad(ccm.aDX)
+        pnlSpacer.Text = Traduzioni.Trad(ccm.aDx)
 
         ' ── Testo bottoni principali ────────────────
-        BGestisciScorte.Text = Traduzioni.Trad(ccm.aDY)
-        BElimina.Text = Traduzioni.Trad(ccm.WT)
+        btnXFornAggiungiAFornitori.Text = Traduzioni.Trad(ccm.aDY)
+        BtnEliminaMP.Text = Traduzioni.Trad(ccm.WT)
         BApriScheda.Text = Traduzioni.Trad(ccm.aDy)
         BSalvaNota.Text = Traduzioni.Trad(ccm.aDZ)
         BCerca.Text = Traduzioni.Trad(ccm.aDz)
-        BImportaFogli.Text = Traduzioni.Trad(ccm.adA)
+        btnXFornSalva.Text = Traduzioni.Trad(ccm.adA)
         BResetFiltri.Text = Traduzioni.Trad(ccm.ada)
 
-        ay()
-        Bc()
-        aV()
-        aq()
+        ImpostaTabFile()
+        ImpostaTabAlternative()
+        AssegnaTestiUI()
+        PreparaTabSchedaSicurezza()
+        ControllaPermessiCronologiaCosti()
 
         ' Carica i dati subito; vengono caricati anche i fornitori per la colonna Fornitore principale
         CaricaMaterie(MateriaIDToLoad)
+        _formInizializzata = True
     End Sub
 
     ' =========================================================================
@@ -129,14 +132,14 @@ Partial Public Class FrmMateriePrime
         ' No prompt without edit rights or during a Windows shutdown, so nothing is saved in those
         ' cases.
         If Not puoModificare OrElse e.CloseReason = CloseReason.WindowsShutDown Then Return
-        If Not (Bk() OrElse HaModifichePendenti()) Then Return
+        If Not (ControllaRigheModificatePresenti() OrElse SchedaConModifiche()) Then Return
         Dim ris As DialogResult = MessageBox.Show(Traduzioni.Trad(ccm.adB), Traduzioni.Trad(ccm.adb), MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
         If ris = DialogResult.Cancel Then
             e.Cancel = True
         ElseIf ris = DialogResult.Yes Then
             ' AndAlso means Bl runs only when Bb returns True; if either returns False the form
             ' stays open.
-            If Not (Bb() AndAlso Bl()) Then e.Cancel = True
+            If Not (SalvaModificheMateriePrimeSuDB() AndAlso SalvaSchedaSicurezza()) Then e.Cancel = True
         End If
     End Sub
 
@@ -153,10 +156,10 @@ Partial Public Class FrmMateriePrime
         End If
         puoModificare = Permessi.HaPermesso(ccm.bJ, Permessi.AzionePermesso.Modifica)
         puoEliminare = Permessi.HaPermesso(ccm.bJ, Permessi.AzionePermesso.Eliminazione)
-        BGestisciScorte.Enabled = puoModificare
+        btnXFornAggiungiAFornitori.Enabled = puoModificare
         BSalvaNota.Enabled = puoModificare
-        BImportaFogli.Enabled = puoModificare
-        BElimina.Enabled = puoEliminare
+        btnXFornSalva.Enabled = puoModificare
+        BtnEliminaMP.Enabled = puoEliminare
         BApriScheda.Enabled = True
         BResetFiltri.Enabled = True
         Return True
@@ -167,7 +170,7 @@ Partial Public Class FrmMateriePrime
     ' =========================================================================
 
     Private Function ApriConnessione() As SqliteConnection
-        Dim conn As New SqliteConnection(AppConnessione.Stringa)
+        Dim conn As New SqliteConnection(Global.A.DatabaseInit.ConnectionString)
         conn.Open()
         ' Every connection runs this command before it is returned; the caller owns the connection
         ' and must dispose it.
@@ -189,7 +192,7 @@ Partial Public Class FrmMateriePrime
             ' If the query fails, the previous table and grid stay as they were; a failure after
             ' this line leaves the new table assigned.
             dtMaterie = dt
-            aW()
+            CaricaFiltroUtilizzo()
 
             ' ──  Carica dati sul grid ─────────────
             caricamentoInCorso = True      ' blocca SelectionChanged durante il binding
@@ -197,12 +200,12 @@ Partial Public Class FrmMateriePrime
                 ' Unbinding and clearing the columns lets the binding generate plain columns
                 ' again; without it the combo columns from the previous load would still be there
                 ' when they are replaced.
-                dMateriePrime.DataSource = Nothing
-                dMateriePrime.Columns.Clear()
-                dMateriePrime.DataSource = dtMaterie
+                dgvMateriePrime.DataSource = Nothing
+                dgvMateriePrime.Columns.Clear()
+                dgvMateriePrime.DataSource = dtMaterie
 
                 ConfiguraGriglia()   ' configura e formatta le colonne create
-                ApplicaFiltri()
+                ApplicaFiltroRicerca()
             Finally
                 ' Reset in Finally so a configuration error cannot leave SelectionChanged
                 ' permanently ignored.
@@ -228,7 +231,7 @@ Partial Public Class FrmMateriePrime
 
     Private Sub ConfiguraGriglia()
         ' ── Impostazioni di visualizzazione dati ─────────────────────────────────
-        With dMateriePrime
+        With dgvMateriePrime
             ' Without edit rights the whole grid is read-only.
             .ReadOnly = Not puoModificare
             .MultiSelect = False
@@ -242,7 +245,7 @@ Partial Public Class FrmMateriePrime
             .ScrollBars = ScrollBars.Both
         End With
 
-        With dMateriePrime.Columns
+        With dgvMateriePrime.Columns
             ' ── Nascondi e blocca colonne non necessarie ─────────────────────
             If .Contains(ccm.mq) Then
                 .Item(ccm.mq).Visible = False
@@ -268,14 +271,14 @@ Partial Public Class FrmMateriePrime
         CreaColonnaUnitaMisura() ' ComboBox: Unità di Misura
         CreaColonnaFornitore()
         ConfiguraColonneExtra()
-        [as]()
+        AggiungiColonnaSchedaRegistrata()
         ' Runs after the combo columns are created so these captions apply to the final column
         ' set.
         ImpostaIntestazioni()
 
         ' Freezing a column also freezes every column to its left.
-        If dMateriePrime.Columns.Contains(ccm.mS) Then dMateriePrime.Columns(ccm.mS).Frozen = True
-        ax()
+        If dgvMateriePrime.Columns.Contains(ccm.mS) Then dgvMateriePrime.Columns(ccm.mS).Frozen = True
+        AggiornaColonneVisibili()
     End Sub
 
     ' =========================================================================
@@ -287,7 +290,7 @@ Partial Public Class FrmMateriePrime
     ' Sostituisce la colonna unità di misura con una ComboBox popolata dalla lista fissa.
     ' Il bind è tramite DataPropertyName.
     Private Sub CreaColonnaUnitaMisura()
-        If Not dMateriePrime.Columns.Contains(ccm.Qu) Then Return
+        If Not dgvMateriePrime.Columns.Contains(ccm.Qu) Then Return
 
         ' Copied so the values added below never change unitaMisura between loads.
         Dim valori As New List(Of String)(unitaMisura)
@@ -311,14 +314,14 @@ Partial Public Class FrmMateriePrime
 
         ' The replacement goes back at the same index so the column order stays as the binding
         ' created it.
-        Dim idx = dMateriePrime.Columns(ccm.Qu).Index
-        dMateriePrime.Columns.Remove(ccm.Qu)
-        dMateriePrime.Columns.Insert(idx, newCol)
+        Dim idx = dgvMateriePrime.Columns(ccm.Qu).Index
+        dgvMateriePrime.Columns.Remove(ccm.Qu)
+        dgvMateriePrime.Columns.Insert(idx, newCol)
     End Sub
 
     ' Sostituisce la colonna Fornitore con una ComboBox popolata dai fornitori attivi.
     Private Sub CreaColonnaFornitore()
-        If Not dMateriePrime.Columns.Contains(ccm.mA) Then Return
+        If Not dgvMateriePrime.Columns.Contains(ccm.mA) Then Return
 
         Dim valori As List(Of String) = Fornitori.NomiFornitoriAttivi()
         ' Inserted at position 0 when absent, so this value is always selectable and listed first.
@@ -340,9 +343,9 @@ Partial Public Class FrmMateriePrime
             .Width = 170
         }
         newCol.Items.AddRange(valori.Cast(Of Object).ToArray())
-        Dim idx = dMateriePrime.Columns(ccm.mA).Index
-        dMateriePrime.Columns.Remove(ccm.mA)
-        dMateriePrime.Columns.Insert(idx, newCol)
+        Dim idx = dgvMateriePrime.Columns(ccm.mA).Index
+        dgvMateriePrime.Columns.Remove(ccm.mA)
+        dgvMateriePrime.Columns.Insert(idx, newCol)
     End Sub
 
     Private Sub ImpostaIntestazioni()
@@ -356,7 +359,7 @@ Partial Public Class FrmMateriePrime
         Dim c8 = Color.FromArgb(255, 235, 200)   ' pesca chiaro
 
         ' Without this the header BackColor set below is ignored by the visual styles renderer.
-        dMateriePrime.EnableHeadersVisualStyles = False
+        dgvMateriePrime.EnableHeadersVisualStyles = False
         For Each cc In {(ccm.mr, Traduzioni.Trad(ccm.sb), Color.Empty),
                         (ccm.mS, Traduzioni.Trad(ccm.sC), Color.Empty),
                         (ccm.Rd, Traduzioni.Trad(ccm.sD), Color.Empty),
@@ -392,8 +395,8 @@ Partial Public Class FrmMateriePrime
                         (ccm.abD, Traduzioni.Trad(ccm.adS), c8),
                         (ccm.mR, Traduzioni.Trad(ccm.ads), Color.Empty)
                        }
-            If dMateriePrime.Columns.Contains(cc.Item1) Then
-                Dim col = dMateriePrime.Columns(cc.Item1)
+            If dgvMateriePrime.Columns.Contains(cc.Item1) Then
+                Dim col = dgvMateriePrime.Columns(cc.Item1)
                 col.HeaderText = cc.Item2
                 ' Color.Empty leaves the default header colour.
                 If Not cc.Item3.IsEmpty Then col.HeaderCell.Style.BackColor = cc.Item3
@@ -406,8 +409,8 @@ Partial Public Class FrmMateriePrime
     '   Converte la stringa inserita dall'utente nel valore nativo della colonna.
     ' =========================================================================
 
-    Private Sub dMateriePrime_CellParsing(sender As Object, e As DataGridViewCellParsingEventArgs)
-        Dim propName As String = dMateriePrime.Columns(e.ColumnIndex).DataPropertyName
+    Private Sub dMateriePrime_CellParsing(sender As Object, e As DataGridViewCellParsingEventArgs) Handles dgvMateriePrime.CellParsing
+        Dim propName As String = dgvMateriePrime.Columns(e.ColumnIndex).DataPropertyName
         If propName = ccm.Bv OrElse Not dtMaterie.Columns.Contains(propName) Then Return
         ' Solo colonne numeriche (Double o Long)
         Dim colType As Type = dtMaterie.Columns(propName).DataType
@@ -432,12 +435,12 @@ Partial Public Class FrmMateriePrime
         End If
     End Sub
 
-    Private Sub dMateriePrime_DataError(sender As Object, e As DataGridViewDataErrorEventArgs)
+    Private Sub dMateriePrime_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles dgvMateriePrime.DataError
         ' Turning off the exception suppresses the grid's default error dialog; only parsing and
         ' commit errors show a message, and Cancel keeps the cell in edit.
         e.ThrowException = False
         If (e.Context And (DataGridViewDataErrorContexts.Parsing Or DataGridViewDataErrorContexts.Commit)) <> 0 Then
-            Dim headerText = dMateriePrime.Columns(e.ColumnIndex).HeaderText
+            Dim headerText = dgvMateriePrime.Columns(e.ColumnIndex).HeaderText
             MessageBox.Show(Traduzioni.Trad(ccm.adT) & headerText & Traduzioni.Trad(ccm.adt), Traduzioni.Trad(ccm.adb), MessageBoxButtons.OK, MessageBoxIcon.Warning)
             e.Cancel = True
         End If
@@ -445,13 +448,13 @@ Partial Public Class FrmMateriePrime
 
     ' Committa il valore corrente della cella al DataSource quando la ComboBox cambia
     ' (senza questo, il binding non si aggiorna fino al cambio riga).
-    Private Sub dMateriePrime_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs)
+    Private Sub dMateriePrime_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles dgvMateriePrime.CurrentCellDirtyStateChanged
         ' Combo and check cells are committed as soon as they change, so the bound row holds the
         ' new value before the current row changes.
-        If dMateriePrime.IsCurrentCellDirty AndAlso
-           (TypeOf dMateriePrime.CurrentCell Is DataGridViewComboBoxCell OrElse
-            TypeOf dMateriePrime.CurrentCell Is DataGridViewCheckBoxCell) Then
-            dMateriePrime.CommitEdit(DataGridViewDataErrorContexts.Commit)
+        If dgvMateriePrime.IsCurrentCellDirty AndAlso
+           (TypeOf dgvMateriePrime.CurrentCell Is DataGridViewComboBoxCell OrElse
+            TypeOf dgvMateriePrime.CurrentCell Is DataGridViewCheckBoxCell) Then
+            dgvMateriePrime.CommitEdit(DataGridViewDataErrorContexts.Commit)
         End If
     End Sub
 
@@ -483,16 +486,16 @@ Partial Public Class FrmMateriePrime
     ' =========================================================================
 
 
-    Private Sub BEsportaXLS_Click(sender As Object, e As EventArgs)
-        ConcludiModificaGriglia()
+    Private Sub BEsportaXLS_Click(sender As Object, e As EventArgs) Handles btnXFornNuovo.Click
+        ForzaChiusuraEdit()
         Using fEsp As New FrmEsportaMaterie(IdSelezionato()) : fEsp.ShowDialog(Me) : End Using
     End Sub
 
     ' Importa Foglio Excel: apre FrmImportaMaterie e,
     ' se l'importazione è avvenuta, ricarica i dati
-    Private Sub BImportaFogli_Click(sender As Object, e As EventArgs)
+    Private Sub BImportaFogli_Click(sender As Object, e As EventArgs) Handles btnXFornSalva.Click
         If Not puoModificare Then Return
-        ConcludiModificaGriglia()
+        ForzaChiusuraEdit()
         Using fImp As New FrmImportaMaterie()
             fImp.ShowDialog(Me)
             ' The ID is read before the reload so the same material stays selected.
@@ -505,8 +508,8 @@ Partial Public Class FrmMateriePrime
     ' =========================================================================
     ' ── Restituisce l'oggetto DataRowView selezionata in griglia (o Nothing). ─────
     Private Function RigaSelezionata() As DataRowView
-        If dMateriePrime.CurrentRow Is Nothing Then Return Nothing
-        Return TryCast(dMateriePrime.CurrentRow.DataBoundItem, DataRowView)
+        If dgvMateriePrime.CurrentRow Is Nothing Then Return Nothing
+        Return TryCast(dgvMateriePrime.CurrentRow.DataBoundItem, DataRowView)
     End Function
 
     ' ── Restituisce l'Id della DataRowView selezionata in griglia (o 0). ─────────────
@@ -522,15 +525,15 @@ Partial Public Class FrmMateriePrime
 
     ' ── Seleziona una riga e ne imposta la cella corrente
     Private Sub SelezionaRiga(row As DataGridViewRow)
-        dMateriePrime.ClearSelection()
+        dgvMateriePrime.ClearSelection()
         row.Selected = True
-        If dMateriePrime.Columns.Contains(ccm.mr) Then
+        If dgvMateriePrime.Columns.Contains(ccm.mr) Then
             ' Setting Selected alone does not move CurrentRow, which RigaSelezionata reads, so the
             ' current cell is moved as well.
-            dMateriePrime.CurrentCell = row.Cells(ccm.mr)
+            dgvMateriePrime.CurrentCell = row.Cells(ccm.mr)
             Return
         End If
-        If row.Cells.Count > 0 Then dMateriePrime.CurrentCell = row.Cells(0)
+        If row.Cells.Count > 0 Then dgvMateriePrime.CurrentCell = row.Cells(0)
     End Sub
 
     ' ── Se id > 0 seleziona quella Id nella griglia; se <= 0 non fa nulla.
@@ -538,7 +541,7 @@ Partial Public Class FrmMateriePrime
     Private Function SelezionaId(id As Integer) As Boolean
         ' IDs of 0 or less mean no request; the first matching grid row wins.
         If id <= 0 Then Return False
-        For Each row As DataGridViewRow In dMateriePrime.Rows
+        For Each row As DataGridViewRow In dgvMateriePrime.Rows
             Dim drv = TryCast(row.DataBoundItem, DataRowView)
             If drv Is Nothing Then Continue For
             Dim val = drv(ccm.mq)
@@ -550,13 +553,13 @@ Partial Public Class FrmMateriePrime
 
     ' ── Cerca la riga che corrisponde alla DataRow e la seleziona (per identità).
     Private Function SelezionaDataRow(dr As DataRow) As Boolean
-        For Each row As DataGridViewRow In dMateriePrime.Rows
+        For Each row As DataGridViewRow In dgvMateriePrime.Rows
             Dim drv = TryCast(row.DataBoundItem, DataRowView)
             If drv Is Nothing Then Continue For
             ' Matching by reference finds a row even when it has no ID.
             If Object.ReferenceEquals(drv.Row, dr) Then
                 SelezionaRiga(row)
-                If row.Index >= 0 Then dMateriePrime.FirstDisplayedScrollingRowIndex = row.Index
+                If row.Index >= 0 Then dgvMateriePrime.FirstDisplayedScrollingRowIndex = row.Index
                 Return True
             End If
         Next
@@ -564,23 +567,23 @@ Partial Public Class FrmMateriePrime
     End Function
 
     Private Sub SelezionaPrimaRiga()
-        If dMateriePrime.Rows.Count = 0 Then Return
-        SelezionaRiga(dMateriePrime.Rows(0))
+        If dgvMateriePrime.Rows.Count = 0 Then Return
+        SelezionaRiga(dgvMateriePrime.Rows(0))
     End Sub
 
     Private Sub SelezionaIndice(idx As Integer)
-        If dMateriePrime.Rows.Count = 0 Then Return
+        If dgvMateriePrime.Rows.Count = 0 Then Return
         ' The index is clamped to the existing rows, for example 10 with 4 rows selects row 3 and
         ' -1 selects row 0.
-        idx = Math.Max(0, Math.Min(idx, dMateriePrime.Rows.Count - 1))
-        SelezionaRiga(dMateriePrime.Rows(idx))
+        idx = Math.Max(0, Math.Min(idx, dgvMateriePrime.Rows.Count - 1))
+        SelezionaRiga(dgvMateriePrime.Rows(idx))
     End Sub
 
     ' =========================================================================
     '   SELEZIONE RIGA: aggiorna scheda dettaglio e messaggi contestuali
     ' =========================================================================
 
-    Private Sub dMateriePrime_SelectionChanged(sender As Object, e As EventArgs)
+    Private Sub dMateriePrime_SelectionChanged(sender As Object, e As EventArgs) Handles dgvMateriePrime.SelectionChanged
         ' Selection changes while the grid is being rebound are ignored.
         If caricamentoInCorso Then Return
         AggiornaScheda()
@@ -588,11 +591,12 @@ Partial Public Class FrmMateriePrime
 
     Private Sub AggiornaScheda()
         CaricaNote()
-        BJ()
-        az()
-        at()
-        BD()
-        aR()
+        CaricaMateriePrime()
+        CaricaPrezzi()
+        CaricaFile()
+        CaricaCronologiaCosti()
+        ApplicaModificheSchedaSicurezza()
+        CaricaAlternative()
     End Sub
 
     ' =========================================================================
@@ -601,30 +605,138 @@ Partial Public Class FrmMateriePrime
 
     ' Copia le note dalla DataRowView selezionata nel campo pannello (solo al cambio riga).
     Private Sub CaricaNote()
-        ' Clearing and filling TB_Log raises TextChanged; the flag stops those events from writing
+        ' Clearing and filling rtbNote raises TextChanged; the flag stops those events from writing
         ' back into the row.
         syncInCorso = True
         Try
-            TB_Log.Clear()
+            rtbNote.Clear()
             Dim drv = RigaSelezionata()
             ' The notes box is editable only with edit rights and a selected row.
-            TB_Log.ReadOnly = Not puoModificare OrElse drv Is Nothing
+            rtbNote.ReadOnly = Not puoModificare OrElse drv Is Nothing
             If drv Is Nothing OrElse Not dtMaterie.Columns.Contains(ccm.add) Then Return
-            TB_Log.Text = Convert.ToString(drv(ccm.add))
+            rtbNote.Text = Convert.ToString(drv(ccm.add))
         Finally
             syncInCorso = False
         End Try
     End Sub
 
     ' Scrive le note direttamente nella DataRowView selezionata.
-    Private Sub TB_Log_TextChanged(sender As Object, e As EventArgs)
+    Private Sub TB_Log_TextChanged(sender As Object, e As EventArgs) Handles rtbNote.TextChanged
         If syncInCorso OrElse Not puoModificare Then Return
         Dim drv = RigaSelezionata()
         If drv Is Nothing OrElse Not dtMaterie.Columns.Contains(ccm.add) Then Return
         ' Skipping identical text avoids assigning the field, and so marking the row changed, when
         ' nothing differs.
-        If Convert.ToString(drv(ccm.add)) = TB_Log.Text Then Return
-        drv(ccm.add) = TB_Log.Text
+        If Convert.ToString(drv(ccm.add)) = rtbNote.Text Then Return
+        drv(ccm.add) = rtbNote.Text
+    End Sub
+
+    ' =========================================================================
+    '   REGISTRO ATTIVITÀ, PULSANTI E COLONNE EXTRA
+    ' =========================================================================
+
+    ''' <summary>
+    ''' Writes one activity-log row for a raw material, on the caller's connection and transaction,
+    ''' so it commits or rolls back with the change it records. The area is the raw-materials module
+    ''' key, as the demo data logs these actions.
+    ''' </summary>
+    Private Sub RegistraAzione(conn As SqliteConnection, trans As SqliteTransaction, azione As String, idMateria As Integer, dettaglio As String)
+        Using cmd As New SqliteCommand(ccm.bM, conn, trans)
+            cmd.Parameters.AddWithValue(ccm.bm, Global.A.DatabaseInit.Adesso())
+            cmd.Parameters.AddWithValue(ccm.bN, azione)
+            cmd.Parameters.AddWithValue(ccm.bn, ccm.bJ)
+            cmd.Parameters.AddWithValue(ccm.bO, idMateria)
+            cmd.Parameters.AddWithValue(ccm.bo, dettaglio)
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    ' After a filter change the current row may be hidden: the first visible row is selected.
+    Private Sub AggiornaSelezioneDopoFiltro()
+        If RigaSelezionata() Is Nothing Then SelezionaPrimaRiga()
+    End Sub
+
+    ' Enables the material buttons by permission; those acting on a material also need a row.
+    Private Sub AggiornaStatoPulsanti()
+        Dim righe As Boolean = dgvMateriePrime.Rows.Count > 0
+        BtnNuovaMP.Enabled = puoModificare
+        BtnSalvaMP.Enabled = puoModificare
+        BtnEliminaMP.Enabled = puoEliminare AndAlso righe
+        btnXFornAggiungiAFornitori.Enabled = puoModificare AndAlso righe
+        btnXFornStampaUso.Enabled = puoModificare AndAlso righe
+        btnXFornApriArticolo.Enabled = puoModificare AndAlso righe
+    End Sub
+
+    ' Numeric columns created by the binding are right-aligned, as the cost column is.
+    Private Sub ConfiguraColonneExtra()
+        For Each col As DataGridViewColumn In dgvMateriePrime.Columns
+            If col.DataPropertyName = ccm.Bv OrElse Not dtMaterie.Columns.Contains(col.DataPropertyName) Then Continue For
+            Dim tipo As Type = dtMaterie.Columns(col.DataPropertyName).DataType
+            If tipo Is GetType(Double) OrElse tipo Is GetType(Long) Then col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+        Next
+    End Sub
+
+    ' =========================================================================
+    '   PULSANTI: ELIMINA, SCORTE, SCHEDA, FILTRI
+    ' =========================================================================
+
+    ''' <summary>
+    ''' Deletes the selected material after confirmation. A row never saved is only dropped from
+    ''' the table; a material still used by a formula is not deleted. The delete and its log row
+    ''' share one transaction.
+    ''' </summary>
+    Private Sub EliminaMateria(sender As Object, e As EventArgs) Handles BtnEliminaMP.Click
+        If Not puoEliminare Then Return
+        ForzaChiusuraEdit()
+        Dim drv = RigaSelezionata()
+        If drv Is Nothing Then Return
+        Dim idMateria As Integer = IdSelezionato()
+        If idMateria <= 0 Then
+            drv.Row.Delete()
+            AggiornaStatoPulsanti()
+            Return
+        End If
+        Dim descrizione As String = Convert.ToString(drv(ccm.mr)) & ccm.bK & Convert.ToString(drv(ccm.mS))
+        Try
+            Dim formule As Integer = FormuleConMateria(idMateria).Count
+            If formule > 0 Then
+                MessageBox.Show(Traduzioni.Trad("Materia prima usata in formule: ") & formule.ToString(), BtnEliminaMP.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Return
+            End If
+            If MessageBox.Show(Traduzioni.Trad("Eliminare la materia prima ") & descrizione & "?", BtnEliminaMP.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Return
+            Using conn = ApriConnessione()
+                Using trans = conn.BeginTransaction()
+                    Using cmd As New SqliteCommand("DELETE FROM " & NomeTabellaAnagraficaMateriePrime & " WHERE " & ccm.mq & " = @id", conn, trans)
+                        cmd.Parameters.AddWithValue("@id", idMateria)
+                        cmd.ExecuteNonQuery()
+                    End Using
+                    RegistraAzione(conn, trans, ccm.qQ, idMateria, descrizione)
+                    trans.Commit()
+                End Using
+            End Using
+            CaricaMaterie(0)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Traduzioni.Trad(ccm.adD), MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    ' Opens the warehouse on the selected material.
+    Private Sub BGestisciScorte_Click(sender As Object, e As EventArgs) Handles btnXFornAggiungiAFornitori.Click
+        Dim idMateria As Integer = IdSelezionato()
+        If idMateria <= 0 Then Return
+        Using magazzino As New FrmMagazzino()
+            magazzino.MateriaIniziale = idMateria
+            magazzino.ShowDialog(Me)
+        End Using
+    End Sub
+
+    ' Shows the safety data sheet of the selected material.
+    Private Sub BApriScheda_Click(sender As Object, e As EventArgs) Handles BApriScheda.Click
+        TabControl1.SelectedTab = tpFornitori
+    End Sub
+
+    Private Sub BResetFiltri_Click(sender As Object, e As EventArgs) Handles BResetFiltri.Click
+        AzzeraFiltri()
     End Sub
 
 End Class

@@ -2,7 +2,7 @@ Partial Class FrmMateriePrime
     Inherits System.Windows.Forms.Form
 
     <System.Diagnostics.DebuggerStepThrough()>
-    Private Sub InitializeComponent() Handles Me.FormClosing
+    Private Sub InitializeComponent()
         Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle3 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
@@ -25,14 +25,19 @@ Partial Class FrmMateriePrime
         Dim DataGridViewCellStyle20 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle21 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle22 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle23 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle24 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle25 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle26 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle27 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Me.dgvMateriePrime = New System.Windows.Forms.DataGridView()
         Me.BtnNuovaMP = New System.Windows.Forms.Button()
         Me.BtnSalvaMP = New System.Windows.Forms.Button()
         Me.BtnEliminaMP = New System.Windows.Forms.Button()
         Me.dgvFornitori = New System.Windows.Forms.DataGridView()
         Me.colForXMPId = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        Me.colFornitore = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        Me.colCodiceFornitore = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.colUsoCodice = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.colUsoFormula = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.colCostoKg = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.colPrincipale = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.colUltimoAggiornamento = New System.Windows.Forms.DataGridViewTextBoxColumn()
@@ -106,6 +111,28 @@ Partial Class FrmMateriePrime
         Me.lblDipartimento = New System.Windows.Forms.Label()
         Me.lblDipartimentoSottotitolo = New System.Windows.Forms.Label()
         Me.pnlTop = New System.Windows.Forms.Panel()
+        Me.TabPage7 = New System.Windows.Forms.TabPage()
+        Me.lblPrezziTitolo = New System.Windows.Forms.Label()
+        Me.lblPrezziInfo = New System.Windows.Forms.Label()
+        Me.dgvPricings = New System.Windows.Forms.DataGridView()
+        Me.colPrezzoId = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.colFornitore = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.colCodiceFornitore = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.colUnita = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.colDataAgg = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.colCosto = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.colVariazione = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.colAttivo = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.btnAggiungiPrezzo = New System.Windows.Forms.Button()
+        Me.btnEliminaPrezzo = New System.Windows.Forms.Button()
+        Me.btnImpostaAttivo = New System.Windows.Forms.Button()
+        Me.lblPrezziStato = New System.Windows.Forms.Label()
+        Me.txt_riepilogoCosti = New System.Windows.Forms.TextBox()
+        Me.BSalvaNota = New System.Windows.Forms.Button()
+        Me.BApriScheda = New System.Windows.Forms.Button()
+        Me.BResetFiltri = New System.Windows.Forms.Button()
+        Me.BCerca = New System.Windows.Forms.Button()
+        Me.lblLicenza = New System.Windows.Forms.Label()
         CType(Me.dgvMateriePrime, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.dgvFornitori, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.TabControl1.SuspendLayout()
@@ -120,6 +147,8 @@ Partial Class FrmMateriePrime
         CType(Me.dgvStorico, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tpUso.SuspendLayout()
         CType(Me.dgvUso, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.TabPage7.SuspendLayout()
+        CType(Me.dgvPricings, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.picXFornImg1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.picXFornImg1.SuspendLayout()
         Me.pnlTop.SuspendLayout()
@@ -239,7 +268,7 @@ Partial Class FrmMateriePrime
         DataGridViewCellStyle8.SelectionForeColor = System.Drawing.Color.FromArgb(CType(CType(25, Byte), Integer), CType(CType(65, Byte), Integer), CType(CType(105, Byte), Integer))
         Me.dgvFornitori.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle8
         Me.dgvFornitori.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.dgvFornitori.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colForXMPId, Me.colFornitore, Me.colCodiceFornitore, Me.colCostoKg, Me.colPrincipale, Me.colUltimoAggiornamento})
+        Me.dgvFornitori.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colForXMPId, Me.colUsoCodice, Me.colUsoFormula, Me.colCostoKg, Me.colPrincipale, Me.colUltimoAggiornamento})
         DataGridViewCellStyle9.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle9.BackColor = System.Drawing.SystemColors.Window
         DataGridViewCellStyle9.Font = New System.Drawing.Font(caa.ccm.Ms(), 9.0!)
@@ -270,23 +299,23 @@ Partial Class FrmMateriePrime
         Me.colForXMPId.ReadOnly = True
         Me.colForXMPId.Visible = False
         '
-        'colFornitore
+        'colUsoCodice
         '
-        Me.colFornitore.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.AllCells
-        Me.colFornitore.HeaderText = caa.ccm.mr()
-        Me.colFornitore.MinimumWidth = 6
-        Me.colFornitore.Name = caa.ccm.abG()
-        Me.colFornitore.ReadOnly = True
-        Me.colFornitore.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
+        Me.colUsoCodice.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.AllCells
+        Me.colUsoCodice.HeaderText = caa.ccm.mr()
+        Me.colUsoCodice.MinimumWidth = 6
+        Me.colUsoCodice.Name = caa.ccm.abG()
+        Me.colUsoCodice.ReadOnly = True
+        Me.colUsoCodice.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         '
-        'colCodiceFornitore
+        'colUsoFormula
         '
-        Me.colCodiceFornitore.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.Fill
-        Me.colCodiceFornitore.HeaderText = caa.ccm.mS()
-        Me.colCodiceFornitore.MinimumWidth = 6
-        Me.colCodiceFornitore.Name = caa.ccm.abg()
-        Me.colCodiceFornitore.ReadOnly = True
-        Me.colCodiceFornitore.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
+        Me.colUsoFormula.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.Fill
+        Me.colUsoFormula.HeaderText = caa.ccm.mS()
+        Me.colUsoFormula.MinimumWidth = 6
+        Me.colUsoFormula.Name = caa.ccm.abg()
+        Me.colUsoFormula.ReadOnly = True
+        Me.colUsoFormula.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable
         '
         'colCostoKg
         '
@@ -349,6 +378,7 @@ Partial Class FrmMateriePrime
         Me.TabControl1.Controls.Add(Me.tpImmagini)
         Me.TabControl1.Controls.Add(Me.tpStatistiche)
         Me.TabControl1.Controls.Add(Me.tpUso)
+        Me.TabControl1.Controls.Add(Me.TabPage7)
         Me.TabControl1.Location = New System.Drawing.Point(12, 144)
         Me.TabControl1.Name = caa.ccm.oZ()
         Me.TabControl1.SelectedIndex = 0
@@ -521,7 +551,7 @@ Partial Class FrmMateriePrime
         Me.txtXFornCerca.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.txtXFornCerca.Location = New System.Drawing.Point(384, 34)
         Me.txtXFornCerca.Name = caa.ccm.abp()
-        Me.txtXFornCerca.PlaceholderText = caa.ccm.abQ()
+        Me.txtXFornCerca.AccessibleDescription = caa.ccm.abQ()
         Me.txtXFornCerca.Size = New System.Drawing.Size(340, 27)
         Me.txtXFornCerca.TabIndex = 9
         '
@@ -744,6 +774,7 @@ Partial Class FrmMateriePrime
         'tpStatistiche
         '
         Me.tpStatistiche.BackColor = System.Drawing.Color.White
+        Me.tpStatistiche.Controls.Add(Me.txt_riepilogoCosti)
         Me.tpStatistiche.Controls.Add(Me.GraficoCosti1)
         Me.tpStatistiche.Controls.Add(Me.lblXFornGrafico)
         Me.tpStatistiche.Controls.Add(Me.lblXFornNessunoStorico)
@@ -859,14 +890,14 @@ Partial Class FrmMateriePrime
         '
         'lblXFornGrafico
         '
-        Me.lblXFornGrafico.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.lblXFornGrafico.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.lblXFornGrafico.ForeColor = System.Drawing.Color.FromArgb(CType(CType(100, Byte), Integer), CType(CType(110, Byte), Integer), CType(CType(125, Byte), Integer))
-        Me.lblXFornGrafico.Location = New System.Drawing.Point(560, 14)
+        Me.lblXFornGrafico.Location = New System.Drawing.Point(414, 484)
         Me.lblXFornGrafico.Name = caa.ccm.aCD()
-        Me.lblXFornGrafico.Size = New System.Drawing.Size(847, 20)
+        Me.lblXFornGrafico.Size = New System.Drawing.Size(993, 20)
         Me.lblXFornGrafico.TabIndex = 3
-        Me.lblXFornGrafico.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.lblXFornGrafico.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'GraficoCosti1
         '
@@ -876,7 +907,7 @@ Partial Class FrmMateriePrime
         Me.GraficoCosti1.BackColor = System.Drawing.Color.White
         Me.GraficoCosti1.Location = New System.Drawing.Point(414, 37)
         Me.GraficoCosti1.Name = caa.ccm.aCd()
-        Me.GraficoCosti1.Size = New System.Drawing.Size(993, 560)
+        Me.GraficoCosti1.Size = New System.Drawing.Size(993, 440)
         Me.GraficoCosti1.TabIndex = 4
         '
         'tpUso
@@ -1196,7 +1227,7 @@ Partial Class FrmMateriePrime
         Me.pnlSpacer.BackColor = System.Drawing.Color.White
         Me.pnlSpacer.Location = New System.Drawing.Point(2, 74)
         Me.pnlSpacer.Name = caa.ccm.MV()
-        Me.pnlSpacer.Size = New System.Drawing.Size(960, 47)
+        Me.pnlSpacer.Size = New System.Drawing.Size(1045, 47)
         Me.pnlSpacer.TabIndex = 91
         '
         'pnlBottm
@@ -1254,6 +1285,282 @@ Partial Class FrmMateriePrime
         Me.pnlTop.Size = New System.Drawing.Size(1438, 60)
         Me.pnlTop.TabIndex = 99
         '
+        'txt_riepilogoCosti
+        '
+        Me.txt_riepilogoCosti.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.txt_riepilogoCosti.BackColor = System.Drawing.Color.White
+        Me.txt_riepilogoCosti.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.txt_riepilogoCosti.Location = New System.Drawing.Point(414, 507)
+        Me.txt_riepilogoCosti.Multiline = True
+        Me.txt_riepilogoCosti.Name = "txt_riepilogoCosti"
+        Me.txt_riepilogoCosti.ReadOnly = True
+        Me.txt_riepilogoCosti.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+        Me.txt_riepilogoCosti.Size = New System.Drawing.Size(993, 90)
+        Me.txt_riepilogoCosti.TabIndex = 5
+        '
+        'TabPage7
+        '
+        Me.TabPage7.BackColor = System.Drawing.Color.White
+        Me.TabPage7.Controls.Add(Me.lblPrezziStato)
+        Me.TabPage7.Controls.Add(Me.btnImpostaAttivo)
+        Me.TabPage7.Controls.Add(Me.btnEliminaPrezzo)
+        Me.TabPage7.Controls.Add(Me.btnAggiungiPrezzo)
+        Me.TabPage7.Controls.Add(Me.dgvPricings)
+        Me.TabPage7.Controls.Add(Me.lblPrezziInfo)
+        Me.TabPage7.Controls.Add(Me.lblPrezziTitolo)
+        Me.TabPage7.Location = New System.Drawing.Point(4, 29)
+        Me.TabPage7.Name = "TabPage7"
+        Me.TabPage7.Padding = New System.Windows.Forms.Padding(3)
+        Me.TabPage7.Size = New System.Drawing.Size(1413, 603)
+        Me.TabPage7.TabIndex = 6
+        '
+        'lblPrezziTitolo
+        '
+        Me.lblPrezziTitolo.AutoSize = True
+        Me.lblPrezziTitolo.Font = New System.Drawing.Font(caa.ccm.Ms(), 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPrezziTitolo.ForeColor = System.Drawing.Color.FromArgb(CType(CType(25, Byte), Integer), CType(CType(65, Byte), Integer), CType(CType(105, Byte), Integer))
+        Me.lblPrezziTitolo.Location = New System.Drawing.Point(6, 14)
+        Me.lblPrezziTitolo.Name = "lblPrezziTitolo"
+        Me.lblPrezziTitolo.Size = New System.Drawing.Size(120, 20)
+        Me.lblPrezziTitolo.TabIndex = 0
+        '
+        'lblPrezziInfo
+        '
+        Me.lblPrezziInfo.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lblPrezziInfo.ForeColor = System.Drawing.Color.FromArgb(CType(CType(100, Byte), Integer), CType(CType(110, Byte), Integer), CType(CType(125, Byte), Integer))
+        Me.lblPrezziInfo.Location = New System.Drawing.Point(414, 14)
+        Me.lblPrezziInfo.Name = "lblPrezziInfo"
+        Me.lblPrezziInfo.Size = New System.Drawing.Size(993, 20)
+        Me.lblPrezziInfo.TabIndex = 1
+        Me.lblPrezziInfo.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'dgvPricings
+        '
+        Me.dgvPricings.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.dgvPricings.AllowUserToAddRows = False
+        Me.dgvPricings.AllowUserToDeleteRows = False
+        Me.dgvPricings.AllowUserToResizeRows = False
+        DataGridViewCellStyle23.BackColor = System.Drawing.Color.FromArgb(CType(CType(247, Byte), Integer), CType(CType(249, Byte), Integer), CType(CType(252, Byte), Integer))
+        Me.dgvPricings.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle23
+        Me.dgvPricings.BackgroundColor = System.Drawing.Color.White
+        Me.dgvPricings.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.dgvPricings.CellBorderStyle = System.Windows.Forms.DataGridViewCellBorderStyle.SingleHorizontal
+        Me.dgvPricings.ColumnHeadersBorderStyle = System.Windows.Forms.DataGridViewHeaderBorderStyle.[Single]
+        DataGridViewCellStyle24.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle24.BackColor = System.Drawing.Color.FromArgb(CType(CType(220, Byte), Integer), CType(CType(230, Byte), Integer), CType(CType(240, Byte), Integer))
+        DataGridViewCellStyle24.Font = New System.Drawing.Font(caa.ccm.Ms(), 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle24.ForeColor = System.Drawing.Color.FromArgb(CType(CType(25, Byte), Integer), CType(CType(65, Byte), Integer), CType(CType(105, Byte), Integer))
+        DataGridViewCellStyle24.Padding = New System.Windows.Forms.Padding(3)
+        DataGridViewCellStyle24.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(220, Byte), Integer), CType(CType(230, Byte), Integer), CType(CType(240, Byte), Integer))
+        DataGridViewCellStyle24.SelectionForeColor = System.Drawing.Color.FromArgb(CType(CType(25, Byte), Integer), CType(CType(65, Byte), Integer), CType(CType(105, Byte), Integer))
+        Me.dgvPricings.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle24
+        Me.dgvPricings.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgvPricings.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colPrezzoId, Me.colFornitore, Me.colCodiceFornitore, Me.colUnita, Me.colDataAgg, Me.colCosto, Me.colVariazione, Me.colAttivo})
+        DataGridViewCellStyle25.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle25.BackColor = System.Drawing.SystemColors.Window
+        DataGridViewCellStyle25.Font = New System.Drawing.Font(caa.ccm.Ms(), 9.0!)
+        DataGridViewCellStyle25.ForeColor = System.Drawing.SystemColors.ControlText
+        DataGridViewCellStyle25.Padding = New System.Windows.Forms.Padding(3, 0, 0, 0)
+        DataGridViewCellStyle25.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(46, Byte), Integer), CType(CType(117, Byte), Integer), CType(CType(182, Byte), Integer))
+        DataGridViewCellStyle25.SelectionForeColor = System.Drawing.Color.White
+        DataGridViewCellStyle25.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.dgvPricings.DefaultCellStyle = DataGridViewCellStyle25
+        Me.dgvPricings.EnableHeadersVisualStyles = False
+        Me.dgvPricings.GridColor = System.Drawing.Color.FromArgb(CType(CType(218, Byte), Integer), CType(CType(223, Byte), Integer), CType(CType(230, Byte), Integer))
+        Me.dgvPricings.Location = New System.Drawing.Point(6, 37)
+        Me.dgvPricings.MultiSelect = False
+        Me.dgvPricings.Name = "dgvPricings"
+        Me.dgvPricings.ReadOnly = True
+        Me.dgvPricings.RowHeadersVisible = False
+        Me.dgvPricings.RowHeadersWidth = 51
+        Me.dgvPricings.RowTemplate.Height = 26
+        Me.dgvPricings.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.dgvPricings.Size = New System.Drawing.Size(1401, 510)
+        Me.dgvPricings.TabIndex = 2
+        '
+        'colPrezzoId
+        '
+        Me.colPrezzoId.MinimumWidth = 6
+        Me.colPrezzoId.Name = "colPrezzoId"
+        Me.colPrezzoId.ReadOnly = True
+        Me.colPrezzoId.Visible = False
+        '
+        'colFornitore
+        '
+        Me.colFornitore.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.Fill
+        Me.colFornitore.MinimumWidth = 6
+        Me.colFornitore.Name = "colFornitore"
+        Me.colFornitore.ReadOnly = True
+        '
+        'colCodiceFornitore
+        '
+        Me.colCodiceFornitore.MinimumWidth = 6
+        Me.colCodiceFornitore.Name = "colCodiceFornitore"
+        Me.colCodiceFornitore.ReadOnly = True
+        Me.colCodiceFornitore.Width = 140
+        '
+        'colUnita
+        '
+        Me.colUnita.MinimumWidth = 6
+        Me.colUnita.Name = "colUnita"
+        Me.colUnita.ReadOnly = True
+        Me.colUnita.Width = 110
+        '
+        'colDataAgg
+        '
+        Me.colDataAgg.MinimumWidth = 6
+        Me.colDataAgg.Name = "colDataAgg"
+        Me.colDataAgg.ReadOnly = True
+        Me.colDataAgg.Width = 150
+        '
+        'colCosto
+        '
+        DataGridViewCellStyle26.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleRight
+        DataGridViewCellStyle26.Format = caa.ccm.no()
+        DataGridViewCellStyle26.Padding = New System.Windows.Forms.Padding(0, 0, 6, 0)
+        Me.colCosto.DefaultCellStyle = DataGridViewCellStyle26
+        Me.colCosto.MinimumWidth = 6
+        Me.colCosto.Name = "colCosto"
+        Me.colCosto.ReadOnly = True
+        Me.colCosto.Width = 120
+        '
+        'colVariazione
+        '
+        DataGridViewCellStyle27.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleRight
+        DataGridViewCellStyle27.Padding = New System.Windows.Forms.Padding(0, 0, 6, 0)
+        Me.colVariazione.DefaultCellStyle = DataGridViewCellStyle27
+        Me.colVariazione.MinimumWidth = 6
+        Me.colVariazione.Name = "colVariazione"
+        Me.colVariazione.ReadOnly = True
+        Me.colVariazione.Width = 100
+        '
+        'colAttivo
+        '
+        Me.colAttivo.MinimumWidth = 6
+        Me.colAttivo.Name = "colAttivo"
+        Me.colAttivo.ReadOnly = True
+        Me.colAttivo.Width = 90
+        '
+        'btnAggiungiPrezzo
+        '
+        Me.btnAggiungiPrezzo.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnAggiungiPrezzo.Location = New System.Drawing.Point(6, 559)
+        Me.btnAggiungiPrezzo.Name = "btnAggiungiPrezzo"
+        Me.btnAggiungiPrezzo.Size = New System.Drawing.Size(130, 32)
+        Me.btnAggiungiPrezzo.TabIndex = 3
+        Me.btnAggiungiPrezzo.UseVisualStyleBackColor = False
+        '
+        'btnEliminaPrezzo
+        '
+        Me.btnEliminaPrezzo.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnEliminaPrezzo.Location = New System.Drawing.Point(142, 559)
+        Me.btnEliminaPrezzo.Name = "btnEliminaPrezzo"
+        Me.btnEliminaPrezzo.Size = New System.Drawing.Size(130, 32)
+        Me.btnEliminaPrezzo.TabIndex = 4
+        Me.btnEliminaPrezzo.UseVisualStyleBackColor = False
+        '
+        'btnImpostaAttivo
+        '
+        Me.btnImpostaAttivo.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnImpostaAttivo.Location = New System.Drawing.Point(278, 559)
+        Me.btnImpostaAttivo.Name = "btnImpostaAttivo"
+        Me.btnImpostaAttivo.Size = New System.Drawing.Size(150, 32)
+        Me.btnImpostaAttivo.TabIndex = 5
+        Me.btnImpostaAttivo.UseVisualStyleBackColor = False
+        '
+        'lblPrezziStato
+        '
+        Me.lblPrezziStato.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lblPrezziStato.ForeColor = System.Drawing.Color.FromArgb(CType(CType(100, Byte), Integer), CType(CType(110, Byte), Integer), CType(CType(125, Byte), Integer))
+        Me.lblPrezziStato.Location = New System.Drawing.Point(440, 559)
+        Me.lblPrezziStato.Name = "lblPrezziStato"
+        Me.lblPrezziStato.Size = New System.Drawing.Size(967, 32)
+        Me.lblPrezziStato.TabIndex = 6
+        Me.lblPrezziStato.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'BSalvaNota
+        '
+        Me.BSalvaNota.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.BSalvaNota.BackColor = System.Drawing.Color.White
+        Me.BSalvaNota.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.BSalvaNota.FlatAppearance.BorderColor = System.Drawing.Color.FromArgb(CType(CType(166, Byte), Integer), CType(CType(179, Byte), Integer), CType(CType(194, Byte), Integer))
+        Me.BSalvaNota.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(CType(CType(214, Byte), Integer), CType(CType(227, Byte), Integer), CType(CType(241, Byte), Integer))
+        Me.BSalvaNota.FlatAppearance.MouseOverBackColor = System.Drawing.Color.FromArgb(CType(CType(232, Byte), Integer), CType(CType(240, Byte), Integer), CType(CType(248, Byte), Integer))
+        Me.BSalvaNota.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.BSalvaNota.Font = New System.Drawing.Font(caa.ccm.Ms(), 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.BSalvaNota.ForeColor = System.Drawing.Color.FromArgb(CType(CType(25, Byte), Integer), CType(CType(65, Byte), Integer), CType(CType(105, Byte), Integer))
+        Me.BSalvaNota.Location = New System.Drawing.Point(612, 803)
+        Me.BSalvaNota.Name = "BSalvaNota"
+        Me.BSalvaNota.Size = New System.Drawing.Size(94, 29)
+        Me.BSalvaNota.TabIndex = 14
+        Me.BSalvaNota.UseVisualStyleBackColor = False
+        '
+        'BApriScheda
+        '
+        Me.BApriScheda.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.BApriScheda.BackColor = System.Drawing.Color.White
+        Me.BApriScheda.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.BApriScheda.FlatAppearance.BorderColor = System.Drawing.Color.FromArgb(CType(CType(166, Byte), Integer), CType(CType(179, Byte), Integer), CType(CType(194, Byte), Integer))
+        Me.BApriScheda.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(CType(CType(214, Byte), Integer), CType(CType(227, Byte), Integer), CType(CType(241, Byte), Integer))
+        Me.BApriScheda.FlatAppearance.MouseOverBackColor = System.Drawing.Color.FromArgb(CType(CType(232, Byte), Integer), CType(CType(240, Byte), Integer), CType(CType(248, Byte), Integer))
+        Me.BApriScheda.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.BApriScheda.Font = New System.Drawing.Font(caa.ccm.Ms(), 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.BApriScheda.ForeColor = System.Drawing.Color.FromArgb(CType(CType(25, Byte), Integer), CType(CType(65, Byte), Integer), CType(CType(105, Byte), Integer))
+        Me.BApriScheda.Location = New System.Drawing.Point(712, 803)
+        Me.BApriScheda.Name = "BApriScheda"
+        Me.BApriScheda.Size = New System.Drawing.Size(94, 29)
+        Me.BApriScheda.TabIndex = 15
+        Me.BApriScheda.UseVisualStyleBackColor = False
+        '
+        'BResetFiltri
+        '
+        Me.BResetFiltri.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.BResetFiltri.BackColor = System.Drawing.Color.White
+        Me.BResetFiltri.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.BResetFiltri.FlatAppearance.BorderColor = System.Drawing.Color.FromArgb(CType(CType(166, Byte), Integer), CType(CType(179, Byte), Integer), CType(CType(194, Byte), Integer))
+        Me.BResetFiltri.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(CType(CType(214, Byte), Integer), CType(CType(227, Byte), Integer), CType(CType(241, Byte), Integer))
+        Me.BResetFiltri.FlatAppearance.MouseOverBackColor = System.Drawing.Color.FromArgb(CType(CType(232, Byte), Integer), CType(CType(240, Byte), Integer), CType(CType(248, Byte), Integer))
+        Me.BResetFiltri.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.BResetFiltri.Font = New System.Drawing.Font(caa.ccm.Ms(), 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.BResetFiltri.ForeColor = System.Drawing.Color.FromArgb(CType(CType(25, Byte), Integer), CType(CType(65, Byte), Integer), CType(CType(105, Byte), Integer))
+        Me.BResetFiltri.Location = New System.Drawing.Point(812, 803)
+        Me.BResetFiltri.Name = "BResetFiltri"
+        Me.BResetFiltri.Size = New System.Drawing.Size(94, 29)
+        Me.BResetFiltri.TabIndex = 16
+        Me.BResetFiltri.UseVisualStyleBackColor = False
+        '
+        'BCerca
+        '
+        Me.BCerca.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.BCerca.BackColor = System.Drawing.Color.White
+        Me.BCerca.Cursor = System.Windows.Forms.Cursors.Hand
+        Me.BCerca.FlatAppearance.BorderColor = System.Drawing.Color.FromArgb(CType(CType(166, Byte), Integer), CType(CType(179, Byte), Integer), CType(CType(194, Byte), Integer))
+        Me.BCerca.FlatAppearance.MouseDownBackColor = System.Drawing.Color.FromArgb(CType(CType(214, Byte), Integer), CType(CType(227, Byte), Integer), CType(CType(241, Byte), Integer))
+        Me.BCerca.FlatAppearance.MouseOverBackColor = System.Drawing.Color.FromArgb(CType(CType(232, Byte), Integer), CType(CType(240, Byte), Integer), CType(CType(248, Byte), Integer))
+        Me.BCerca.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.BCerca.Font = New System.Drawing.Font(caa.ccm.Ms(), 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.BCerca.ForeColor = System.Drawing.Color.FromArgb(CType(CType(25, Byte), Integer), CType(CType(65, Byte), Integer), CType(CType(105, Byte), Integer))
+        Me.BCerca.Location = New System.Drawing.Point(940, 83)
+        Me.BCerca.Name = "BCerca"
+        Me.BCerca.Size = New System.Drawing.Size(94, 29)
+        Me.BCerca.TabIndex = 17
+        Me.BCerca.UseVisualStyleBackColor = False
+        '
+        'lblLicenza
+        '
+        Me.lblLicenza.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.lblLicenza.BackColor = System.Drawing.Color.White
+        Me.lblLicenza.Location = New System.Drawing.Point(912, 803)
+        Me.lblLicenza.Name = "lblLicenza"
+        Me.lblLicenza.Size = New System.Drawing.Size(160, 29)
+        Me.lblLicenza.TabIndex = 18
+        Me.lblLicenza.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
         'FrmMateriePrime
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 20.0!)
@@ -1261,6 +1568,11 @@ Partial Class FrmMateriePrime
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(243, Byte), Integer), CType(CType(245, Byte), Integer), CType(CType(248, Byte), Integer))
         Me.ClientSize = New System.Drawing.Size(1438, 856)
         Me.Controls.Add(Me.btnXFornAggiungiAFornitori)
+        Me.Controls.Add(Me.lblLicenza)
+        Me.Controls.Add(Me.BCerca)
+        Me.Controls.Add(Me.BResetFiltri)
+        Me.Controls.Add(Me.BApriScheda)
+        Me.Controls.Add(Me.BSalvaNota)
         Me.Controls.Add(Me.btnXFornTrova)
         Me.Controls.Add(Me.btnXFornNuovo)
         Me.Controls.Add(Me.btnXFornSalva)
@@ -1296,6 +1608,9 @@ Partial Class FrmMateriePrime
         Me.tpUso.ResumeLayout(False)
         Me.tpUso.PerformLayout()
         CType(Me.dgvUso, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.TabPage7.ResumeLayout(False)
+        Me.TabPage7.PerformLayout()
+        CType(Me.dgvPricings, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.picXFornImg1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.picXFornImg1.ResumeLayout(False)
         Me.pnlTop.ResumeLayout(False)
@@ -1304,5 +1619,28 @@ Partial Class FrmMateriePrime
         Me.PerformLayout()
 
     End Sub
+
+    Friend WithEvents TabPage7 As TabPage
+    Friend WithEvents lblPrezziTitolo As Label
+    Friend WithEvents lblPrezziInfo As Label
+    Friend WithEvents dgvPricings As DataGridView
+    Friend WithEvents colPrezzoId As DataGridViewTextBoxColumn
+    Friend WithEvents colFornitore As DataGridViewTextBoxColumn
+    Friend WithEvents colCodiceFornitore As DataGridViewTextBoxColumn
+    Friend WithEvents colUnita As DataGridViewTextBoxColumn
+    Friend WithEvents colDataAgg As DataGridViewTextBoxColumn
+    Friend WithEvents colCosto As DataGridViewTextBoxColumn
+    Friend WithEvents colVariazione As DataGridViewTextBoxColumn
+    Friend WithEvents colAttivo As DataGridViewTextBoxColumn
+    Friend WithEvents btnAggiungiPrezzo As Button
+    Friend WithEvents btnEliminaPrezzo As Button
+    Friend WithEvents btnImpostaAttivo As Button
+    Friend WithEvents lblPrezziStato As Label
+    Friend WithEvents txt_riepilogoCosti As TextBox
+    Friend WithEvents BSalvaNota As Button
+    Friend WithEvents BApriScheda As Button
+    Friend WithEvents BResetFiltri As Button
+    Friend WithEvents BCerca As Button
+    Friend WithEvents lblLicenza As Label
 
 End Class

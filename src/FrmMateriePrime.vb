@@ -25,70 +25,43 @@ Partial Public Class FrmMateriePrime
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents btnSalvaFile As Button
-    Friend WithEvents btnEliminaFile As Button
-    Friend WithEvents lblFileStato As Label
-    Friend WithEvents pnlSicurezza As Panel
-    Friend WithEvents lblSegnale As Label
-    Friend WithEvents cboSegnale As ComboBox
-    Friend WithEvents lblPittogrammi As Label
-    Friend WithEvents clbPittogrammi As CheckedListBox
-    Friend WithEvents lblSafetyNotes As Label
-    Friend WithEvents txtSafetyNotes As TextBox
-    Friend WithEvents btnSalvaSicurezza As Button
-    Friend WithEvents lblSicurezzaStato As Label
-    Friend WithEvents lblFrasiClp As Label
-    Friend WithEvents txtFiltroCLP As TextBox
-    Friend WithEvents cboTipoCLP As ComboBox
-    Friend WithEvents chkSoloSelezionateCLP As CheckBox
-    Friend WithEvents dgvClp As DataGridView
+    Friend WithEvents btnXFornModificaImmagine As Button
+    Friend WithEvents btnXFornEliminaImmagine As Button
+    Friend WithEvents lblXFornImgContatore As Label
+    Friend WithEvents pnlDettaglioFornitore As Panel
+    Friend WithEvents Label1 As Label
+    Friend WithEvents cmbXFornFornitore As ComboBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents clbXFornCertificazioni As CheckedListBox
+    Friend WithEvents Label3 As Label
+    Friend WithEvents txtXFornNote As TextBox
+    Friend WithEvents btnXFornGiacenze As Button
+    Friend WithEvents lblXFornGiacenze As Label
+    Friend WithEvents lblXFornDettaglio As Label
+    Friend WithEvents txtXFornCerca As TextBox
+    Friend WithEvents cmbXFornFiltra As ComboBox
+    Friend WithEvents chkXFornPrincipale As CheckBox
+    Friend WithEvents dgvFornitoreXMP As DataGridView
     Friend WithEvents colClpSel As DataGridViewCheckBoxColumn
     Friend WithEvents colClpCodice As DataGridViewTextBoxColumn
     Friend WithEvents colClpTesto As DataGridViewTextBoxColumn
-    Friend WithEvents Label1 As Label
-    Friend WithEvents txtSearch As TextBox
-    Friend WithEvents Label2 As Label
-    Friend WithEvents Label3 As Label
-    Friend WithEvents txtTechnicalNotes As RichTextBox
-    Friend WithEvents btnNewRawMaterial As Button
-    Friend WithEvents btnEsportaMaterie As Button
-    Friend WithEvents btnImportaMaterie As Button
-    Friend WithEvents btnInfoUnits As Button
-    Friend WithEvents pnlCard1 As Panel
-    Friend WithEvents pnlCard2 As Panel
-    Friend WithEvents pnlStileLinea As Panel
-    Friend WithEvents lblStileTitolo As Label
-    Friend WithEvents lblStileSottotitolo As Label
-    Friend WithEvents pnlStileHeader As Panel
+    Friend WithEvents Label10 As Label
+    Friend WithEvents txtXFornInserisciNota As TextBox
+    Friend WithEvents lbl_Utilizzo As Label
+    Friend WithEvents lbl_Link As Label
+    Friend WithEvents rtbNote As RichTextBox
+    Friend WithEvents BtnNuovaMP As Button
+    Friend WithEvents btnXFornNuovo As Button
+    Friend WithEvents btnXFornSalva As Button
+    Friend WithEvents btnXFornAggiungiAFornitori As Button
+    Friend WithEvents pnlSpacer As Panel
+    Friend WithEvents pnlBottm As Panel
+    Friend WithEvents pnlSeparatore As Panel
+    Friend WithEvents lblDipartimento As Label
+    Friend WithEvents lblDipartimentoSottotitolo As Label
+    Friend WithEvents pnlTop As Panel
 
-    Private isLoading As Boolean
-    Private originalMaterieData As DataTable
-    Private currentFileIndex As Integer = 0
     Private currentAnteprimaImmagine As Image
-    Private isDirty As Boolean
-    ''' <summary>
-    ''' ReadOnly keeps this grey at RGB 150, 155, 165 for the whole life of the form.
-    ''' </summary>
-    Private ReadOnly originalTextColor As Color = Color.FromArgb(150, 155, 165)
-    Private equivalentiData As DataTable
-    Private equivalentiMateriaId As Integer = 0
-    Private equivalentiLoading As Boolean
-    Private isFormOpenedOnce As Boolean
-    Private isSecurityLoading As Boolean
-    ''' <summary>
-    ''' Starts as an empty table rather than Nothing, so a read before any load sees zero rows.
-    ''' </summary>
-    Private clpData As DataTable = New DataTable()
-    Private isClpLoading As Boolean
-    Private isClpFilterChanging As Boolean
-    Private securityDirty As Boolean
-    Private chiusuraDaEsci As Boolean
-    ''' <summary>
-    ''' A Const is fixed at compile time, so it cannot be changed at run time.
-    ''' </summary>
-    Private Const funzioneAttiva As Boolean = True
-    Private ReadOnly pittogrammiDisponibili As String() = New String() {"", "", "", "", "", "", "", "", "", "", ""}
-    Private ReadOnly tipiClpDisponibili As String() = New String() {"", "", "", "", "", "", "", ""}
     ''' <summary>
     ''' This is public and defaults to 0. A caller has to set it before the form uses it, or 0 is
     ''' what the form sees.
@@ -99,7 +72,7 @@ Partial Public Class FrmMateriePrime
     ''' Shared, so all instances share one list, built once when the type initializes. ReadOnly
     ''' fixes only the reference, so changing the list's contents affects every open form.
     ''' </summary>
-    Private Shared ReadOnly securityCatalogFields As List(Of (String(), String())) = BuildSecurityCatalogFields()
+    Private Shared ReadOnly securityCatalogFields As List(Of (String(), String())) = CreaColonnePerUtilizzo()
 
     ''' <summary>
     ''' InitializeComponent must come first, since the WithEvents fields below stay Nothing until it

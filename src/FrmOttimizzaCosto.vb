@@ -74,7 +74,7 @@ Public Class FrmOttimizzaCosto
         Dim righeConRisparmi As Integer = 0
         Dim risparmioTotale As Double = 0
 
-        Using conn As New Dati.SqliteConnection(UtilitySicurezza.Db)
+        Using conn As New Dati.SqliteConnection(A.DatabaseInit.ConnectionString)
             conn.Open()
             'Raccoglie gli effetti prima di ordinarli
             Dim effetti As New List(Of (Riga As RigaFormula, Equivalente As RigaEquivalente, Effetto As Double, PrezzoAttuale As Double))

@@ -37,7 +37,7 @@ Public Class FrmSelectRawMaterial
         Me.KeyPreview = True
         ApplicaStile(Me, Trad("Seleziona materia prima"), Trad("Doppio click per selezionare la materia prima desiderata e prosegui con la ricerca esemplari"))
 
-        txtSearch.PlaceholderText = Trad("Digita qui per filtrare codice, descrizione, categoria...")
+        txtSearch.AccessibleDescription = Trad("Digita qui per filtrare codice, descrizione, categoria...")
         Label1.Text = Trad("Ricerca")
         Label2.Text = Trad("Note tecniche")
 
@@ -79,7 +79,7 @@ Public Class FrmSelectRawMaterial
         Try
 
             Dim table As New DataTable()
-            Using conn As New SqliteConnection(Globali.StringaConnessione)
+            Using conn As New SqliteConnection(A.DatabaseInit.ConnectionString)
                 conn.Open()
 
                 ' In SQLite, COLLATE binds only to the term right before it, so only the code

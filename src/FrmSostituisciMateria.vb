@@ -86,7 +86,7 @@ Public Class FrmSostituisciMateria
     Private Sub Carica()
         clbFormule.Items.Clear()
 
-        Using con As New SqliteConnection(cstring)
+        Using con As New SqliteConnection(A.DatabaseInit.ConnectionString)
             con.Open()
 
             lblDa.Text = PreparaUnita(con, _daID, _daTesto)
@@ -174,7 +174,7 @@ Public Class FrmSostituisciMateria
         If elementiSelezionati.Count = 0 Then Exit Sub
 
         Try
-            Using conn As New SqliteConnection(cstring)
+            Using conn As New SqliteConnection(A.DatabaseInit.ConnectionString)
                 conn.Open()
 
                 ' Runs before BeginTransaction because SQLite ignores foreign_keys changes while a
@@ -214,20 +214,20 @@ Public Class FrmSostituisciMateria
                             ' Aggiornamento della data di modifica
                             Using cmd As New SqliteCommand(SQL_AGGIORNA_DATA_EDIT_NOW_X_ID_T, conn, trx)
                                 cmd.Parameters.AddWithValue(PAR_FORMULA_ID, elem.IdFormula)
-                                cmd.Parameters.AddWithValue(PAR_DATA, DataCorrente())
+                                cmd.Parameters.AddWithValue(PAR_DATA, A.DatabaseInit.Adesso())
                                 cmd.ExecuteNonQuery()
                             End Using
 
 
                             ' Registra versione della formula con la nuova descrizione
-                            VersioniFormule.RegistraVersione(conn, trx, elem.IdFormula, _daTesto & spTra & _aTesto, DataCorrente(), Nothing)
+                            VersioniFormule.RegistraVersione(conn, trx, elem.IdFormula, _daTesto & spTra & _aTesto, A.DatabaseInit.Adesso(), Nothing)
 
 
                             ' Registrazione nel log
                             Using cmd As New SqliteCommand(SQL_LOG_INSERisciAggiorna_T, conn, trx)
-                                cmd.Parameters.AddWithValue(PAR_DATA_INSERIMENTO, DataCorrente())
+                                cmd.Parameters.AddWithValue(PAR_DATA_INSERIMENTO, A.DatabaseInit.Adesso())
                                 ' The user name, or an empty string when it is Nothing.
-                                cmd.Parameters.AddWithValue(PAR_OPERAZIONE, If(GlobalUser_db, TESTO_VUOTO))
+                                cmd.Parameters.AddWithValue(PAR_OPERAZIONE, If(A.DatabaseInit.CurrentUser, TESTO_VUOTO))
                                 cmd.Parameters.AddWithValue(PAR_ID_RECORD, elem.IdFormula)
                                 cmd.Parameters.AddWithValue(PAR_TABELLA, DESCRIZIONE_DI & _daTesto & VARIATO_IN & _aTesto)
                                 cmd.ExecuteNonQuery()

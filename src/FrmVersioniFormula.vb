@@ -28,8 +28,8 @@ Public Class FrmVersioniFormula
 
     Private Shared Function FormattaData(data As String) As String
         Dim d As DateTime
-        ' Text not matching FormatoDbData is returned unchanged rather than failing.
-        If DateTime.TryParseExact(data, FormatoDbData, CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then
+        ' Text not matching A.DatabaseInit.FormatoDataOra is returned unchanged rather than failing.
+        If DateTime.TryParseExact(data, A.DatabaseInit.FormatoDataOra, CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then
             Return d.ToString(FormatoDataOraDisplay, CultureInfo.CurrentCulture)
         End If
         Return data
@@ -71,7 +71,7 @@ Public Class FrmVersioniFormula
         Me.CancelButton = btnChiudi
 
         Try
-            Using db As New Dati.SqliteConnection(ConnectionString)
+            Using db As New Dati.SqliteConnection(A.DatabaseInit.ConnectionString)
                 db.Open()
                 Using tx = db.BeginTransaction()
                     ' Whatever RegistraVersione writes is committed before LeggiVersioni runs, so

@@ -42,7 +42,7 @@ Partial Class Login
         btnLogin.FlatAppearance.MouseDownBackColor = Color.FromArgb(CByte(22), CByte(80), CByte(135))
         btnLogin.FlatAppearance.MouseOverBackColor = Color.FromArgb(CByte(30), CByte(100), CByte(165))
         btnLogin.FlatStyle = FlatStyle.Flat
-        btnLogin.Font = New Font(Ms, 9F, FontStyle.Bold, GraphicsUnit.Point, 0)
+        btnLogin.Font = New Font(TestiNascosti.Ms, 9F, FontStyle.Bold, GraphicsUnit.Point, 0)
         btnLogin.ForeColor = Color.White
         btnLogin.Location = New Point(22, 160)
         btnLogin.Name = aIH
@@ -56,7 +56,7 @@ Partial Class Login
         txtUsername.BorderStyle = BorderStyle.FixedSingle
         txtUsername.Location = New Point(22, 84)
         txtUsername.Name = YD
-        txtUsername.PlaceholderText = aBl
+        txtUsername.AccessibleDescription = aBl
         txtUsername.Size = New Size(430, 27)
         txtUsername.TabIndex = 2
         ' 
@@ -65,7 +65,7 @@ Partial Class Login
         txtPassword.BorderStyle = BorderStyle.FixedSingle
         txtPassword.Location = New Point(22, 120)
         txtPassword.Name = YH
-        txtPassword.PlaceholderText = aII
+        txtPassword.AccessibleDescription = aII
         txtPassword.Size = New Size(430, 27)
         txtPassword.TabIndex = 3
         txtPassword.UseSystemPasswordChar = True
@@ -94,7 +94,7 @@ Partial Class Login
         pnlStileLinea.BackColor = Color.FromArgb(CByte(46), CByte(117), CByte(182))
         pnlStileLinea.Dock = DockStyle.Bottom
         pnlStileLinea.Location = New Point(0, 57)
-        pnlStileLinea.Name = MS
+        pnlStileLinea.Name = TestiNascosti.Ms
         pnlStileLinea.Size = New Size(464, 3)
         pnlStileLinea.TabIndex = 0
         ' 
@@ -102,7 +102,7 @@ Partial Class Login
         ' 
         lblStileTitolo.AutoSize = True
         lblStileTitolo.BackColor = Color.Transparent
-        lblStileTitolo.Font = New Font(Ms, 15F, FontStyle.Bold, GraphicsUnit.Point, 0)
+        lblStileTitolo.Font = New Font(TestiNascosti.Ms, 15F, FontStyle.Bold, GraphicsUnit.Point, 0)
         lblStileTitolo.ForeColor = Color.White
         lblStileTitolo.Location = New Point(18, 0)
         lblStileTitolo.Name = MT
@@ -114,7 +114,7 @@ Partial Class Login
         ' 
         lblStileSottotitolo.AutoSize = True
         lblStileSottotitolo.BackColor = Color.Transparent
-        lblStileSottotitolo.Font = New Font(Ms, 9F, FontStyle.Regular, GraphicsUnit.Point, 0)
+        lblStileSottotitolo.Font = New Font(TestiNascosti.Ms, 9F, FontStyle.Regular, GraphicsUnit.Point, 0)
         lblStileSottotitolo.ForeColor = Color.FromArgb(CByte(160), CByte(190), CByte(220))
         lblStileSottotitolo.Location = New Point(21, 34)
         lblStileSottotitolo.Name = MU

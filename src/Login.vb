@@ -20,8 +20,8 @@ Public Class Login
         Me.ActiveControl = txtUsername
 
         btnLogin.Text = Trad(aIK)
-        txtUsername.PlaceholderText = Trad(aIk)
-        txtPassword.PlaceholderText = Trad(aIL)
+        txtUsername.AccessibleDescription = Trad(aIk)
+        txtPassword.AccessibleDescription = Trad(aIL)
         Try
             ' ── Assicura struttura DB e permessi prima di usare l'app
             InizializzaDatabase()
@@ -47,7 +47,7 @@ Public Class Login
     ''' Returns an open connection. The caller must dispose it.
     ''' </summary>
     Private Function DatabaseUtenti() As SqliteConnection
-        Dim conn As New SqliteConnection(datasource)
+        Dim conn As New SqliteConnection(ConnectionString)
         conn.Open()
 
         Using cmd As New SqliteCommand(dr, conn)
@@ -115,11 +115,11 @@ Public Class Login
         Dim SelezionaUtente As String = aIM
         Dim userID As Long
         Dim nome, cognome, ruolo As String
-        Using connessione = New SqliteConnection(datasource)
+        Using connessione = New SqliteConnection(ConnectionString)
             connessione.Open()
             Using cmd As New SqliteCommand(SelezionaUtente, connessione)
                 cmd.Parameters.AddWithValue(aIm, username)
-                cmd.Parameters.AddWithValue(aIN, HashPassword(password))
+                cmd.Parameters.AddWithValue(aIN, HashSha256(password))
                 Using reader As SqliteDataReader = cmd.ExecuteReader()
                     ' No matching row means a wrong name or password. No session row is written.
                     If Not reader.Read() Then Return False
@@ -134,19 +134,15 @@ Public Class Login
             End Using
         End Using
         ' Session values are set only after the login record is written.
-        sNome = nome
-        sCognome = cognome
-        sRuolo = ruolo
-        SessioneNome = nome
-        SessioneCognome = cognome
+        CurrentUser = username
+        CurrentFullName = nome & " " & cognome
+        CurrentRole = ruolo
         Return True
     End Function
     Private Sub ChiudiSessione()
-        sNome = SSessione()
-        sCognome = SSessione()
-        sRuolo = SSessione()
-        SessioneNome = SSessione()
-        SessioneCognome = SSessione()
+        CurrentUser = caa.ccm.Bv()
+        CurrentFullName = caa.ccm.Bv()
+        CurrentRole = caa.ccm.Bv()
     End Sub
 #End Region
 End Class

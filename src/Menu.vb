@@ -75,9 +75,9 @@ Partial Public Class Menu
 
         ' When the full name is missing or equals the absent marker, the login name is shown
         ' instead.
-        lblUtente.Text = If(Globali.NomeCompleto, CCDefaultValori.ValoreAssenteTesto)
-        If lblUtente.Text = CCDefaultValori.ValoreAssenteTesto Then lblUtente.Text = If(Globali.Utente, CCDefaultValori.ValoreAssenteTesto)
-        lblRuolo.Text = If(Globali.Ruolo, CCDefaultValori.ValoreAssenteTesto)
+        lblUtente.Text = If(A.DatabaseInit.CurrentFullName, CCDefaultValori.ValoreAssenteTesto)
+        If lblUtente.Text = CCDefaultValori.ValoreAssenteTesto Then lblUtente.Text = If(A.DatabaseInit.CurrentUser, CCDefaultValori.ValoreAssenteTesto)
+        lblRuolo.Text = If(A.DatabaseInit.CurrentRole, CCDefaultValori.ValoreAssenteTesto)
 
         lblSezioneOperazioni.Text = Traduzioni.Trad(CCMessaggiInColonna.MenuSectionOperation)
         btnRawMaterial.Text = Traduzioni.Trad(CCMessaggiInColonna.btnRawMaterial)
@@ -102,7 +102,9 @@ Partial Public Class Menu
         ' final size and state. Calling it directly here would work on the size the window has
         ' before it is shown.
         BeginInvoke(New Action(Sub()
-                                   Grafica.CentraFormRispettoApp(Me)
+                                   StileApp.AdattaFormSchermo(Me)
+                                   ' The licence warning is shown once per process, over the window that opens after login.
+                                   A.Licenza.MostraAvviso(Me)
                                End Sub))
     End Sub
 
@@ -110,7 +112,7 @@ Partial Public Class Menu
     ''' The role comparison ignores case. A Nothing role never matches Owner.
     ''' </summary>
     Private Function UtenteOwner() As Boolean
-        Return String.Equals(Globali.Ruolo, CCProfiliPrincipali.Owner, StringComparison.OrdinalIgnoreCase)
+        Return String.Equals(A.DatabaseInit.CurrentRole, CCProfiliPrincipali.Owner, StringComparison.OrdinalIgnoreCase)
     End Function
 
     Private Sub AggiornaStatoNavigazione()
@@ -214,7 +216,7 @@ Partial Public Class Menu
         ' propagates.
         Cursor = Cursors.WaitCursor
         Try
-            percorsoBackup = Globali.BackupDatabasePerBackup(Nothing, CCDefaultValori.OrigineBackupMenu, True)
+            percorsoBackup = A.DatabaseInit.EseguiBackup(Nothing, CCDefaultValori.OrigineBackupMenu, True)
         Finally
             Cursor = Cursors.Default
         End Try
@@ -239,7 +241,7 @@ Partial Public Class Menu
             dialog.Title = Traduzioni.Trad(CCMessaggiInColonna.MenuSelectBackup)
             dialog.Filter = Traduzioni.Trad(CCMessaggiInColonna.FilterBackup) & CCDefaultValori.FiltroDbNeutro & Traduzioni.Trad(CCMessaggiInColonna.FilterTutti) & CCDefaultValori.FiltroTutti
             ' If the backup folder does not exist, the dialog opens without a preset folder.
-            dialog.InitialDirectory = If(IO.Directory.Exists(Globali.BackupPath), Globali.BackupPath, CCDefaultValori.ValoreAssenteTesto)
+            dialog.InitialDirectory = If(IO.Directory.Exists(A.DatabaseInit.BackupFolder), A.DatabaseInit.BackupFolder, CCDefaultValori.ValoreAssenteTesto)
 
             If dialog.ShowDialog(Me) <> DialogResult.OK Then Return
 
@@ -315,12 +317,12 @@ Partial Public Class Menu
     ''' </summary>
     Private Sub RegistraLogMenu(tipoOperazione As String, valorePrecedente As String)
         Try
-            Using connessione = New Dati.SqliteConnection(Globali.Database)
+            Using connessione = New Dati.SqliteConnection(A.DatabaseInit.ConnectionString)
                 connessione.Open()
 
                 Using comando = New Dati.SqliteCommand(CCSqlFragments.LogOperazioneInsert, connessione)
                     comando.Parameters.AddWithValue(CCParametriDati.DataOra, DateTime.Now.ToString(CCDataFormati.DataOraIso))
-                    comando.Parameters.AddWithValue(CCParametriDati.Utente, If(Globali.Utente, CCDefaultValori.ValoreAssenteTesto))
+                    comando.Parameters.AddWithValue(CCParametriDati.Utente, If(A.DatabaseInit.CurrentUser, CCDefaultValori.ValoreAssenteTesto))
                     comando.Parameters.AddWithValue(CCParametriDati.TipoOperazione, tipoOperazione)
                     comando.Parameters.AddWithValue(CCParametriDati.Precedente, valorePrecedente)
                     comando.ExecuteNonQuery()
@@ -359,7 +361,7 @@ Partial Public Class Menu
     Private Function CaricaKpiMenu() As MenuKpi
         Dim kpiMenu = New MenuKpi()
 
-        Using connessione = New Dati.SqliteConnection(Globali.Database)
+        Using connessione = New Dati.SqliteConnection(A.DatabaseInit.ConnectionString)
             connessione.Open()
             kpiMenu.RawCount = ReadScalarInteger(connessione, CCSqlFragments.MenuKpiRawCount)
             kpiMenu.FormulaCount = ReadScalarInteger(connessione, CCSqlFragments.MenuKpiFormulaCount)
@@ -400,10 +402,10 @@ Partial Public Class Menu
         End Using
 
         Try
-            If IO.Directory.Exists(Globali.BackupPath) Then
+            If IO.Directory.Exists(A.DatabaseInit.BackupFolder) Then
                 ' The newest matching file by LastWriteTime is used. With no match, LastBackup
                 ' keeps the "never" text.
-                Dim lastBackupPath = New IO.DirectoryInfo(Globali.BackupPath).
+                Dim lastBackupPath = New IO.DirectoryInfo(A.DatabaseInit.BackupFolder).
                     GetFiles(CCFileFilter.FiltroBackupDb).
                     OrderByDescending(Function(file) file.LastWriteTime).
                     FirstOrDefault()
@@ -507,7 +509,7 @@ Partial Public Class Menu
                     New MenuInfoRow(Traduzioni.Trad(CCMessaggiInColonna.MnSessionStatus), Traduzioni.Trad(CCMessaggiInColonna.MnSessionActive), Color.FromArgb(46, 125, 50)),
                     New MenuInfoRow(Traduzioni.Trad(CCMessaggiInColonna.MnInfoLastBackup), kpi.LastBackup, Color.Black),
                     New MenuInfoRow(Traduzioni.Trad(CCMessaggiInColonna.MnAppVersion), My.Application.Info.Version.ToString(3), Color.Black),
-                    New MenuInfoRow(Traduzioni.Trad(CCMessaggiInColonna.MnLanguage), Grafica.FormattaLinguaCorrente(), Grafica.ColoreLinguaCorrente()),
+                    New MenuInfoRow(Traduzioni.Trad(CCMessaggiInColonna.MnLanguage), Traduzioni.NomeLingua(Traduzioni.LinguaCorrente), StileApp.TemaAccento),
                     New MenuInfoRow(Traduzioni.Trad(CCMessaggiInColonna.MnUserName), lblUtente.Text & CCDefaultValori.PrefissoDettaglio & lblRuolo.Text & ").", Color.Black)
                 }
 

@@ -156,12 +156,12 @@ Public Module Permessi
     ''' Verifica se l'utente corrente ha il permesso richiesto sul modulo.
     ''' </summary>
     Public Function HaPermesso(modulo As String, azione As AzionePermesso) As Boolean
-        ' Any action other than reading is refused unless the module is caa.ccm.aJs() or A.G.e()
+        ' Any action other than reading is refused unless the module is caa.ccm.aJs() or A.Licenza.Attiva()
         ' is True. This gate comes before the role check, so even role caa.ccm.Yl() gets False,
-        ' for example for Modifica on caa.ccm.bJ() when A.G.e() is False.
+        ' for example for Modifica on caa.ccm.bJ() when A.Licenza.Attiva() is False.
         If azione <> AzionePermesso.Lettura AndAlso
            (Not String.Equals(modulo, caa.ccm.aJs(), StringComparison.OrdinalIgnoreCase) AndAlso
-                                      Not A.G.e()) Then
+                                      Not A.Licenza.Attiva()) Then
             Return False
         End If
         ' Role caa.ccm.Yl() skips the table lookup.

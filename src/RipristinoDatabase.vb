@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Text
 Imports MacroMix.Dati
-Imports Archivio
 
 ''' <summary>
 ''' Logica pura (senza UI) per ripristinare il database da un file di backup.
@@ -41,7 +40,7 @@ Public Module RipristinoDatabase
 
             ' Il file di backup non può essere il database in uso.
             If String.Equals(Path.GetFullPath(percorso),
-                             Path.GetFullPath(DBFilePath),
+                             Path.GetFullPath(A.DatabaseInit.DbPath),
                              StringComparison.OrdinalIgnoreCase) Then
                 ' Full paths are compared ignoring case, so a relative path or different casing of
                 ' the database in use is still rejected.
@@ -140,7 +139,7 @@ Public Module RipristinoDatabase
         End If
 
         ' ---- Step 1: salvataggio sicurezza del DB corrente ----
-        Dim pathSicurezza = BackupDatabase(Nothing, caa.ccm.akw(), False)
+        Dim pathSicurezza = A.DatabaseInit.EseguiBackup(Nothing, caa.ccm.akw(), False)
         ' If the safety copy fails, return before the current database is touched.
         If pathSicurezza = caa.ccm.Bv() Then
             errore = caa.ccm.akX()
@@ -154,7 +153,7 @@ Public Module RipristinoDatabase
             SqliteConnection.ClearAllPools()
 
             Using conn As New SqliteConnection(caa.ccm.aKC() & percorsoBackup & caa.ccm.aKh())
-                Using dest As New SqliteConnection(StringaConnessione)
+                Using dest As New SqliteConnection(A.DatabaseInit.ConnectionString)
                     conn.Open()
                     dest.Open()
                     ' Legge dalla fonte, sovrascrive la destinazione.

@@ -122,7 +122,7 @@ Public Module ScambioMaterie
     ''' it is returned.
     ''' </summary>
     Private Function ApriMaterie() As SqliteConnection
-        Dim conn As New SqliteConnection(A.g.D)
+        Dim conn As New SqliteConnection(A.DatabaseInit.ConnectionString)
         conn.Open()
         Using cmd As New SqliteCommand(caa.ccm.dr(), conn)
             cmd.ExecuteNonQuery()
@@ -154,7 +154,7 @@ Public Module ScambioMaterie
     ''' LeggiFile compares this text ignoring case.
     ''' </summary>
     Private Function Impronta(b As Byte()) As String
-        Dim digest = System.Security.Cryptography.SHA256.HashData(b)
+        Dim digest = System.Security.Cryptography.SHA256.Create().ComputeHash(b)
         Dim sb As New StringBuilder()
         For Each x In digest
             sb.Append(x.ToString(caa.ccm.akZ(), CultureInfo.InvariantCulture))
@@ -268,8 +268,8 @@ Public Module ScambioMaterie
                     w.WriteStartObject()
                     w.WriteString(caa.ccm.aHV(), caa.ccm.aLd())
                     w.WriteNumber(caa.ccm.aLE(), VersioneFormato)
-                    w.WriteString(caa.ccm.aLe(), If(A.g.dtl, caa.ccm.Bv()))
-                    w.WriteString(caa.ccm.aLF(), A.g.A())
+                    w.WriteString(caa.ccm.aLe(), If(A.DatabaseInit.CurrentUser, caa.ccm.Bv()))
+                    w.WriteString(caa.ccm.aLF(), A.DatabaseInit.Adesso())
                     w.WriteBoolean(caa.ccm.aLf(), includiCosto)
                     w.WriteBoolean(caa.ccm.aLG(), includiSicurezza)
                     ' The checksum covers the compact bytes in documento, not the indented text
@@ -284,7 +284,9 @@ Public Module ScambioMaterie
                     w.WriteEndObject()
                 End Using
             End Using
-            File.Move(temp, percorso, overwrite:=True)
+            ' net48 has no overwriting Move: the old file is deleted first.
+            If File.Exists(percorso) Then File.Delete(percorso)
+            File.Move(temp, percorso)
         Catch
             ' On any failure the partial temporary file is removed and the original exception is
             ' rethrown.
@@ -785,7 +787,7 @@ Public Module ScambioMaterie
                               id As Integer, costo As Double)
         Using cmd As New SqliteCommand(caa.ccm.bp(), conn, tx)
             cmd.Parameters.AddWithValue(caa.ccm.bO(), id)
-            cmd.Parameters.AddWithValue(caa.ccm.bm(), A.g.A())
+            cmd.Parameters.AddWithValue(caa.ccm.bm(), A.DatabaseInit.Adesso())
             cmd.Parameters.AddWithValue(caa.ccm.bL(), costo)
             cmd.ExecuteNonQuery()
         End Using
@@ -830,8 +832,8 @@ Public Module ScambioMaterie
         ' One log row per applied entry, written inside the transaction so it is rolled back with
         ' the changes.
         Using cmd As New SqliteCommand(caa.ccm.alb(), conn, tx)
-            cmd.Parameters.AddWithValue(caa.ccm.bm(), A.g.A())
-            cmd.Parameters.AddWithValue(caa.ccm.dx(), If(A.g.dtl, caa.ccm.Bv()))
+            cmd.Parameters.AddWithValue(caa.ccm.bm(), A.DatabaseInit.Adesso())
+            cmd.Parameters.AddWithValue(caa.ccm.dx(), If(A.DatabaseInit.CurrentUser, caa.ccm.Bv()))
             cmd.Parameters.AddWithValue(caa.ccm.bO(), id)
             cmd.Parameters.AddWithValue(caa.ccm.bo(), dettaglio)
             cmd.ExecuteNonQuery()

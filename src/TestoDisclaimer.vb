@@ -18,19 +18,19 @@ Public Module TestoDisclaimer
     ''' call.
     ''' </summary>
     Public Function AssicuraDisclaimerAccettato(cn As SqliteConnection) As Boolean
-        Configurazione.Inizializza(cn)
+        A.DatabaseInit.CreaTabellaImpostazioni(cn)
 
         Dim chiaveVersione As String = CA0001.CA0002.CA0001
-        If Configurazione.Leggi(cn, chiaveVersione) = CA0001.CA0002.CA0002 Then
+        If A.DatabaseInit.LeggiImpostazione(cn, chiaveVersione) = CA0001.CA0002.CA0002 Then
             Return True
         End If
 
         Using frm As New FrmDisclaimer()
             frm.ShowDialog()
             If Not frm.Accettato Then Return False
-            Configurazione.Salva(cn, chiaveVersione, CA0001.CA0002.CA0002)
-            Configurazione.Salva(cn, CA0001.CA0002.CA0003, If(Configurazione.UtenteCorrente, Environment.UserName))
-            Configurazione.Salva(cn, CA0001.CA0002.CA0004, Configurazione.Adesso())
+            A.DatabaseInit.ScriviImpostazione(cn, chiaveVersione, CA0001.CA0002.CA0002)
+            A.DatabaseInit.ScriviImpostazione(cn, CA0001.CA0002.CA0003, If(A.DatabaseInit.CurrentUser, Environment.UserName))
+            A.DatabaseInit.ScriviImpostazione(cn, CA0001.CA0002.CA0004, A.DatabaseInit.Adesso())
         End Using
         Return True
     End Function

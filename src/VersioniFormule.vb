@@ -69,12 +69,12 @@ Public Module VersioniFormule
                 pvc = If(readerFormula.IsDBNull(6), 0, readerFormula.GetDouble(6))
                 solidiVolume = If(readerFormula.IsDBNull(7), 0, readerFormula.GetDouble(7))
                 ' A data value passed by the caller takes priority. Otherwise the formula row's
-                ' own value is used, and s.A() below is the last fallback.
+                ' own value is used, and A.DatabaseInit.Adesso() below is the last fallback.
                 If data = tl Then data = If(readerFormula.IsDBNull(8), tl, readerFormula.GetString(8))
             End Using
         End Using
 
-        If data = tl Then data = s.A()
+        If data = tl Then data = A.DatabaseInit.Adesso()
 
         ' Each formula has at most one version per number. A repeat call for an unchanged number
         ' returns without writing, so calling this twice is harmless.
@@ -89,8 +89,8 @@ Public Module VersioniFormule
             cmd.Parameters.AddWithValue(param.CZ, formulaID)
             cmd.Parameters.AddWithValue(param.cF, numero)
             cmd.Parameters.AddWithValue(param.bm, data)
-            ' When utente is Nothing, s.dtl is used, and tl when that is Nothing too.
-            cmd.Parameters.AddWithValue(param.dx, If(utente, If(s.dtl, tl)))
+            ' When utente is Nothing, A.DatabaseInit.CurrentUser is used, and tl when that is Nothing too.
+            cmd.Parameters.AddWithValue(param.dx, If(utente, If(A.DatabaseInit.CurrentUser, tl)))
             cmd.Parameters.AddWithValue(param.bL, codice)
             cmd.Parameters.AddWithValue(param.bo, nome)
             cmd.Parameters.AddWithValue(param.CXw, If(nota, tl))
@@ -122,7 +122,7 @@ Public Module VersioniFormule
         ' with no search per line.
         Dim indice As New Dictionary(Of Integer, VersioneFormula)
 
-        Using cn As New SqliteConnection(s.D)
+        Using cn As New SqliteConnection(A.DatabaseInit.ConnectionString)
             cn.Open()
 
             Using cmd As New SqliteCommand(sql.CXZ, cn)

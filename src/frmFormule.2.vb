@@ -14,22 +14,18 @@ Partial Public Class frmFormule
     Private immagineFormulaCorrente As Image
     Private puoLeggereIndicazioniProduzione As Boolean
     Private puoModificareIndicazioniProduzione As Boolean
-    Private ReadOnly disponibilitaMaterie As Dictionary(Of Integer, Double)
-    Private ReadOnly fabbisognoMaterie As Dictionary(Of Integer, Double)
+    Private ReadOnly disponibilitaMaterie As New Dictionary(Of Integer, Double)
+    Private ReadOnly fabbisognoMaterie As New Dictionary(Of Integer, Double)
     Private ReadOnly coloreTestoNormale As Color
-    Private IDFormula As Integer
-    Private puoModificareFormula As Boolean
-    Private modificheNonSalvate As Boolean
-    Private fontGrassetto As Font
 #End Region
 
 #Region "Inizializzazioni"
     Private Sub InizializzaTabFile()
         StileApp.StileGriglia(dgvFiles)
-        StileApp.StileBottone(btnAggiungi, TipoBottone.Primario)
-        StileApp.StileBottone(btnApri, TipoBottone.Secondario)
-        StileApp.StileBottone(btnEsporta, TipoBottone.Secondario)
-        StileApp.StileBottone(btnElimina, TipoBottone.Pericolo)
+        StileApp.StileBottone(btnAggiungiFile, TipoBottone.Primario)
+        StileApp.StileBottone(btnApriFile, TipoBottone.Secondario)
+        StileApp.StileBottone(btnSalvaFile, TipoBottone.Secondario)
+        StileApp.StileBottone(btnEliminaFile, TipoBottone.Pericolo)
 
         AddHandler dgvFiles.SelectionChanged, AddressOf dgvFiles_SelectionChanged
         AddHandler dgvFiles.CellDoubleClick, AddressOf dgvFiles_CellDoubleClick
@@ -55,13 +51,15 @@ Partial Public Class frmFormule
 
 #Region "Tab File Formule"
     Private Function IdFormulaCorrente() As Integer
-        Return IDFormula
+        Return cop
     End Function
     Private Function PuoEliminare() As Boolean
-        Return Permessi.HaPermesso(Utente.Ruolo, Permessi.AzionePermesso.Eliminazione)
+        Return Permessi.HaPermesso(CCFeature.Formulas, Permessi.AzionePermesso.Eliminazione)
     End Function
-    Private Sub tc_SelectedIndexChanged(sender As Object, e As TabControlEventArgs)
-        If e.TabPage Is tabFormule Then LayoutProporzionato()
+    Private Sub tc_SelectedIndexChanged(sender As Object, e As TabControlEventArgs) Handles TabControl1.Selected
+        If e.TabPage Is TabPage4 Then LayoutProporzionato()
+        ' The production tab shows the doses for the current batch quantity.
+        If e.TabPage Is TabPage3 Then RicalcolaDosiProduzione()
     End Sub
 
     Private Sub LayoutProporzionato()
@@ -77,7 +75,7 @@ Partial Public Class frmFormule
         ' An id of zero or less means there is no saved formula, so there are no files to list.
         If idFormulaSelezionata <= 0 Then
             dgvFiles.DataSource = Nothing
-            lblPercorso.Text = Traduzioni.Trad(clsCostanti.Testo_SelezionaFormula.msg)
+            lblFileStato.Text = Traduzioni.Trad(clsCostanti.Testo_SelezionaFormula.msg)
             AggiornaStatoAzioniFormule()
             Exit Sub
         End If
@@ -129,12 +127,12 @@ Partial Public Class frmFormule
                 dgvFiles.Columns(clsCostanti.Colonna_DimensioneFile_Formula.Nome).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             End If
 
-            lblPercorso.Text = dtFilesFormula.Rows.Count.ToString & Traduzioni.Trad(clsCostanti.Testo_FileTrovatiPerLaFormula.msg) & clsCostanti.Variabili.QC & Traduzioni.Trad(clsCostanti.Testo_CodiceFormula.msg)
+            lblFileStato.Text = dtFilesFormula.Rows.Count.ToString & Traduzioni.Trad(clsCostanti.Testo_FileTrovatiPerLaFormula.msg) & clsCostanti.Variabili.QC & Traduzioni.Trad(clsCostanti.Testo_CodiceFormula.msg)
 
         Catch ex As Exception
             ' On failure the grid is empty, so with no current row the row buttons get disabled.
             dgvFiles.DataSource = Nothing
-            lblPercorso.Text = Traduzioni.Trad(clsCostanti.Testo_ErroreLetturaFile.msg) & ex.Message
+            lblFileStato.Text = Traduzioni.Trad(clsCostanti.Testo_ErroreLetturaFile.msg) & ex.Message
         End Try
 
         AggiornaStatoAzioniFormule()
@@ -157,12 +155,12 @@ Partial Public Class frmFormule
         ' A selected row counts only while a formula is loaded.
         Dim rigaSelezionata As Boolean = formulaSelezionata AndAlso dgvFiles.CurrentRow IsNot Nothing
 
-        btnAggiungi.Enabled = formulaSelezionata AndAlso puoModificareFormula
-        btnApri.Enabled = rigaSelezionata
-        btnEsporta.Enabled = rigaSelezionata
-        btnElimina.Enabled = rigaSelezionata AndAlso PuoEliminare()
+        btnAggiungiFile.Enabled = formulaSelezionata AndAlso cuCanEdit
+        btnApriFile.Enabled = rigaSelezionata
+        btnSalvaFile.Enabled = rigaSelezionata
+        btnEliminaFile.Enabled = rigaSelezionata AndAlso PuoEliminare()
         ' CellEndEdit checks the same permission again before saving.
-        dgvFiles.ReadOnly = Not puoModificareFormula
+        dgvFiles.ReadOnly = Not cuCanEdit
 
     End Sub
 
@@ -225,7 +223,7 @@ Partial Public Class frmFormule
 
         ' The PictureBox is cleared before the previous image is disposed, so the control never
         ' holds a disposed image.
-        pbFile.Image = Nothing
+        picAnteprimaFile.Image = Nothing
 
         If immagineFormulaCorrente IsNot Nothing Then
             immagineFormulaCorrente.Dispose()
@@ -235,15 +233,15 @@ Partial Public Class frmFormule
         ' This form owns the image passed in. It stays in immagineFormulaCorrente and is disposed
         ' on the next call, including calls with Nothing.
         immagineFormulaCorrente = immagine
-        pbFile.Image = immagine
-        lblSelezioneFile.Text = If(immagine Is Nothing, testoAvviso, clsCostanti.Testo_VuotoNo.Valore)
-        lblSelezioneFile.Visible = (immagine Is Nothing)
+        picAnteprimaFile.Image = immagine
+        lblAnteprimaFile.Text = If(immagine Is Nothing, testoAvviso, clsCostanti.Testo_VuotoNo.Valore)
+        lblAnteprimaFile.Visible = (immagine Is Nothing)
     End Sub
 
 
-    Private Sub btnAggiungi_Click(sender As Object, e As EventArgs)
+    Private Sub btnAggiungi_Click(sender As Object, e As EventArgs) Handles btnAggiungiFile.Click
         ' Same conditions that enable the button.
-        If idFormulaFile <= 0 OrElse Not puoModificareFormula Then Exit Sub
+        If idFormulaFile <= 0 OrElse Not cuCanEdit Then Exit Sub
 
         Using ofd As New OpenFileDialog
             ofd.Filter = clsCostanti.Testo_FiltriFileImmagine.msg
@@ -278,7 +276,7 @@ Partial Public Class frmFormule
         End Using
     End Sub
 
-    Private Sub btnApri_Click(sender As Object, e As EventArgs)
+    Private Sub btnApri_Click(sender As Object, e As EventArgs) Handles btnApriFile.Click
         Dim idFileFormula As Integer
         Dim nomeFile As String = clsCostanti.Testo_VuotoNo.Valore
         Dim percorsoFileFormula As String = clsCostanti.Testo_VuotoNo.Valore
@@ -313,7 +311,7 @@ Partial Public Class frmFormule
 
     End Sub
 
-    Private Sub btnEsporta_Click(sender As Object, e As EventArgs)
+    Private Sub btnEsporta_Click(sender As Object, e As EventArgs) Handles btnSalvaFile.Click
         Dim idFileFormula As Integer
         Dim nomeFile As String = clsCostanti.Testo_VuotoNo.Valore
         Dim percorsoFileFormula As String = clsCostanti.Testo_VuotoNo.Valore
@@ -337,7 +335,7 @@ Partial Public Class frmFormule
     End Sub
 
 
-    Private Sub btnElimina_Click(sender As Object, e As EventArgs)
+    Private Sub btnElimina_Click(sender As Object, e As EventArgs) Handles btnEliminaFile.Click
         If Not PuoEliminare() Then Exit Sub
 
         Dim idFileFormula As Integer
@@ -365,7 +363,7 @@ Partial Public Class frmFormule
 
     Private Sub dgvFiles_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs)
         ' Skips the header row and users without edit permission.
-        If e.RowIndex < 0 OrElse Not puoModificareFormula Then Exit Sub
+        If e.RowIndex < 0 OrElse Not cuCanEdit Then Exit Sub
         If dgvFiles.Columns(e.ColumnIndex).Name <> clsCostanti.Colonna_Descrizione.Nome Then Exit Sub
 
         Dim idFileFormula As Integer
@@ -384,6 +382,12 @@ Partial Public Class frmFormule
                             Traduzioni.Trad(clsCostanti.Testo_FormuleTitolo.msg),
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
+    End Sub
+
+    Private Sub dgvFiles_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs)
+        ' A double click on a row opens the file, like the open button; the header row is skipped.
+        If e.RowIndex < 0 Then Exit Sub
+        btnApri_Click(sender, EventArgs.Empty)
     End Sub
 
 #End Region
@@ -443,7 +447,7 @@ Partial Public Class frmFormule
             ' One call covers all ingredient ids; the sequence can contain the same id more than
             ' once.
             For Each disponibilita As KeyValuePair(Of Integer, Double) In Magazzino.DisponibilitaMaterie(
-                    ingredienti.Select(Function(riga) CInt(LeggiNumero(riga, clsCostanti.Colonna_LottoIndurenteID.Nome))))
+                    ingredienti.Select(Function(riga) CInt(ValoreCella(riga, caa.ccm.RA()))))
                 disponibilitaMaterie(disponibilita.Key) = disponibilita.Value
             Next
         Catch ex As Exception
@@ -453,8 +457,8 @@ Partial Public Class frmFormule
 
         ' Accumula il fabbisogno per materia e mostra la disponibilità.
         For Each riga As DataGridViewRow In ingredienti
-            Dim idIndurente As Integer = CInt(LeggiNumero(riga, clsCostanti.Colonna_LottoIndurenteID.Nome))
-            Dim necessario As Double = LeggiNumero(riga, clsCostanti.Colonna_Indurenti_QuantitaDosata.Nome)
+            Dim idIndurente As Integer = CInt(ValoreCella(riga, caa.ccm.RA()))
+            Dim necessario As Double = ValoreCella(riga, caa.ccm.Se())
             Dim giaNecessario As Double = 0
             ' Needs are summed per id, because one ingredient can appear in several rows. For
             ' example, rows of 2.5 and 1.5 for the same id give a need of 4.0, which is what gets
@@ -472,15 +476,15 @@ Partial Public Class frmFormule
         ' checking inside it would compare partial sums.
         Dim materieMancanti As New List(Of String)
         For Each riga As DataGridViewRow In ingredienti
-            Dim idIndurente As Integer = CInt(LeggiNumero(riga, clsCostanti.Colonna_LottoIndurenteID.Nome))
-            Dim codice As String = Convert.ToString(riga.Cells(clsCostanti.Colonna_Codice.Nome).Value)
+            Dim idIndurente As Integer = CInt(ValoreCella(riga, caa.ccm.RA()))
+            Dim codice As String = Convert.ToString(riga.Cells(caa.ccm.mr()).Value)
             ' Each code is listed once, even when several rows share it.
             If IdentificaIndurenteProblematico(idIndurente) AndAlso Not materieMancanti.Contains(codice) Then
                 materieMancanti.Add(codice)
             End If
         Next
 
-        Dim quantitaTesto As String = Magazzino.FormattaKg(ConvertiNumero(txtQuantitaProduzione.Text))
+        Dim quantitaTesto As String = Magazzino.FormattaKg(ParseNumero(TextBoxKg.Text))
 
         If materieMancanti.Count = 0 Then
             txtIndicazioniProduzione.Text = clsCostanti.Testo_PrefissoOk.Valore &
@@ -528,16 +532,16 @@ Partial Public Class frmFormule
            dgvIndurentiDose.Columns(e.ColumnIndex).Name = clsCostanti.Colonna_Indurente_NecessarioProduzione.Nome Then
 
             Dim idIndurente As Integer =
-                CInt(LeggiNumero(dgvIndurentiDose.Rows(e.RowIndex), clsCostanti.Colonna_LottoIndurenteID.Nome))
+                CInt(ValoreCella(dgvIndurentiDose.Rows(e.RowIndex), caa.ccm.RA()))
 
             If IdentificaIndurenteProblematico(idIndurente) Then
                 e.CellStyle.ForeColor = StileApp.TemaRosso
-                e.CellStyle.Font = fontGrassetto
+                e.CellStyle.Font = cuAppFontBold
             End If
         End If
     End Sub
 
-    Private Sub btnProduci_Click(sender As Object, e As EventArgs)
+    Private Sub btnProduci_Click(sender As Object, e As EventArgs) Handles btnProduci.Click
         ' Permission is checked again here, whatever the button state.
         If Not Permessi.HaPermesso(clsCostanti.Azione_Produzione_Indicazioni_Modifica.Nome, Permessi.AzionePermesso.Modifica) Then
             MessageBox.Show(Traduzioni.Trad(clsCostanti.Testo_PermessoProduzioneNegato.msg),
@@ -553,8 +557,8 @@ Partial Public Class frmFormule
         ' A new or unsaved formula must be saved before producing. After SalvaFormula the id and
         ' the flag are checked again, since a save that returns True still has to leave a saved id
         ' with no pending changes.
-        If IDFormula = 0 OrElse modificheNonSalvate Then
-            If Not puoModificareFormula Then
+        If cop = 0 OrElse cuHasUnsavedChanges Then
+            If Not cuCanEdit Then
                 MessageBox.Show(Traduzioni.Trad(clsCostanti.Testo_FormulaNonSalvataSolaLettura.msg),
                                 Traduzioni.Trad(clsCostanti.Testo_ProduzioneTitolo.msg),
                                 MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -564,18 +568,18 @@ Partial Public Class frmFormule
             If MessageBox.Show(Traduzioni.Trad(clsCostanti.Testo_SalvareFormulaPrimaDiProdurre.msg),
                                Traduzioni.Trad(clsCostanti.Testo_ProduzioneTitolo.msg),
                                MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes OrElse
-               Not SalvaFormula() OrElse IDFormula = 0 OrElse modificheNonSalvate Then
+               Not SalvaFormula() OrElse cop = 0 OrElse cuHasUnsavedChanges Then
                 Exit Sub
             End If
         End If
 
-        Dim quantita As Double = ConvertiNumero(txtQuantitaProduzione.Text)
+        Dim quantita As Double = ParseNumero(TextBoxKg.Text)
         ' Zero or negative quantities stop here.
         If quantita <= 0 Then
             MessageBox.Show(Traduzioni.Trad(clsCostanti.Testo_QuantitaProduzioneNonValida.msg),
                             Traduzioni.Trad(clsCostanti.Testo_ProduzioneTitolo.msg),
                             MessageBoxButtons.OK, MessageBoxIcon.Information)
-            txtQuantitaProduzione.Focus()
+            TextBoxKg.Focus()
             Exit Sub
         End If
 
@@ -590,9 +594,9 @@ Partial Public Class frmFormule
         For Each riga As DataGridViewRow In LeggiIngredientiProduzione()
             ' The percentage is summed for every row, including rows skipped below for a
             ' negligible dose.
-            percentualeTotale += LeggiNumero(riga, clsCostanti.Colonna_Indurenti_Percentuale.Nome)
-            Dim idIndurente As Integer = CInt(LeggiNumero(riga, clsCostanti.Colonna_LottoIndurenteID.Nome))
-            Dim necessario As Double = LeggiNumero(riga, clsCostanti.Colonna_Indurenti_QuantitaDosata.Nome)
+            percentualeTotale += ValoreCella(riga, caa.ccm.QV())
+            Dim idIndurente As Integer = CInt(ValoreCella(riga, caa.ccm.RA()))
+            Dim necessario As Double = ValoreCella(riga, caa.ccm.Se())
 
             ' Rows dosing 0.0005 or less create no withdrawal.
             If Not necessario <= 0.0005 Then
@@ -600,8 +604,8 @@ Partial Public Class frmFormule
                 If fabbisogno Is Nothing Then
                     fabbisogno = New Magazzino.Fabbisogno With {
                         .RawMaterialID = idIndurente,
-                        .Codice = Convert.ToString(riga.Cells(clsCostanti.Colonna_Codice.Nome).Value),
-                        .Descrizione = Convert.ToString(riga.Cells(clsCostanti.Colonna_Descrizione.Nome).Value)}
+                        .Codice = Convert.ToString(riga.Cells(caa.ccm.mr()).Value),
+                        .Descrizione = Convert.ToString(riga.Cells(caa.ccm.mS()).Value)}
                     fabbisogni.Add(fabbisogno)
                 End If
                 ' Rounded to 4 decimals at each addition. For example, 1.23456 + 2.00001 gives
@@ -636,11 +640,11 @@ Partial Public Class frmFormule
         Try
             Using connessione As Dati.SqliteConnection = ApriConnessione()
                 Using comando As New Dati.SqliteCommand(clsCostanti.Query_VersioneStatoFormula.Valore, connessione)
-                    comando.Parameters.AddWithValue(clsCostanti.Parametro_ID.Nome, IDFormula)
+                    comando.Parameters.AddWithValue(clsCostanti.Parametro_ID.Nome, cop)
                     Using lettore As Dati.SqliteDataReader = comando.ExecuteReader()
                         If lettore.Read() Then
                             versione = LeggiIntero(lettore, clsCostanti.Colonna_Versione.Nome)
-                            stato = LeggiTesto(lettore, clsCostanti.Colonna_Stato.Nome)
+                            stato = LeggiStringa(lettore, clsCostanti.Colonna_Stato.Nome)
                         End If
                     End Using
                 End Using
@@ -661,7 +665,7 @@ Partial Public Class frmFormule
         End If
 
         ' Code and description are passed trimmed.
-        Using frm As New FrmProduci(IDFormula, txtCodice.Text.Trim(), txtDescrizione.Text.Trim(), versione, quantita, fabbisogni)
+        Using frm As New FrmProduci(cop, TextBoxCode.Text.Trim(), TextBoxName.Text.Trim(), versione, quantita, fabbisogni)
             frm.StartPosition = FormStartPosition.CenterParent
             frm.ShowInTaskbar = False
 
@@ -681,6 +685,75 @@ Partial Public Class frmFormule
                 lotto.Prelievi = frm.PrelieviRegistrati
                 StampaEtichettaLotto(lotto)
             End If
+        End Using
+    End Sub
+
+    ''' <summary>The rows of the dose grid, without the new-row placeholder.</summary>
+    Private Function LeggiIngredientiProduzione() As List(Of DataGridViewRow)
+        Return dgvIndurentiDose.Rows.Cast(Of DataGridViewRow)().Where(Function(riga) Not riga.IsNewRow).ToList()
+    End Function
+
+    ''' <summary>
+    ''' Fills the dose grid from the formula's valid rows. Each dose is the batch quantity times the
+    ''' row's percentage, rounded to 4 decimals: 12.5% of 200 kg gives 25 kg. The stock column is
+    ''' then refreshed by AggiornaPannelloIndicazioniProduzione.
+    ''' </summary>
+    Private Sub RicalcolaDosiProduzione()
+        dgvFormula.EndEdit()
+        If dgvIndurentiDose.Columns.Count = 0 Then
+            ' Same column names as the formula grid, so ValoreCella reads these rows too.
+            dgvIndurentiDose.Columns.Add(caa.ccm.RA(), Traduzioni.Trad("FOR-GRD-001"))
+            dgvIndurentiDose.Columns.Add(caa.ccm.mr(), Traduzioni.Trad("FOR-GRD-002"))
+            dgvIndurentiDose.Columns.Add(caa.ccm.mS(), Traduzioni.Trad("FOR-GRD-003"))
+            dgvIndurentiDose.Columns.Add(caa.ccm.QV(), Traduzioni.Trad("FOR-GRD-006"))
+            dgvIndurentiDose.Columns.Add(caa.ccm.Se(), Traduzioni.Trad("FOR-GRD-007"))
+            dgvIndurentiDose.Columns.Add(clsCostanti.Colonna_Indurente_NecessarioProduzione.Nome, Traduzioni.Trad(clsCostanti.Colonna_Indurente_NecessarioProduzione.Nome))
+            dgvIndurentiDose.Columns(caa.ccm.RA()).Visible = False
+        End If
+
+        Dim quantita As Double = ParseNumero(TextBoxKg.Text)
+        dgvIndurentiDose.Rows.Clear()
+        For Each riga As DataGridViewRow In RigheValide()
+            Dim percentuale As Double = ValoreCella(riga, caa.ccm.QV())
+            dgvIndurentiDose.Rows.Add(ValoreCella(riga, caa.ccm.RA()), riga.Cells(caa.ccm.mr()).Value, riga.Cells(caa.ccm.mS()).Value,
+                                      percentuale, Math.Round(quantita * percentuale / 100.0, 4), 0.0)
+        Next
+        AggiornaPannelloIndicazioniProduzione()
+    End Sub
+
+    Private Sub btnModificaIndicazioniProduzione_Click(sender As Object, e As EventArgs) Handles btnModificaIndicazioniProduzione.Click
+        ' Recomputes the doses and the stock check for the quantity now in the batch field.
+        RicalcolaDosiProduzione()
+    End Sub
+
+    ''' <summary>
+    ''' Prints the lot label: formula code and name, lot code, production date and one line per
+    ''' withdrawn raw-material lot (material code, lot, kg). The print preview opens first, and the
+    ''' user prints from it.
+    ''' </summary>
+    Private Sub StampaEtichettaLotto(lotto As LottoProdotto)
+        Dim righe As New List(Of String) From {
+            TextBoxCode.Text.Trim() & caa.ccm.bK() & TextBoxName.Text.Trim(),
+            lotto.CodiceLotto,
+            lotto.DataProduzione.ToString(Global.A.DatabaseInit.FormatoDataOra, CultureInfo.CurrentCulture)}
+        For Each prelievo As Magazzino.Prelievo In lotto.Prelievi
+            righe.Add(GetMaterialCode(prelievo.RawMaterialID) & caa.ccm.bK() & prelievo.BatchCode & caa.ccm.bK() & Magazzino.FormattaKg(prelievo.Kg))
+        Next
+
+        Using documento As New System.Drawing.Printing.PrintDocument()
+            AddHandler documento.PrintPage,
+                Sub(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
+                    Dim y As Single = e.MarginBounds.Top
+                    For indice As Integer = 0 To righe.Count - 1
+                        ' The lot code, on the second line, is printed in the title font.
+                        Dim carattere As Font = If(indice = 1, cuAppFontTitle, cuAppFont)
+                        e.Graphics.DrawString(righe(indice), carattere, Brushes.Black, e.MarginBounds.Left, y)
+                        y += carattere.GetHeight(e.Graphics) + 4
+                    Next
+                End Sub
+            Using anteprima As New PrintPreviewDialog With {.Document = documento}
+                anteprima.ShowDialog(Me)
+            End Using
         End Using
     End Sub
 

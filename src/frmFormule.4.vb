@@ -9,14 +9,6 @@ Partial Public Class frmFormule
 
     Private cop As Integer                  ' ID formula corrente (0 se nuova)
     Private coq As Boolean                  ' True quando l'interfaccia è pronta
-    Private cor As Boolean                  ' True se ci sono modifiche non salvate
-    Private cos As Boolean                  ' True durante caricamento programmatico
-
-    ' Font dei testi formattati
-    Private cox As Font
-    Private coy As Font
-    Private coz As Font
-
     ' Totali dell'ultimo calcolo
     Private cpa As TotaliFormula
     Private cpc As Double                   ' Equivalenti da reticolare con isocianati
@@ -24,8 +16,8 @@ Partial Public Class frmFormule
     Private cpe As Double                   ' Grammi totali della formula
 
     ' Indurenti disponibili
-    Private ReadOnly cpf As List(Of Indurente)
-    Private ReadOnly cpg As List(Of Indurente)
+    Private ReadOnly cpf As New List(Of Indurente)
+    Private ReadOnly cpg As New List(Of Indurente)
 
     ' Colore predefinito del testo
     Private ReadOnly cpi As Color
@@ -46,8 +38,8 @@ Partial Public Class frmFormule
         Dim rapportoNCO, rapportoEpossidico, spessoreUmido, resa As Double
 
         ' Without columns, every named cell lookup below would fail. LoadFormula creates them with
-        ' CreaColonne.
-        If dgvComponenti.Columns.Count = 0 Then
+        ' InizializzaGrigliaMP.
+        If dgvFormula.Columns.Count = 0 Then
             Return
         End If
 
@@ -57,17 +49,17 @@ Partial Public Class frmFormule
         cpe = 0.0
         cpa = Nothing
 
-        quantita = LeggiNumero(txtQuantita.Text)
+        quantita = ParseNumero(TextBoxKg.Text)
         ' With no positive quantity, only a message is shown. The grid, the warnings and cpa stay
         ' as they are, with cpa left Nothing.
         If quantita <= 0.0 Then
-            pnlRiepilogo.MostraMessaggio(Traduzioni.Trad(caa.ccm.sM()), Traduzioni.Trad(caa.ccm.SJ()))
+            ctlRiepilogo.MostraMessaggio(Traduzioni.Trad(caa.ccm.sM()), Traduzioni.Trad(caa.ccm.SJ()))
             Return
         End If
-        spessore = LeggiNumero(txtSpessore.Text)
+        spessore = ParseNumero(TextBoxDFT.Text)
 
         ' --- Calcolo grammi e volumi per riga ---
-        For Each riga As DataGridViewRow In dgvComponenti.Rows
+        For Each riga As DataGridViewRow In dgvFormula.Rows
             ' The grid's empty new-row placeholder holds no component and is skipped.
             If Not riga.IsNewRow Then
 
@@ -245,15 +237,15 @@ Partial Public Class frmFormule
 
     Private Sub ScriviParagrafo(casella As RichTextBox, testo As String)
         ' A paragraph ends with a blank line after the text.
-        ScriviTesto(casella, testo & Environment.NewLine & Environment.NewLine, cpi, coz)
+        ScriviTesto(casella, testo & Environment.NewLine & Environment.NewLine, cpi, cuAppFontTitle)
     End Sub
 
     Private Sub ScriviVoce(casella As RichTextBox, etichetta As String, valore As String, Optional colore As Color = Nothing)
         ' The Nothing default arrives as Color.Empty, which selects the default text colour cpi.
         Dim coloreValore As Color = If(colore.IsEmpty, cpi, colore)
 
-        ScriviTesto(casella, etichetta & caa.ccm.nh(), Color.Black, cox)
-        ScriviTesto(casella, valore & Environment.NewLine, coloreValore, coy)
+        ScriviTesto(casella, etichetta & caa.ccm.nh(), Color.Black, cuAppFont)
+        ScriviTesto(casella, valore & Environment.NewLine, coloreValore, cuAppFontBold)
     End Sub
 
     Private Sub ScriviSeparatore(casella As RichTextBox, lunghezza As Integer, rigaVuota As Boolean)
@@ -262,7 +254,7 @@ Partial Public Class frmFormule
         Dim testo As String = New String("-"c, lunghezza) & Environment.NewLine
         If rigaVuota Then testo &= Environment.NewLine
 
-        ScriviTesto(casella, testo, Color.LightGray, cox)
+        ScriviTesto(casella, testo, Color.LightGray, cuAppFont)
     End Sub
 
     ' Aggiorna il pannello di riepilogo con riquadri e sezioni.
@@ -282,8 +274,8 @@ Partial Public Class frmFormule
         Dim blu As Color = Color.FromArgb(25, 65, 105)
 
         ' Determina colore e valore del riquadro VOC.
-        Dim categoria As LimitiVOC.CategoriaVOC = CategoriaVOCSelezionata()
-        Dim statoVOCCorrente As Integer = StatoVOC(vocGL)   ' 0 = ok, 1 = warning, 2 = errore
+        Dim categoria As LimitiVOC.CategoriaVOC = LeggiCategoriaVOC()
+        Dim statoVOCCorrente As Integer = LeggiStimoloVOC(vocGL)   ' 0 = ok, 1 = warning, 2 = errore
         ' Red for error, orange for warning, blue when no category is selected, and green
         ' otherwise.
         Dim coloreVOC As Color = If(statoVOCCorrente = 2, rosso,
@@ -326,7 +318,7 @@ Partial Public Class frmFormule
         }
 
         ' Crea una riga nome/valore
-        Dim creaRiga = Function(nome As String, valore As String) New RiepilogoFormula.Riga() With {.Nome = nome,
+        Dim creaRiga = Function(nome As String, valore As String) New RiepilogoFormula.Riga() With {.Etichetta = nome,
                                                                                                    .Valore = valore}
 
         ' Sezione totali
@@ -416,13 +408,13 @@ Partial Public Class frmFormule
                         resa.ToString(caa.ccm.FA()) & caa.ccm.sY()))
 
         ' Imposta pannello riepilogo
-        pnlRiepilogo.Imposta(Traduzioni.Trad(caa.ccm.sM()), riquadri,
+        ctlRiepilogo.Imposta(Traduzioni.Trad(caa.ccm.sM()), riquadri,
                      New List(Of RiepilogoFormula.Sezione) From {
                          sezioneTotali, sezionePigmenti, sezioneVOC, sezioneProprieta, sezioneFilm
                      })
 
         ' Proprietà stimate del film
-        pnlProprietaFilm.Imposta(TryCast(cboProfiloFilm?.SelectedItem, FilmProprieta.ProfiloFilm), If(cpvc > 0, pvc / cpvc, 0.0),
+        grfFilm.Imposta(TryCast(cboFamigliaFilm?.SelectedItem, FilmProprieta.ProfiloFilm), If(cpvc > 0, pvc / cpvc, 0.0),
                     Traduzioni.Trad(caa.ccm.sL()))
 
     End Sub
@@ -433,7 +425,7 @@ Partial Public Class frmFormule
               ph As Double, viscosita As Double,
               solidiVolume As Double, spessore As Double)
 
-        txtAvvisi.Clear()
+        txtWarnings.Clear()
 
         Dim errore As Boolean = False
         Dim avviso As Boolean = False
@@ -452,11 +444,11 @@ Partial Public Class frmFormule
             AggiungiAvviso(Traduzioni.Trad(caa.ccm.sz())) : avviso = True
         End If
 
-        Dim indice As Double = RapportoStechiometrico()
+        Dim indice As Double = IndurenteModeMultiplier
         ' The epoxy ratio is epoxy over amine equivalents, so it is compared against the
         ' reciprocal of the index. For example, an index of 1.1 gives 0.909 and an accepted band
         ' of 0.859 to 0.959.
-        Dim indiceInverso As Double = 1 / RapportoStechiometrico()
+        Dim indiceInverso As Double = 1 / IndurenteModeMultiplier
 
         ' Verifica rapporti stechiometrici
         If rapportoNCO > 0 AndAlso Math.Abs(rapportoNCO - indice) > 0.05 Then
@@ -491,17 +483,17 @@ Partial Public Class frmFormule
         End If
 
         ' Verifica limiti VOC
-        Select Case StatoVOC(cpa.VOCGL)
+        Select Case LeggiStimoloVOC(cpa.VOCGL)
             Case 1
-                AggiungiAvviso(MessaggioVOC(cpa.VOCGL))
+                AggiungiAvviso(ILimiteTooltip(cpa.VOCGL))
                 avviso = True
 
             Case 2
-                AggiungiAvviso(MessaggioVOC(cpa.VOCGL))
+                AggiungiAvviso(ILimiteTooltip(cpa.VOCGL))
                 errore = True
         End Select
 
-        For Each stima As FilmProprieta.StimaFilm In StimeFilm(If(cpvc > 0, pvc / cpvc, 0))
+        For Each stima As FilmProprieta.StimaFilm In StimeProfiloSelezionato(If(cpvc > 0, pvc / cpvc, 0))
             ' Level 0 adds nothing, level 1 adds a warning and level 2 adds an error.
             If stima.Livello >= 1 Then
 
@@ -520,21 +512,21 @@ Partial Public Class frmFormule
         Next
 
         ' Applica colore, o il messaggio di esito positivo se non ci sono problemi
-        If txtAvvisi.TextLength = 0 Then
-            txtAvvisi.Text = Traduzioni.Trad(caa.ccm.TE())
-            txtAvvisi.ForeColor = Color.Black
-            txtAvvisi.Font = cox
+        If txtWarnings.TextLength = 0 Then
+            txtWarnings.Text = Traduzioni.Trad(caa.ccm.TE())
+            txtWarnings.ForeColor = Color.Black
+            txtWarnings.Font = cuAppFont
         ElseIf errore Then
-            txtAvvisi.ForeColor = Color.Red
-            txtAvvisi.Font = coy
+            txtWarnings.ForeColor = Color.Red
+            txtWarnings.Font = cuAppFontBold
         ElseIf avviso Then
-            txtAvvisi.ForeColor = Color.DarkOrange
-            txtAvvisi.Font = coy
+            txtWarnings.ForeColor = Color.DarkOrange
+            txtWarnings.Font = cuAppFontBold
         End If
     End Sub
 
     Private Sub AggiungiAvviso(testo As String)
-        txtAvvisi.AppendText(caa.ccm.Te() & testo & caa.ccm.cJ())
+        txtWarnings.AppendText(caa.ccm.Te() & testo & caa.ccm.cJ())
     End Sub
 
     Private Sub CaricaIndurenti()
@@ -551,8 +543,8 @@ Partial Public Class frmFormule
                 Using comando As New SqliteCommand(sql, connessione)
                     Using lettore As SqliteDataReader = comando.ExecuteReader()
                         While lettore.Read()
-                            Dim codice As String = LeggiTesto(lettore, caa.ccm.mr())
-                            Dim descrizione As String = LeggiTesto(lettore, caa.ccm.mS())
+                            Dim codice As String = LeggiStringa(lettore, caa.ccm.mr())
+                            Dim descrizione As String = LeggiStringa(lettore, caa.ccm.mS())
                             Dim pesoNCO As Double = LeggiDouble(lettore, caa.ccm.qX())
                             Dim pesoAmminico As Double = LeggiDouble(lettore, caa.ccm.qV())
 
@@ -574,15 +566,15 @@ Partial Public Class frmFormule
     ' Suggerisce il dosaggio degli indurenti in base agli equivalenti della formula.
     Private Sub SuggerisciIndurenti()
         Dim titolo As String = Traduzioni.Trad(caa.ccm.TG())
-        If LeggiNumero(txtQuantita.Text) <= 0 Then
-            pnlSuggerimenti.MostraMessaggio(titolo, Traduzioni.Trad(caa.ccm.Tg()))
+        If ParseNumero(TextBoxKg.Text) <= 0 Then
+            ctlIndurenti.MostraMessaggio(titolo, Traduzioni.Trad(caa.ccm.Tg()))
             Return
         End If
 
         ' cpc and cpd come from the last CalcolaFormula. When both are zero, there is nothing to
         ' dose.
         If cpc <= 0 AndAlso cpd <= 0 Then
-            pnlSuggerimenti.MostraMessaggio(titolo, Traduzioni.Trad(caa.ccm.TH()))
+            ctlIndurenti.MostraMessaggio(titolo, Traduzioni.Trad(caa.ccm.TH()))
             Return
         End If
 
@@ -591,7 +583,7 @@ Partial Public Class frmFormule
         If cpc > 0 Then sezioni.Add(CreaSezioneIndurente(True, cpc, cpe)) ' Isocianati
         If cpd > 0 Then sezioni.Add(CreaSezioneIndurente(False, cpd, cpe)) ' Ammine
 
-        pnlSuggerimenti.Imposta(titolo, sezioni)
+        ctlIndurenti.Imposta(titolo, sezioni)
     End Sub
 
     Private Function CreaSezioneIndurente(isocianati As Boolean, equivalenti As Double, grammiBase As Double) As SuggerimentiIndurenti.Sezione
@@ -599,18 +591,18 @@ Partial Public Class frmFormule
         Dim sezione As New SuggerimentiIndurenti.Sezione() With {
             .Titolo = If(isocianati, Traduzioni.Trad(caa.ccm.TI()),
                          Traduzioni.Trad(caa.ccm.Th())).TrimEnd(":"c, " "c),
-            .Colore = If(isocianati, pnlSuggerimenti.ColoreIsocianati, pnlSuggerimenti.ColoreAmmine),
+            .Colore = If(isocianati, ctlIndurenti.ColoreIsocianati, ctlIndurenti.ColoreAmmine),
             .Messaggio = Traduzioni.Trad(caa.ccm.Ti())
         }
 
         sezione.Informazioni.Add(Traduzioni.Trad(caa.ccm.TJ()).TrimEnd(":"c, " "c) & caa.ccm.nh() & grammiBase.ToString(caa.ccm.no()) & caa.ccm.sP())
-        sezione.Informazioni.Add(Traduzioni.Trad(caa.ccm.Tj()).TrimEnd(":"c, " "c) & caa.ccm.nh() & RapportoStechiometrico().ToString(caa.ccm.FA()))
+        sezione.Informazioni.Add(Traduzioni.Trad(caa.ccm.Tj()).TrimEnd(":"c, " "c) & caa.ccm.nh() & IndurenteModeMultiplier.ToString(caa.ccm.FA()))
 
         For Each voce As Indurente In elenco
             ' Hardener grams are the base equivalents times the hardener's equivalent weight times
             ' the index. For example, 0.5 eq × 200 g/eq × 1.0 gives 100 g. With 400 g of base, the
             ' ratio is 25 per 100, the total is 500 g and part B is 20%.
-            Dim parteB As Double = equivalenti * voce.PesoEquivalente * RapportoStechiometrico()
+            Dim parteB As Double = equivalenti * voce.PesoEquivalente * IndurenteModeMultiplier
             Dim rapporto As Double = If(grammiBase > 0, parteB / grammiBase * 100.0, 0.0)
             Dim totale As Double = grammiBase + parteB
             Dim frazione As Double = If(totale > 0, parteB / totale * 100.0, 0.0)
@@ -644,15 +636,15 @@ Partial Public Class frmFormule
 
     Public Sub LoadFormula(formulaID As Integer)
 
-        ' cos stays True while the grid is filled in code. The Finally block clears it even when
-        ' loading throws.
-        cos = True
+        ' cuIsInitializing stays True while the grid is filled in code. The Finally block clears it
+        ' even when loading throws.
+        cuIsInitializing = True
         Try
-            If dgvComponenti.Columns.Count = 0 Then
-                CreaColonne()
+            If dgvFormula.Columns.Count = 0 Then
+                InizializzaGrigliaMP()
             End If
 
-            dgvComponenti.Rows.Clear()
+            dgvFormula.Rows.Clear()
 
             Using connessione As SqliteConnection = ApriConnessione()
                 Dim sql As String
@@ -670,12 +662,12 @@ Partial Public Class frmFormule
                         End If
 
                         cop = LeggiIntero(lettore, caa.ccm.mq())
-                        txtCodice.Text = LeggiTesto(lettore, caa.ccm.NN())
-                        txtNome.Text = LeggiTesto(lettore, caa.ccm.Nn())
-                        txtDescrizione.Text = LeggiTesto(lettore, caa.ccm.mS())
-                        ImpostaCategoria(LeggiTesto(lettore, caa.ccm.OP()))
-                        ImpostaIndice(LeggiDouble(lettore, caa.ccm.TO()))
-                        ImpostaProfilo(LeggiTesto(lettore, caa.ccm.Op()))
+                        TextBoxCode.Text = LeggiStringa(lettore, caa.ccm.NN())
+                        TextBoxName.Text = LeggiStringa(lettore, caa.ccm.Nn())
+                        txtFormulaNotes.Text = LeggiStringa(lettore, caa.ccm.mS())
+                        SelezionaCategoriaVOC(LeggiStringa(lettore, caa.ccm.OP()))
+                        ImpostaMoltiplicatoreIndurente(LeggiDouble(lettore, caa.ccm.TO()))
+                        SelezionaProfiloAutomatico(LeggiStringa(lettore, caa.ccm.Op()))
                     End Using
                 End Using
 
@@ -697,10 +689,10 @@ Partial Public Class frmFormule
 
                     Using lettore As SqliteDataReader = comando.ExecuteReader()
                         While lettore.Read()
-                            Dim riga As DataGridViewRow = dgvComponenti.Rows(dgvComponenti.Rows.Add())
+                            Dim riga As DataGridViewRow = dgvFormula.Rows(dgvFormula.Rows.Add())
 
                             For Each colonna As String In colonneTesto
-                                riga.Cells(colonna).Value = LeggiTesto(lettore, colonna)
+                                riga.Cells(colonna).Value = LeggiStringa(lettore, colonna)
                             Next
 
                             For Each colonna As String In colonneNumeri
@@ -712,12 +704,12 @@ Partial Public Class frmFormule
 
             End Using
             ' Unsaved changes are reset only when the load completes without an exception.
-            cor = False
+            cuHasUnsavedChanges = False
         Catch ex As Exception
             MessageBox.Show(ex.Message, Traduzioni.Trad(caa.ccm.Tp()),
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            cos = False
+            cuIsInitializing = False
         End Try
 
         ' Assicura rinumerazione e nessuna modifica residua
@@ -726,12 +718,18 @@ Partial Public Class frmFormule
 
     End Sub
 
-    Private Sub frmFormule_Chiusura(sender As Object, e As EventArgs) Handles Me.FormClosing, Me.FormClosed
+    ''' <summary>Writes each row's position, from 1, in its row header.</summary>
+    Private Sub RinumeraRighe()
+        For Each riga As DataGridViewRow In dgvFormula.Rows
+            If Not riga.IsNewRow Then riga.HeaderCell.Value = (riga.Index + 1).ToString()
+        Next
+    End Sub
 
-        ' This handler serves both FormClosing and FormClosed, so SalvaFormula runs for each
-        ' event. Its result is ignored here and closing is not cancelled.
-        SalvaFormula()
-
+    ''' <summary>After a load: recalculates and refreshes the price and obsolete notices and the files tab.</summary>
+    Private Sub AggiornaStato()
+        aggiornaAbilitazioneInteraFormula()
+        AggiornaAvvisi()
+        LayoutProporzionato()
     End Sub
 
     Private Function SalvaFormula() As Boolean
@@ -748,35 +746,20 @@ Partial Public Class frmFormule
 
             ' Nuovo record
             If cop = 0 Then
-                Dim codice As String = txtCodice.Text.Trim()
-                Dim nome As String = txtNome.Text.Trim()
+                Dim nome As String = TextBoxName.Text.Trim()
+                Dim versione As String = txtVersione.Text.Trim()
 
-                ' Verifica unicità codice
-                If Not VerificaCodice(codice, nome) Then
+                ' Name and version are asked for when missing; a blank answer stops the save.
+                If Not ChiediNomeVersione(nome, versione) Then
                     Return False
                 End If
 
-                Dim idPrecedente As Integer = cop
+                InserisciFormula(nome, versione)
 
-                InserisciFormula(codice, nome)
-
-                ' Se l'ID è cambiato propone di copiare i file della formula precedente
-                If idPrecedente > 0 AndAlso cop <> idPrecedente Then
-                    Dim numeroFile As Integer = FileFormule.ContaFileFormula(idPrecedente)
-                    If numeroFile > 0 Then
-                        If MessageBox.Show(
-                            Traduzioni.Trad(caa.ccm.TQ()) & numeroFile.ToString() & Traduzioni.Trad(caa.ccm.Tq()),
-                            Traduzioni.Trad(caa.ccm.TR()),
-                            MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-
-                            FileFormule.CopiaFileFormula(idPrecedente, cop)
-                        End If
-                    End If
-                End If
-
-                AggiornaElenco()
+                ' The files tab now lists the attachments of the new id.
+                LayoutProporzionato()
             Else
-                AggiornaFormula()
+                am()
             End If
 
             Return True
@@ -792,11 +775,11 @@ Partial Public Class frmFormule
     Private Function ValidaFormula() As Boolean
 
         ' Assicura il commit dei dati
-        dgvComponenti.EndEdit()
+        dgvFormula.EndEdit()
         RinumeraRighe()
 
         ' Verifica se esistono componenti
-        If ContaComponenti() = 0 Then
+        If aN() = 0 Then
             MessageBox.Show(Traduzioni.Trad(caa.ccm.TS()), Traduzioni.Trad(caa.ccm.Ts()),
                             MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return False
@@ -804,7 +787,7 @@ Partial Public Class frmFormule
 
         ' Verifica totale = 100%
         Dim totale As Double =
-                Aggregate riga As DataGridViewRow In dgvComponenti.Rows
+                Aggregate riga As DataGridViewRow In dgvFormula.Rows
                 Where Not riga.IsNewRow
                 Into Sum(ValoreCella(riga, caa.ccm.QV()))
 

@@ -4,8 +4,6 @@ Imports MacroMix.Dati
 Partial Public Class frmFormule
     Inherits Form
 
-    Private cmc As String
-
     ''' <summary>
     ''' Set only while A(percorso, script) runs; Nothing otherwise.
     ''' </summary>
@@ -14,7 +12,7 @@ Partial Public Class frmFormule
     ''' <summary>
     ''' Legge (o chiede) nome e versione della formula. Ritorna False se vuoto → abort.
     ''' </summary>
-    Private Function A(ByRef nome As String, ByRef versione As String) As Boolean
+    Private Function ChiediNomeVersione(ByRef nome As String, ByRef versione As String) As Boolean
 
         ' The user is prompted only for a missing value. ByRef hands the trimmed input back to the
         ' caller.
@@ -35,12 +33,13 @@ Partial Public Class frmFormule
     ''' <summary>INSERT formula + dettagli + snapshot in una transazione.</summary>
     Private Sub InserisciFormula(nome As String, versione As String)
 
-        ' A failed check returns without touching the database or telling the user.
-        If Not Global.A.G.A(Global.A.G.cca.a, 1, 0) Then Return
+        ' A failed check returns without touching the database; PuoAggiungere itself tells the user.
+        ' Formulas count under the Raccolte (collections) limit of the licence.
+        If Not Global.A.Licenza.PuoAggiungere(Global.A.Licenza.TipoLimite.Raccolte, 1, 0) Then Return
 
         Dim idFormula As Integer
 
-        Using conn As SqliteConnection = ao()
+        Using conn As SqliteConnection = ApriConnessione()
             Using trans As SqliteTransaction = conn.BeginTransaction()
                 Try
                     ' Duplicato → errore
@@ -57,8 +56,8 @@ Partial Public Class frmFormule
                     Using cmd As New SqliteCommand(sql, conn, trans)
                         cmd.Parameters.AddWithValue(caa.ccm.CV(), nome)
                         cmd.Parameters.AddWithValue(caa.ccm.Cv(), versione)
-                        cmd.Parameters.AddWithValue(caa.ccm.CW(), aB.Text.Trim)
-                        cmd.Parameters.AddWithValue(caa.ccm.NX(), If(Global.A.g.dtl, caa.ccm.Bv()))
+                        cmd.Parameters.AddWithValue(caa.ccm.CW(), txtFormulaNotes.Text.Trim)
+                        cmd.Parameters.AddWithValue(caa.ccm.NX(), If(Global.A.DatabaseInit.CurrentUser, caa.ccm.Bv()))
                         ' Same timestamp format as the log rows.
                         cmd.Parameters.AddWithValue(caa.ccm.Nx(), DateTime.Now.ToString(caa.ccm.bP()))
                         cmd.ExecuteNonQuery()
@@ -94,12 +93,12 @@ Partial Public Class frmFormule
         ' Form state changes only after Commit. After a failed insert cop stays 0, so the next
         ' save still takes the INSERT path.
         cop = idFormula
-        aF()
+        AggiornaAbilitazioni()
         ' am reads name and version back from these fields, so later updates use the values just
         ' inserted.
-        e.Text = nome
-        F.Text = versione
-        cor = False
+        TextBoxName.Text = nome
+        txtVersione.Text = versione
+        cuHasUnsavedChanges = False
 
         MessageBox.Show(Traduzioni.Trad(caa.ccm.Tw()), Traduzioni.Trad(caa.ccm.TX()), MessageBoxButtons.OK, MessageBoxIcon.Information)
 
@@ -112,14 +111,14 @@ Partial Public Class frmFormule
         ' first.
         If cop <= 0 Then Throw New InvalidOperationException(Traduzioni.Trad(caa.ccm.Tx()))
 
-        Dim nome As String = e.Text.Trim
-        Dim versione As String = F.Text.Trim
-        Dim note As String = aB.Text.Trim
+        Dim nome As String = TextBoxName.Text.Trim
+        Dim versione As String = txtVersione.Text.Trim
+        Dim note As String = txtFormulaNotes.Text.Trim
 
         If String.IsNullOrWhiteSpace(nome) Then Throw New InvalidOperationException(Traduzioni.Trad(caa.ccm.TY()))
         If String.IsNullOrWhiteSpace(versione) Then Throw New InvalidOperationException(Traduzioni.Trad(caa.ccm.Ty()))
 
-        Using conn As SqliteConnection = ao()
+        Using conn As SqliteConnection = ApriConnessione()
             Using trans As SqliteTransaction = conn.BeginTransaction()
                 Try
                     ' Pre-check duplicato: escluso l'id corrente
@@ -144,7 +143,7 @@ Partial Public Class frmFormule
                         cmd.Parameters.AddWithValue(caa.ccm.CV(), nome)
                         cmd.Parameters.AddWithValue(caa.ccm.Cv(), versione)
                         cmd.Parameters.AddWithValue(caa.ccm.CW(), note)
-                        cmd.Parameters.AddWithValue(caa.ccm.nS(), Global.A.g.A())
+                        cmd.Parameters.AddWithValue(caa.ccm.nS(), Global.A.DatabaseInit.Adesso())
                         cmd.Parameters.AddWithValue(caa.ccm.ta(), If(cambiata, 1, 0))
                         cmd.Parameters.AddWithValue(caa.ccm.Cr(), cop)
                         ' When no row is updated, the throw rolls back the version record written
@@ -163,7 +162,7 @@ Partial Public Class frmFormule
                     B(conn, trans, cop)
 
                     ' Versionatura
-                    VersioniFormule.RegistraVersione(conn, trans, cop, a(), caa.ccm.Bv(), Nothing)
+                    VersioniFormule.RegistraVersione(conn, trans, cop, NoteModifiche(), caa.ccm.Bv(), Nothing)
 
                     ' Log UPDATE
                     A(conn, trans, caa.ccm.br(), cop, caa.ccm.cC() & nome & caa.ccm.bK() & versione)
@@ -176,9 +175,9 @@ Partial Public Class frmFormule
             End Using
         End Using
 
-        cor = False
-        ' Reset after a successful update, together with cor.
-        cmc = caa.ccm.Bv()
+        cuHasUnsavedChanges = False
+        ' Reset after a successful update, together with cuHasUnsavedChanges.
+        _noteModifiche = caa.ccm.Bv()
 
         MessageBox.Show(Traduzioni.Trad(caa.ccm.tb()), Traduzioni.Trad(caa.ccm.TX()), MessageBoxButtons.OK, MessageBoxIcon.Information)
 
@@ -200,9 +199,9 @@ Partial Public Class frmFormule
 
         ' Same filter as InserisciDettagli and aN: the new row and ids <= 0 are ignored. If these
         ' filters diverge, a formula would look changed right after saving.
-        Dim correnti As List(Of (Integer, Double)) = d.Rows.Cast(Of DataGridViewRow)().
-            Where(Function(riga) Not riga.IsNewRow AndAlso CInt(A(riga, caa.ccm.RA())) > 0).
-            Select(Function(riga) (CInt(A(riga, caa.ccm.RA())), A(riga, caa.ccm.QV()))).ToList()
+        Dim correnti As List(Of (Integer, Double)) = dgvFormula.Rows.Cast(Of DataGridViewRow)().
+            Where(Function(riga) Not riga.IsNewRow AndAlso CInt(ValoreCella(riga, caa.ccm.RA())) > 0).
+            Select(Function(riga) (CInt(ValoreCella(riga, caa.ccm.RA())), ValoreCella(riga, caa.ccm.QV()))).ToList()
 
         ' A different count already means a change. This check also keeps the indexed loop below
         ' inside both lists.
@@ -238,13 +237,13 @@ Partial Public Class frmFormule
             Dim pFattore As SqliteParameter = cmd.Parameters.Add(caa.ccm.ca(), SqliteType.Real)
             Dim pTotale As SqliteParameter = cmd.Parameters.Add(caa.ccm.bL(), SqliteType.Real)
 
-            For Each riga As DataGridViewRow In d.Rows
+            For Each riga As DataGridViewRow In dgvFormula.Rows
                 If riga.IsNewRow Then Continue For
-                Dim idIngrediente As Integer = CInt(A(riga, caa.ccm.RA()))
+                Dim idIngrediente As Integer = CInt(ValoreCella(riga, caa.ccm.RA()))
                 ' Rows without a positive ingredient id are not saved.
                 If idIngrediente <= 0 Then Continue For
-                Dim quantita As Double = A(riga, caa.ccm.QV())
-                Dim fattore As Double = A(riga, caa.ccm.nN())
+                Dim quantita As Double = ValoreCella(riga, caa.ccm.QV())
+                Dim fattore As Double = ValoreCella(riga, caa.ccm.nN())
 
                 pIngrediente.Value = idIngrediente
                 pQuantita.Value = quantita
@@ -267,23 +266,24 @@ Partial Public Class frmFormule
 
         Using cmd As New SqliteCommand(caa.ccm.tD(), conn, trans)
             ' Snapshot dei settaggi globali combinati nella versione della formula
-            cmd.Parameters.AddWithValue(caa.ccm.bm(), cpa.A)
-            cmd.Parameters.AddWithValue(caa.ccm.Cs(), cpa.a)
-            cmd.Parameters.AddWithValue(caa.ccm.bL(), cpa.B)
-            cmd.Parameters.AddWithValue(caa.ccm.cF(), cpa.b)
-            cmd.Parameters.AddWithValue(caa.ccm.ca(), cpa.C)
-            cmd.Parameters.AddWithValue(caa.ccm.cf(), cpa.c)
-            cmd.Parameters.AddWithValue(caa.ccm.td(), Global.A.g.A())
-            cmd.Parameters.AddWithValue(caa.ccm.cG(), cpa.D)
-            cmd.Parameters.AddWithValue(caa.ccm.cg(), cpa.d)
-            cmd.Parameters.AddWithValue(caa.ccm.cH(), cpa.E)
-            cmd.Parameters.AddWithValue(caa.ccm.ch(), cpa.e)
-            cmd.Parameters.AddWithValue(caa.ccm.cI(), cpa.F)
-            cmd.Parameters.AddWithValue(caa.ccm.ci(), cpa.f)
-            ' Snapshot dei parametri della formula
-            cmd.Parameters.AddWithValue(caa.ccm.tE(), aJ())
-            cmd.Parameters.AddWithValue(caa.ccm.te(), aH())
-            cmd.Parameters.AddWithValue(caa.ccm.tF(), aq())
+            cmd.Parameters.AddWithValue(caa.ccm.bm(), cpa.Densita)
+            cmd.Parameters.AddWithValue(caa.ccm.Cs(), cpa.PVC)
+            cmd.Parameters.AddWithValue(caa.ccm.bL(), cpa.CPVC)
+            cmd.Parameters.AddWithValue(caa.ccm.cF(), cpa.VOCGL)
+            cmd.Parameters.AddWithValue(caa.ccm.ca(), cpa.CostoGrammo)
+            cmd.Parameters.AddWithValue(caa.ccm.cf(), cpa.CostoPer100)
+            cmd.Parameters.AddWithValue(caa.ccm.td(), Global.A.DatabaseInit.Adesso())
+            cmd.Parameters.AddWithValue(caa.ccm.cG(), cpa.VOCPercento)
+            cmd.Parameters.AddWithValue(caa.ccm.cg(), cpa.SolidiPeso)
+            cmd.Parameters.AddWithValue(caa.ccm.cH(), cpa.SolidiVolume)
+            cmd.Parameters.AddWithValue(caa.ccm.ch(), cpa.RapportoPB)
+            cmd.Parameters.AddWithValue(caa.ccm.cI(), cpa.PH)
+            cmd.Parameters.AddWithValue(caa.ccm.ci(), cpa.Viscosita)
+            ' Snapshot dei parametri della formula: VOC category, hardener index and film profile,
+            ' the three values LoadFormula sets back.
+            cmd.Parameters.AddWithValue(caa.ccm.tE(), LeggiSiglaCategoriaVOC())
+            cmd.Parameters.AddWithValue(caa.ccm.te(), IndurenteModeMultiplier)
+            cmd.Parameters.AddWithValue(caa.ccm.tF(), CodiceProfiloSelezionato())
             cmd.Parameters.AddWithValue(caa.ccm.Cr(), idFormula)
             cmd.ExecuteNonQuery()
         End Using
@@ -295,7 +295,7 @@ Partial Public Class frmFormule
 
         Using cmd As New SqliteCommand(caa.ccm.qS(), conn, trans)
             cmd.Parameters.AddWithValue(caa.ccm.bm(), DateTime.Now.ToString(caa.ccm.bP()))
-            cmd.Parameters.AddWithValue(caa.ccm.dx(), If(Global.A.g.dtl, caa.ccm.Bv()))
+            cmd.Parameters.AddWithValue(caa.ccm.dx(), If(Global.A.DatabaseInit.CurrentUser, caa.ccm.Bv()))
             cmd.Parameters.AddWithValue(caa.ccm.bN(), azione)
             cmd.Parameters.AddWithValue(caa.ccm.bO(), idRiferimento)
             cmd.Parameters.AddWithValue(caa.ccm.bo(), descrizione)
@@ -304,13 +304,13 @@ Partial Public Class frmFormule
 
     End Sub
 
-    Private Sub i(sender As Object, args As EventArgs)
+    Private Sub btnSaveAs_Click(sender As Object, args As EventArgs) Handles btnSaveAs.Click
 
         ' When coq is False the handler does nothing.
         If Not coq Then Return
 
         Try
-            If Not aM() Then Return
+            If Not ValidaFormula() Then Return
 
             Dim nome As String = InputBox(Traduzioni.Trad(caa.ccm.tf()), Traduzioni.Trad(caa.ccm.TR()), caa.ccm.Bv()).Trim
             If nome = caa.ccm.Bv() Then Return
@@ -319,32 +319,94 @@ Partial Public Class frmFormule
             Dim versione As String = InputBox(Traduzioni.Trad(caa.ccm.tG()), Traduzioni.Trad(caa.ccm.TR()), caa.ccm.Bv()).Trim
             If versione = caa.ccm.Bv() Then Return
 
+            Dim idPrecedente As Integer = cop
+
             InserisciFormula(nome, versione)
+
+            ' Se l'ID è cambiato propone di copiare i file della formula precedente
+            If idPrecedente > 0 AndAlso cop <> idPrecedente Then
+                Dim numeroFile As Integer = FileFormule.ContaFileFormula(idPrecedente)
+                If numeroFile > 0 Then
+                    If MessageBox.Show(
+                        Traduzioni.Trad(caa.ccm.TQ()) & numeroFile.ToString() & Traduzioni.Trad(caa.ccm.Tq()),
+                        Traduzioni.Trad(caa.ccm.TR()),
+                        MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
+
+                        FileFormule.CopiaFileFormula(idPrecedente, cop)
+                    End If
+                End If
+            End If
+
+            ' The files tab now lists the attachments of the new id.
+            LayoutProporzionato()
         Catch ex As Exception
             MessageBox.Show(ex.Message, Traduzioni.Trad(caa.ccm.tg()), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
 
-    Private Sub J(sender As Object, args As EventArgs)
+    ''' <summary>
+    ''' Archives the open formula with the confirmation, statements and log entry of the formula
+    ''' archive's delete, in one transaction, then closes the form. No is the default answer.
+    ''' </summary>
+    Private Sub btnDeleteFormula_Click(sender As Object, args As EventArgs) Handles btnDeleteFormula.Click
+
+        If cop <= 0 OrElse Not cuCanEdit OrElse Not PuoEliminare() Then Return
+
+        Dim nome As String = TextBoxName.Text.Trim, codice As String = TextBoxCode.Text.Trim
+        If MessageBox.Show(Traduzioni.Trad(caa.ccm.ql()) & nome & Traduzioni.Trad(caa.ccm.qM()) & codice & Traduzioni.Trad(caa.ccm.qm()) & caa.ccm.cJ() & Traduzioni.Trad(caa.ccm.qN()),
+                           Traduzioni.Trad(caa.ccm.qn()),
+                           MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Return
+
+        Try
+            Using conn As SqliteConnection = ApriConnessione()
+                Using trans As SqliteTransaction = conn.BeginTransaction()
+                    Try
+                        For Each sql As String In New String() {caa.ccm.qO(), caa.ccm.qo(), caa.ccm.qP()}
+                            Using cmd As New SqliteCommand(sql, conn, trans)
+                                cmd.Parameters.AddWithValue(caa.ccm.Cr(), cop)
+                                cmd.ExecuteNonQuery()
+                            End Using
+                        Next
+                        A(conn, trans, caa.ccm.qQ(), cop, caa.ccm.cC() & nome & caa.ccm.bK() & codice)
+                        trans.Commit()
+                    Catch
+                        trans.Rollback()
+                        Throw
+                    End Try
+                End Using
+            End Using
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Traduzioni.Trad(caa.ccm.qn()), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
+        End Try
+
+        ' Nothing is left to save in an archived formula, so closing does not ask.
+        cuHasUnsavedChanges = False
+        Close()
+
+    End Sub
+
+    Private Sub btnExportExcel_Click(sender As Object, args As EventArgs) Handles btnExportExcel.Click
 
         Try
             ' This commits the cell being edited, so its value is counted and exported.
-            d.EndEdit()
-            aj()
+            dgvFormula.EndEdit()
+            ' Recalculates, so the checks sheet reads the totals of the grid as it is now.
+            CalcolaFormula()
 
             ' With no active ingredient nothing is exported. The Catch below shows the message.
             If aN() = 0 Then Throw New InvalidOperationException(Traduzioni.Trad(caa.ccm.TS()))
 
             ' Nome e versione: valore predefinito se il campo è vuoto
-            Dim nome As String = If(e.Text.Trim = caa.ccm.Bv(), caa.ccm.tH(), e.Text.Trim)
-            Dim versione As String = If(F.Text.Trim = caa.ccm.Bv(), caa.ccm.th(), F.Text.Trim)
+            Dim nome As String = If(TextBoxName.Text.Trim = caa.ccm.Bv(), caa.ccm.tH(), TextBoxName.Text.Trim)
+            Dim versione As String = If(txtVersione.Text.Trim = caa.ccm.Bv(), caa.ccm.th(), txtVersione.Text.Trim)
 
             ' Chiede dove salvare
             Using dlg As New SaveFileDialog()
                 dlg.Title = Traduzioni.Trad(caa.ccm.SM())
                 dlg.Filter = Traduzioni.Trad(caa.ccm.Sm()) & caa.ccm.SN()
-                dlg.FileName = E(nome & caa.ccm.nW() & versione) & caa.ccm.Eg()
+                dlg.FileName = NomeFileSicuro(nome & caa.ccm.nW() & versione) & caa.ccm.Eg()
                 ' Cancelling the dialog ends the export without writing a file.
                 If Not dlg.ShowDialog() = DialogResult.OK Then Return
                 A(dlg.FileName)
@@ -365,7 +427,7 @@ Partial Public Class frmFormule
     Private Function aN() As Integer
 
         ' Counts the same rows InserisciDettagli would save.
-        Return d.Rows.Cast(Of DataGridViewRow)().Count(Function(riga) Not riga.IsNewRow AndAlso A(riga, caa.ccm.RA()) > 0)
+        Return dgvFormula.Rows.Cast(Of DataGridViewRow)().Count(Function(riga) Not riga.IsNewRow AndAlso ValoreCella(riga, caa.ccm.RA()) > 0)
 
     End Function
 
@@ -388,12 +450,12 @@ Partial Public Class frmFormule
 
         ' The workbook is disposed after SaveAs. A failure before SaveAs writes no file.
         Using wb As New XLWorkbook()
-            Dim elementi As List(Of cat) = an()
-            A(wb, elementi)
-            a(wb, elementi)
-            A(wb)
-            wb.Properties.Title = caa.ccm.tI() & e.Text.Trim
-            wb.Properties.Author = If(Global.A.g.dtl, caa.ccm.Bv())
+            Dim elementi As List(Of ComplianceRow) = BuildComplianceRows()
+            WriteComplianceSheet(wb, elementi)
+            AggiungiFoglioFasiBozza(wb, elementi)
+            AggiungiFoglioControlli(wb)
+            wb.Properties.Title = caa.ccm.tI() & TextBoxName.Text.Trim
+            wb.Properties.Author = If(Global.A.DatabaseInit.CurrentUser, caa.ccm.Bv())
             wb.SaveAs(percorso)
         End Using
 
@@ -466,7 +528,7 @@ Partial Public Class frmFormule
         ws.Cell(riga, colEtichetta1).Value = etichetta
         ws.Cell(riga, colValore1).Value = If(valore, caa.ccm.Bv())
 
-        B(ws.Range(riga, colEtichetta1, riga, colEtichetta2))
+        StileIntestazioneExcel(ws.Range(riga, colEtichetta1, riga, colEtichetta2))
 
         Dim intervalloValore As IXLRange = ws.Range(riga, colValore1, riga, colValore2)
         intervalloValore.Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Left
@@ -501,7 +563,7 @@ Partial Public Class frmFormule
 
         ws.Range(riga, colonna1, riga, colonna2).Merge()
         ws.Cell(riga, colonna1).Value = testo
-        B(ws.Range(riga, colonna1, riga, colonna2))
+        StileIntestazioneExcel(ws.Range(riga, colonna1, riga, colonna2))
         ws.Range(riga, colonna1, riga, colonna2).Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
 
         ' Riga sotto - nota

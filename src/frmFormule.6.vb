@@ -5,7 +5,6 @@ Partial Public Class frmFormule
     Inherits System.Windows.Forms.Form
 
     Private _approval As ApprovalInfo
-    Private _totals As FormulaTotals
 
 #Region "COMPLIANCE"
 
@@ -42,31 +41,31 @@ Partial Public Class frmFormule
 
             ' The new-row placeholder and rows without a positive material id are skipped,
             ' matching the rows LoadSafetySheets looks up.
-            If gridRow.IsNewRow OrElse CellNumber(gridRow, Literals.Str.ColMaterialId) <= 0 Then Continue For
+            If gridRow.IsNewRow OrElse ValoreCella(gridRow, caa.ccm.RA()) <= 0 Then Continue For
 
-            Dim phase As String = Convert.ToString(gridRow.Cells(Literals.Str.ColPhase).Value)
-            Dim stepName As String = Convert.ToString(gridRow.Cells(Literals.Str.ColStep).Value)
-            Dim code As String = GetPhaseCode(phase, stepName)
+            Dim phase As String = Convert.ToString(gridRow.Cells(caa.ccm.Qu()).Value)
+            Dim stepName As String = Convert.ToString(gridRow.Cells(caa.ccm.mS()).Value)
+            Dim code As String = ClassificaMateria(phase, stepName)
 
             Dim sheet As SchedaSicurezza = Nothing
             ' A material with no loaded sheet leaves sheet as Nothing and is treated as not
             ' registered below.
-            sheets.TryGetValue(CInt(CellNumber(gridRow, Literals.Str.ColMaterialId)), sheet)
+            sheets.TryGetValue(CInt(ValoreCella(gridRow, caa.ccm.RA())), sheet)
 
             ' SignalWord is only read from sheet when this is True, so a missing sheet never
             ' dereferences Nothing.
             Dim registered As Boolean = sheet IsNot Nothing AndAlso sheet.Registrata
 
             rows.Add(New ComplianceRow() With {
-                .MaterialId = CInt(CellNumber(gridRow, Literals.Str.ColMaterialId)),
-                .Code = GetMaterialCode(CInt(CellNumber(gridRow, Literals.Str.ColMaterialId))),
-                .PhaseOrder = GetPhaseOrder(code),
+                .MaterialId = CInt(ValoreCella(gridRow, caa.ccm.RA())),
+                .Code = GetMaterialCode(CInt(ValoreCella(gridRow, caa.ccm.RA()))),
+                .PhaseOrder = OrdineCategoria(code),
                 .Phase = code,
-                .Name = Convert.ToString(gridRow.Cells(Literals.Str.ColName).Value),
-                .Description = Convert.ToString(gridRow.Cells(Literals.Str.ColDescription).Value),
-                .Percentage = CellNumber(gridRow, Literals.Str.ColPercent),
-                .Quantity = CellNumber(gridRow, Literals.Str.ColQuantity),
-                .PhaseLabel = GetPhaseLabel(phase, stepName, code),
+                .Name = Convert.ToString(gridRow.Cells(caa.ccm.mS()).Value),
+                .Description = Convert.ToString(gridRow.Cells(caa.ccm.Rd()).Value),
+                .Percentage = ValoreCella(gridRow, caa.ccm.QV()),
+                .Quantity = ValoreCella(gridRow, caa.ccm.Se()),
+                .PhaseLabel = DescrizioneCategoria(phase, stepName, code),
                 .SafetyText = FrasiCLP.TestoSchedaSicurezza(sheet),
                 .SignalWord = If(registered, sheet.SignalWord, Literals.Str.EmptyValue),
                 .Registered = registered
@@ -97,13 +96,13 @@ Partial Public Class frmFormule
         Dim sheets As New Dictionary(Of Integer, SchedaSicurezza)
 
         ' The Using block closes the connection even if a read throws.
-        Using connection As Dati.SqliteConnection = OpenConnection()
+        Using connection As Dati.SqliteConnection = ApriConnessione()
 
             For Each gridRow As DataGridViewRow In dgvFormula.Rows
 
                 If gridRow.IsNewRow Then Continue For
 
-                Dim materialId As Integer = CInt(CellNumber(gridRow, Literals.Str.ColMaterialId))
+                Dim materialId As Integer = CInt(ValoreCella(gridRow, caa.ccm.RA()))
                 If materialId <= 0 OrElse sheets.ContainsKey(materialId) Then Continue For
 
                 sheets(materialId) = FrasiCLP.LeggiSchedaSicurezza(connection, materialId)
@@ -136,60 +135,60 @@ Partial Public Class frmFormule
         sheet.Column(8).Width = 16
         sheet.Column(9).Width = 9
 
-        WriteTitle(sheet, 9, Traduzioni.Trad(Literals.Str.KeyComplianceTitle))
+        A(sheet, 9, Traduzioni.Trad(Literals.Str.KeyComplianceTitle))
         sheet.Row(3).Height = 8
 
-        Dim formulaCode As String = txtFormulaCode.Text.Trim
-        Dim formulaName As String = txtFormulaName.Text.Trim
-        Dim notes As String = txtNotes.Text.Trim
+        Dim formulaCode As String = TextBoxCode.Text.Trim
+        Dim formulaName As String = TextBoxName.Text.Trim
+        Dim notes As String = txtFormulaNotes.Text.Trim
 
-        WriteSection(sheet, 4, 9, Traduzioni.Trad(Literals.Str.KeySectionFormula))
+        A(sheet, 4, 9, Traduzioni.Trad(Literals.Str.KeySectionFormula))
 
-        WriteField(sheet, 5, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyFormulaCode), formulaCode)
-        WriteField(sheet, 5, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyFormulaName), formulaName)
-        WriteField(sheet, 6, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyBatchQuantity), ParseNumber(txtBatchQuantity.Text), Literals.Str.NumberFormatQuantity)
-        WriteField(sheet, 6, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyTargetValue), ParseNumber(txtTargetValue.Text), Literals.Str.NumberFormatPrecise)
-        WriteField(sheet, 7, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPrintDate), DateTime.Now.ToString(Literals.Str.DateTimeFormat, CultureInfo.InvariantCulture))
+        A(sheet, 5, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyFormulaCode), formulaCode)
+        A(sheet, 5, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyFormulaName), formulaName)
+        A(sheet, 6, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyBatchQuantity), ParseNumero(TextBoxKg.Text), Literals.Str.NumberFormatQuantity)
+        A(sheet, 6, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyTargetValue), ParseNumero(TextBoxDFT.Text), Literals.Str.NumberFormatPrecise)
+        A(sheet, 7, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPrintDate), DateTime.Now.ToString(Literals.Str.DateTimeFormat, CultureInfo.InvariantCulture))
         ' The two-argument If substitutes the empty value when FullName is Nothing.
-        WriteField(sheet, 7, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPreparedBy), If(AppSession.CurrentUser.FullName, Literals.Str.EmptyValue))
-        WriteField(sheet, 8, 1, 2, 3, 9, Traduzioni.Trad(Literals.Str.KeyNotes), notes)
+        A(sheet, 7, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPreparedBy), If(Global.A.DatabaseInit.CurrentFullName, Literals.Str.EmptyValue))
+        A(sheet, 8, 1, 2, 3, 9, Traduzioni.Trad(Literals.Str.KeyNotes), notes)
         ' The notes row grows with the number of lines the notes need, from a 22-point minimum.
-        sheet.Row(8).Height = RowHeight(CountLines(notes, 110), 15, 22)
+        sheet.Row(8).Height = RowHeight(A(notes, 110), 15, 22)
         sheet.Row(9).Height = 8
 
-        WriteSection(sheet, 10, 9, Traduzioni.Trad(Literals.Str.KeySectionApproval))
-        WriteField(sheet, 11, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyApprovedBy), If(_approval Is Nothing, Literals.Str.EmptyValue, _approval.UserName))
-        WriteField(sheet, 11, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyApprovalDate), If(_approval Is Nothing, Literals.Str.EmptyValue, _approval.ApprovedAt.ToString(Literals.Str.DateTimeFormat, CultureInfo.InvariantCulture)))
-        WriteField(sheet, 12, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyCheckedBy), Literals.Str.EmptyValue)
+        A(sheet, 10, 9, Traduzioni.Trad(Literals.Str.KeySectionApproval))
+        A(sheet, 11, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyApprovedBy), If(_approval Is Nothing, Literals.Str.EmptyValue, _approval.UserName))
+        A(sheet, 11, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyApprovalDate), If(_approval Is Nothing, Literals.Str.EmptyValue, _approval.ApprovedAt.ToString(Literals.Str.DateTimeFormat, CultureInfo.InvariantCulture)))
+        A(sheet, 12, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyCheckedBy), Literals.Str.EmptyValue)
         ' Only an existing approval gets a bold approver name; without one the cell holds the
         ' empty value.
         If _approval IsNot Nothing Then sheet.Cell(11, 3).Style.Font.Bold = True
-        WriteField(sheet, 12, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyCheckDate), Literals.Str.EmptyValue)
-        WriteField(sheet, 13, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyReleasedBy), Literals.Str.EmptyValue)
-        WriteField(sheet, 13, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyReleaseDate), Literals.Str.EmptyValue)
+        A(sheet, 12, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyCheckDate), Literals.Str.EmptyValue)
+        A(sheet, 13, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyReleasedBy), Literals.Str.EmptyValue)
+        A(sheet, 13, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyReleaseDate), Literals.Str.EmptyValue)
         For r As Integer = 11 To 13
             sheet.Row(r).Height = 26
         Next
         sheet.Row(14).Height = 8
 
-        WriteSection(sheet, 15, 9, Traduzioni.Trad(Literals.Str.KeySectionTotals))
-        WriteField(sheet, 16, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyTotalQuantity), _totals.Quantity, Literals.Str.NumberFormatQuantity)
-        WriteField(sheet, 16, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPercentA), _totals.PercentA, Literals.Str.NumberFormatPercent)
-        WriteField(sheet, 17, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPercentB), _totals.PercentB, Literals.Str.NumberFormatPercent)
-        WriteField(sheet, 17, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyDensity), _totals.Density, Literals.Str.NumberFormatPrecise)
-        WriteField(sheet, 18, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyRatio), _totals.Ratio, Literals.Str.NumberFormatRatio)
-        WriteField(sheet, 18, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPercentC), _totals.PercentC, Literals.Str.NumberFormatPercent)
-        WriteField(sheet, 19, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPercentD), _totals.PercentD, Literals.Str.NumberFormatPercent)
-        WriteField(sheet, 19, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyWeight), _totals.Weight, Literals.Str.NumberFormatQuantity)
+        A(sheet, 15, 9, Traduzioni.Trad(Literals.Str.KeySectionTotals))
+        A(sheet, 16, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyTotalQuantity), ParseNumero(TextBoxKg.Text), Literals.Str.NumberFormatQuantity)
+        A(sheet, 16, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPercentA), cpa.SolidiPeso, Literals.Str.NumberFormatPercent)
+        A(sheet, 17, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPercentB), cpa.SolidiVolume, Literals.Str.NumberFormatPercent)
+        A(sheet, 17, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyDensity), cpa.Densita, Literals.Str.NumberFormatPrecise)
+        A(sheet, 18, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyRatio), cpa.RapportoPB, Literals.Str.NumberFormatRatio)
+        A(sheet, 18, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPercentC), cpa.VOCPercento, Literals.Str.NumberFormatPercent)
+        A(sheet, 19, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPercentD), cpa.PVC, Literals.Str.NumberFormatPercent)
+        A(sheet, 19, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyWeight), cpe, Literals.Str.NumberFormatQuantity)
         sheet.Row(20).Height = 8
 
-        WriteSection(sheet, 21, 9, Traduzioni.Trad(Literals.Str.KeySectionMaterials))
+        A(sheet, 21, 9, Traduzioni.Trad(Literals.Str.KeySectionMaterials))
 
         Dim headers As String() = {Traduzioni.Trad(Literals.Str.KeyHeaderNumber), Traduzioni.Trad(Literals.Str.KeyHeaderCode), Traduzioni.Trad(Literals.Str.KeyHeaderName), Traduzioni.Trad(Literals.Str.KeyHeaderPhase), Literals.Str.HeaderPercent, Traduzioni.Trad(Literals.Str.KeyHeaderQuantity), Traduzioni.Trad(Literals.Str.KeyHeaderWeighed), Traduzioni.Trad(Literals.Str.KeyHeaderSafety), Traduzioni.Trad(Literals.Str.KeyHeaderCheck)}
         For col As Integer = 0 To headers.Length - 1
             sheet.Cell(22, col + 1).Value = headers(col)
         Next
-        StyleHeader(sheet.Range(22, 1, 22, 9))
+        StileIntestazioneTabella(sheet.Range(22, 1, 22, 9))
         sheet.Row(22).Height = 22
 
         ' Layout above is fixed: the table header is row 22 and data starts at row 23.
@@ -227,7 +226,7 @@ Partial Public Class frmFormule
             If item.SafetyText.Contains(Traduzioni.Trad(Literals.Str.KeyNotRegistered)) Then sheet.Cell(rowIndex, 8).Style.Font.FontColor = XLColor.DarkRed : sheet.Cell(rowIndex, 8).Style.Font.Bold = True
             ' The taller of the wrapped name and the wrapped safety text sets the height. Example:
             ' 4 safety lines at 13 gives 56, beating a one-line name at 22.
-            sheet.Row(rowIndex).Height = Math.Max(RowHeight(CountLines(item.Name, 36), 15, 22), RowHeight(CountLines(item.SafetyText, 18), 13, 22))
+            sheet.Row(rowIndex).Height = Math.Max(RowHeight(A(item.Name, 36), 15, 22), RowHeight(A(item.SafetyText, 18), 13, 22))
 
             totalPercentage += item.Percentage
             totalQuantity += item.Quantity
@@ -260,7 +259,7 @@ Partial Public Class frmFormule
         sheet.Row(rowIndex).Height = 22
 
         ' Borders cover the header, every data row and the total row.
-        ApplyBorders(sheet.Range(22, 1, rowIndex, 9))
+        A(sheet.Range(22, 1, rowIndex, 9))
 
         ' Skips one blank row between the table and the phase note.
         rowIndex += 2
@@ -274,10 +273,10 @@ Partial Public Class frmFormule
         ' Skips one blank row before the signature boxes, which take columns 1-3, 4-6 and 7-9.
         rowIndex += 2
 
-        WriteSignature(sheet, rowIndex, 1, 3, Traduzioni.Trad(Literals.Str.KeySignPreparer))
-        WriteSignature(sheet, rowIndex, 4, 6, Traduzioni.Trad(Literals.Str.KeySignChecker))
-        WriteSignature(sheet, rowIndex, 7, 9, Traduzioni.Trad(Literals.Str.KeySignApprover))
-        WriteFooter(sheet, Traduzioni.Trad(Literals.Str.KeyFooter) & Literals.Str.FooterSeparator & formulaCode & Literals.Str.NameSeparator & formulaName)
+        A(sheet, rowIndex, 1, 3, Traduzioni.Trad(Literals.Str.KeySignPreparer))
+        A(sheet, rowIndex, 4, 6, Traduzioni.Trad(Literals.Str.KeySignChecker))
+        A(sheet, rowIndex, 7, 9, Traduzioni.Trad(Literals.Str.KeySignApprover))
+        A(sheet, Traduzioni.Trad(Literals.Str.KeyFooter) & Literals.Str.FooterSeparator & formulaCode & Literals.Str.NameSeparator & formulaName)
 
     End Sub
 
@@ -296,6 +295,14 @@ Partial Public Class frmFormule
             Case Literals.Str.PhaseCode7 : Return Traduzioni.Trad(Literals.Str.KeyPhaseDescription7)
             Case Else : Return Traduzioni.Trad(Literals.Str.KeyPhaseDescriptionOther)
         End Select
+
+    End Function
+
+    ''' <summary>The code in the first grid row holding the material, or an empty string.</summary>
+    Private Function GetMaterialCode(materialId As Integer) As String
+
+        Dim gridRow As DataGridViewRow = RigheValide().FirstOrDefault(Function(r) CInt(ValoreCella(r, caa.ccm.RA())) = materialId)
+        Return If(gridRow Is Nothing, String.Empty, Convert.ToString(gridRow.Cells(caa.ccm.mr()).Value))
 
     End Function
 

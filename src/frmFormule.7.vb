@@ -12,7 +12,7 @@ Partial Public Class frmFormule
     ''' running quantities, a summary, references and signature boxes. Rows are laid out in sequence
     ''' through riga, so each block starts where the previous one ended.
     ''' </summary>
-    Private Sub AggiungiFoglioFasiBozza(wb As XLWorkbook, voci As List(Of cat))
+    Private Sub AggiungiFoglioFasiBozza(wb As XLWorkbook, voci As List(Of ComplianceRow))
 #Enable Warning IDE1006 ' Stili di denominazione
         Dim ws As IXLWorksheet = wb.Worksheets.Add(Trad(caa.ccm.Ur))
         ws.ShowGridLines = False
@@ -27,8 +27,8 @@ Partial Public Class frmFormule
         ws.Column(8).Width = 54
         ws.Column(9).Width = 7
         ws.Column(10).Width = 22
-        Dim testo1 As String = e.Text.Trim
-        Dim testo2 As String = F.Text.Trim
+        Dim testo1 As String = TextBoxName.Text.Trim
+        Dim testo2 As String = txtVersione.Text.Trim
 
         A(ws, 10, Trad(caa.ccm.US) + caa.ccm.Us + testo1 + caa.ccm.bK + testo2)
 
@@ -55,7 +55,7 @@ Partial Public Class frmFormule
         ' order inside a group. Every group has at least one item, so the First and Last calls in
         ' the phase title always have an item to read. With an empty list, no phase sections are
         ' written and every total stays zero.
-        Dim gruppi As List(Of IGrouping(Of String, cat)) = voci.GroupBy(Of String)(AddressOf crr).ToList
+        Dim gruppi As List(Of IGrouping(Of String, ComplianceRow)) = voci.GroupBy(Function(voce) voce.Phase).ToList
         Dim totaleFasi As Integer = gruppi.Count
         Dim numeroFase As Integer = 0
         ' This running quantity is never reset between phases, so column 5 keeps counting across
@@ -79,16 +79,16 @@ Partial Public Class frmFormule
         ' each item is written.
         A(ws.Range(7, 1, riga, 10))
 
-        For Each gruppo As IGrouping(Of String, cat) In gruppi
+        For Each gruppo As IGrouping(Of String, ComplianceRow) In gruppi
             numeroFase += 1
-            Dim vociFase As List(Of cat) = gruppo.ToList
+            Dim vociFase As List(Of ComplianceRow) = gruppo.ToList
             ' Items in the phase whose key equals caa.ccm.Uh are summed into totaleSpeciale rather
             ' than totaleMiscela. Both kinds still count toward the phase total.
             Dim faseSpeciale As Boolean = gruppo.Key = caa.ccm.Uh
             ' Stepping two rows leaves one blank row before each phase title.
             riga += 2
             ws.Range(riga, 1, riga, 10).Merge()
-            ws.Cell(riga, 1).Value = Trad(caa.ccm.UX) & numeroFase & Trad(caa.ccm.Ux) & totaleFasi & caa.ccm.NG & TradFase(gruppo.Key).ToUpperInvariant & Trad(caa.ccm.UY) & vociFase.First.A & caa.ccm.bK & vociFase.Last.A & caa.ccm.bH
+            ws.Cell(riga, 1).Value = Trad(caa.ccm.UX) & numeroFase & Trad(caa.ccm.Ux) & totaleFasi & caa.ccm.NG & TradFase(gruppo.Key).ToUpperInvariant & Trad(caa.ccm.UY) & vociFase.First.RowNumber & caa.ccm.bK & vociFase.Last.RowNumber & caa.ccm.bH
             With ws.Range(riga, 1, riga, 10)
                 .Style.Font.Bold = True
                 .Style.Font.FontSize = 12
@@ -101,7 +101,7 @@ Partial Public Class frmFormule
 
             ' descrizione della fase
             riga += 1
-            Dim descrizione As String = c(gruppo.Key)
+            Dim descrizione As String = PhaseDescription(gruppo.Key)
             ws.Range(riga, 1, riga, 10).Merge()
             ws.Cell(riga, 1).Value = descrizione
             With ws.Range(riga, 1, riga, 10)
@@ -111,7 +111,7 @@ Partial Public Class frmFormule
                 .Style.Font.Italic = True
                 .Style.Fill.BackgroundColor = XLColor.FromHtml(caa.ccm.Oo)
             End With
-            ws.Row(riga).Height = A(A(descrizione, 170), 15, 24)
+            ws.Row(riga).Height = RowHeight(A(descrizione, 170), 15, 24)
 
             ' intestazione
             riga += 1
@@ -126,32 +126,32 @@ Partial Public Class frmFormule
             ' righe
             Dim rigaInizio As Integer = riga
             Dim totaleFase As Double = 0
-            For Each voce As cat In vociFase
+            For Each voce As ComplianceRow In vociFase
                 riga += 1
-                ws.Cell(riga, 1).Value = voce.A
-                ws.Cell(riga, 2).Value = voce.c
-                ' When voce.B differs from caa.ccm.Bv, it is appended to the name in column 3
-                ' after its caa.ccm.hq characters are replaced.
-                If voce.B <> caa.ccm.Bv Then
-                    ws.Cell(riga, 3).Value = voce.D + caa.ccm.hq + Trad(caa.ccm.uC) + caa.ccm.nh + voce.B.Replace(caa.ccm.hq, caa.ccm.bf)
+                ws.Cell(riga, 1).Value = voce.RowNumber
+                ws.Cell(riga, 2).Value = voce.Code
+                ' When voce.Description differs from caa.ccm.Bv, it is appended to the name in
+                ' column 3 after its caa.ccm.hq characters are replaced.
+                If voce.Description <> caa.ccm.Bv Then
+                    ws.Cell(riga, 3).Value = voce.Name + caa.ccm.hq + Trad(caa.ccm.uC) + caa.ccm.nh + voce.Description.Replace(caa.ccm.hq, caa.ccm.bf)
                 Else
-                    ws.Cell(riga, 3).Value = voce.D
+                    ws.Cell(riga, 3).Value = voce.Name
                 End If
-                ws.Cell(riga, 4).Value = voce.E
+                ws.Cell(riga, 4).Value = voce.Quantity
                 If faseSpeciale Then
                     ws.Cell(riga, 5).Value = Trad(caa.ccm.uc)
-                    totaleSpeciale += voce.E
+                    totaleSpeciale += voce.Quantity
                 Else
-                    progressivo += voce.E
-                    totaleMiscela += voce.E
+                    progressivo += voce.Quantity
+                    totaleMiscela += voce.Quantity
                     ws.Cell(riga, 5).Value = progressivo
                 End If
 
-                ws.Cell(riga, 7).Value = voce.e
-                ws.Cell(riga, 8).Value = voce.F
+                ws.Cell(riga, 7).Value = voce.PhaseLabel
+                ws.Cell(riga, 8).Value = voce.SafetyText
                 ws.Cell(riga, 9).Value = caa.ccm.UE
 
-                totaleFase += voce.E
+                totaleFase += voce.Quantity
                 ' The same number format caa.ccm.no is used for the totals and for the first
                 ' target value on the check sheet, so quantities look the same everywhere.
                 ws.Cell(riga, 4).Style.NumberFormat.Format = caa.ccm.no
@@ -169,22 +169,22 @@ Partial Public Class frmFormule
                 ws.Cell(riga, 6).Style.Fill.BackgroundColor = XLColor.FromHtml(caa.ccm.Oo)
 
                 ws.Cell(riga, 8).Style.Font.FontSize = 9
-                ' When voce.G is false, column 8 is highlighted whatever voce.f holds. Otherwise
-                ' the fill depends on voce.f, compared without regard to case, and any other value
-                ' leaves the cell unfilled.
-                If Not voce.G Then
+                ' When voce.Registered is false, column 8 is highlighted whatever voce.SignalWord
+                ' holds. Otherwise the fill depends on voce.SignalWord, compared without regard to
+                ' case, and any other value leaves the cell unfilled.
+                If Not voce.Registered Then
                     ws.Cell(riga, 8).Style.Fill.BackgroundColor = XLColor.FromHtml(caa.ccm.OO)
                     ws.Cell(riga, 8).Style.Font.Bold = True
                     ws.Cell(riga, 8).Style.Font.FontColor = XLColor.DarkRed
                 Else
-                    If String.Equals(voce.f, caa.ccm.bu, StringComparison.OrdinalIgnoreCase) Then
+                    If String.Equals(voce.SignalWord, caa.ccm.bu, StringComparison.OrdinalIgnoreCase) Then
                         ws.Cell(riga, 8).Style.Fill.BackgroundColor = XLColor.FromHtml(caa.ccm.OO)
-                    ElseIf String.Equals(voce.f, caa.ccm.bs, StringComparison.OrdinalIgnoreCase) Then
+                    ElseIf String.Equals(voce.SignalWord, caa.ccm.bs, StringComparison.OrdinalIgnoreCase) Then
                         ws.Cell(riga, 8).Style.Fill.BackgroundColor = XLColor.FromHtml(caa.ccm.Oo)
                     End If
                 End If
 
-                Dim altezza As Double = Math.Max(A(Math.Max(A(voce.D, 26) + If(voce.B = caa.ccm.Bv, 0, A(voce.B.Replace(caa.ccm.hq, caa.ccm.bf), 26) + 1), A(voce.e, 36)), 15, 30), A(A(voce.F, 64), 12.5, 30))
+                Dim altezza As Double = Math.Max(RowHeight(Math.Max(A(voce.Name, 26) + If(voce.Description = caa.ccm.Bv, 0, A(voce.Description.Replace(caa.ccm.hq, caa.ccm.bf), 26) + 1), A(voce.PhaseLabel, 36)), 15, 30), RowHeight(A(voce.SafetyText, 64), 12.5, 30))
                 ' Excel rejects row heights above 409 points, so the computed height is capped
                 ' there.
                 ws.Row(riga).Height = Math.Min(409, altezza)
@@ -277,8 +277,8 @@ Partial Public Class frmFormule
         ws.Column(6).Width = 12
         ws.Column(7).Width = 12
         ws.Column(8).Width = 26
-        Dim testo1 As String = e.Text.Trim
-        Dim testo2 As String = F.Text.Trim
+        Dim testo1 As String = TextBoxName.Text.Trim
+        Dim testo2 As String = txtVersione.Text.Trim
         A(ws, 8, Trad(caa.ccm.uK) + caa.ccm.Us + testo1 + caa.ccm.bK + testo2)
         ws.Row(3).Height = 6
         ws.Range(4, 1, 4, 8).Merge()
@@ -309,10 +309,10 @@ Partial Public Class frmFormule
         righeDati.Add(New String() {Trad(caa.ccm.uS), Trad(caa.ccm.us), Trad(caa.ccm.uT)})
         ' Each target is shown only when its parameter is above zero. A zero or negative value
         ' gives the same fallback text as rows that have no target.
-        righeDati.Add(New String() {Trad(caa.ccm.ut), Trad(caa.ccm.uU), If(cpa.A > 0, A(cpa.A, caa.ccm.no) & Trad(caa.ccm.uu), Trad(caa.ccm.uT))})
-        righeDati.Add(New String() {Trad(caa.ccm.uV), Trad(caa.ccm.uv), If(cpa.f > 0, Trad(caa.ccm.uW) & A(cpa.f, caa.ccm.[Or]) & Trad(caa.ccm.uw), Trad(caa.ccm.uT))})
-        righeDati.Add(New String() {Trad(caa.ccm.uX), Trad(caa.ccm.ux), If(cpa.F > 0, Trad(caa.ccm.uW) & A(cpa.F, caa.ccm.FA) & Trad(caa.ccm.uY), Trad(caa.ccm.uT))})
-        righeDati.Add(New String() {Trad(caa.ccm.uy), Trad(caa.ccm.uZ), If(cpa.d > 0, A(cpa.d, caa.ccm.FA) & Trad(caa.ccm.uz), Trad(caa.ccm.uT))})
+        righeDati.Add(New String() {Trad(caa.ccm.ut), Trad(caa.ccm.uU), If(cpa.Densita > 0, FormatInvariant(cpa.Densita, caa.ccm.no) & Trad(caa.ccm.uu), Trad(caa.ccm.uT))})
+        righeDati.Add(New String() {Trad(caa.ccm.uV), Trad(caa.ccm.uv), If(cpa.Viscosita > 0, Trad(caa.ccm.uW) & FormatInvariant(cpa.Viscosita, caa.ccm.[Or]) & Trad(caa.ccm.uw), Trad(caa.ccm.uT))})
+        righeDati.Add(New String() {Trad(caa.ccm.uX), Trad(caa.ccm.ux), If(cpa.PH > 0, Trad(caa.ccm.uW) & FormatInvariant(cpa.PH, caa.ccm.FA) & Trad(caa.ccm.uY), Trad(caa.ccm.uT))})
+        righeDati.Add(New String() {Trad(caa.ccm.uy), Trad(caa.ccm.uZ), If(cpa.SolidiPeso > 0, FormatInvariant(cpa.SolidiPeso, caa.ccm.FA) & Trad(caa.ccm.uz), Trad(caa.ccm.uT))})
         righeDati.Add(New String() {Trad(caa.ccm.VA), Trad(caa.ccm.Va), Trad(caa.ccm.VB)})
         righeDati.Add(New String() {Trad(caa.ccm.Vb), Trad(caa.ccm.VC), Trad(caa.ccm.Vc)})
         righeDati.Add(New String() {Trad(caa.ccm.VD), Trad(caa.ccm.Vd), Trad(caa.ccm.VE)})

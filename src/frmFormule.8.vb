@@ -9,10 +9,6 @@ Imports MacroMix.Dati
 Partial Public Class frmFormule
     Inherits Form
 
-    Private modificaAbilitata As Boolean
-    Private caricamentoInCorso As Boolean
-    Private ReadOnly timerRicalcolo As System.Windows.Forms.Timer
-
     ''' <summary>
     ''' Struttura dati che contiene il residuo di un prodotto nel magazzino tale prodotto viene messo all'interno di una lista grazoe alla quale
     ''' e' possibile cambiloncare il prodotto e apsootarre le quantita in modo sicuro e senza perdere informazioni
@@ -136,7 +132,7 @@ Partial Public Class frmFormule
     End Function
 
     Private Function ApriConnessione() As SqliteConnection
-        Dim conn As New SqliteConnection(Archivio.StringaConnessione)
+        Dim conn As New SqliteConnection(Global.A.DatabaseInit.ConnectionString)
         conn.Open()
         ' This command runs on every new connection before it is returned. The caller owns the
         ' open connection and must dispose it.
@@ -149,7 +145,7 @@ Partial Public Class frmFormule
     Private Function ValoreCella(ByVal row As DataGridViewRow, ByVal colonna As String) As Double
         ' A missing column reads as 0 instead of throwing. Boxed Double and Integer values are
         ' returned directly, and any other value goes through the text parser.
-        If Not dgvRawMaterials.Columns.Contains(colonna) Then Return 0.0
+        If Not dgvFormula.Columns.Contains(colonna) Then Return 0.0
 
         Dim valore As Object = row.Cells(colonna).Value
         If valore Is Nothing OrElse valore Is DBNull.Value Then Return 0.0
@@ -226,9 +222,9 @@ Partial Public Class frmFormule
     End Sub
 
     ' ── APERTURA SELETTORE VERSIONI ──────────────────────────────────────────
-    Private Sub EditVersioni_Click(sender As Object, e As EventArgs)
+    Private Sub EditVersioni_Click(sender As Object, e As EventArgs) Handles btnVersioni.Click
 
-        If idFormula <= 0 Then
+        If cop <= 0 Then
             MessageBox.Show(
                 Traduzioni.Trad("VersioniNonDisponibiliABCar"),
                 Traduzioni.Trad("VersioniTitle"), MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -237,11 +233,11 @@ Partial Public Class frmFormule
 
         ' Commits any cell still in edit mode, so its value is in the grid before the version
         ' dialog opens.
-        dgvRawMaterials.EndEdit()
+        dgvFormula.EndEdit()
 
         Dim versioneSelezionata As VersioniFormule.VersioneFormula = Nothing
 
-        Using frmV As New FrmVersioniFormula(idFormula, txtCodice.Text & caa.ccm.bK() & txtArticolo.Text, modificaAbilitata)
+        Using frmV As New FrmVersioniFormula(cop, TextBoxCode.Text & caa.ccm.bK() & TextBoxName.Text, cuCanEdit)
             frmV.StartPosition = FormStartPosition.CenterParent
             frmV.ShowInTaskbar = False
             ' Returning here still disposes the dialog through Using. The chosen version is read
@@ -255,46 +251,45 @@ Partial Public Class frmFormule
 
     Private Sub RipristinoVersione(ByVal versione As VersioniFormule.VersioneFormula)
         ' In read-only mode a restore request is ignored silently.
-        If Not modificaAbilitata Then Return
+        If Not cuCanEdit Then Return
 
-        If modificheNonSalvate AndAlso
+        If cuHasUnsavedChanges AndAlso
            MessageBox.Show(Traduzioni.Trad(caa.ccm.Vv()), Traduzioni.Trad("VersioniTitle"),
                            MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then
             Return
         End If
 
         Dim codiciMancanti As New List(Of String)()
-        ' Set before clearing the grid so that handlers watching caricamentoInCorso ignore the
+        ' Set before clearing the grid so that handlers watching cuIsInitializing ignore the
         ' bulk reload. The Finally resets it even when a row fails. Rows already added before an
         ' error stay in the grid, and the flow below still marks the formula as changed and
         ' recalculates.
-        caricamentoInCorso = True
+        cuIsInitializing = True
         Try
-            dgvRawMaterials.Rows.Clear()
+            dgvFormula.Rows.Clear()
             For Each riga As VersioniFormule.RigaVersioneFormula In versione.Righe
-                ' The row is added before the material is looked up. If CaricaMateriaPrimaInRiga
+                ' The row is added before the material is looked up. If SostituisciMateriaPrima
                 ' fails, the row is removed again and its code is collected for the closing
                 ' message.
-                Dim row As DataGridViewRow = dgvRawMaterials.Rows(dgvRawMaterials.Rows.Add())
-                If CaricaMateriaPrimaInRiga(row, riga.RawMaterialID) Then
+                Dim row As DataGridViewRow = dgvFormula.Rows(dgvFormula.Rows.Add())
+                If SostituisciMateriaPrima(row, riga.RawMaterialID) Then
                     row.Cells(caa.ccm.QV()).Value = riga.Percentuale
                     row.Cells(caa.ccm.Se()).Value = 0.0
                     row.Cells(caa.ccm.sF()).Value = 0.0
                 Else
-                    dgvRawMaterials.Rows.Remove(row)
+                    dgvFormula.Rows.Remove(row)
                     codiciMancanti.Add(riga.Codice)
                 End If
             Next
         Catch ex As Exception
             MessageBox.Show(ex.Message, Traduzioni.Trad("VersioniTitle"), MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
-            caricamentoInCorso = False
+            cuIsInitializing = False
         End Try
 
-        modificheNonSalvate = True
+        cuHasUnsavedChanges = True
         MostraStato(Traduzioni.Trad(caa.ccm.VW()) & CStr(versione.Numero) & Traduzioni.Trad(caa.ccm.Vw()))
-        RicalcolaFormula()
-        AggiornaTotali()
+        CalcolaFormula()
 
         Dim messaggio As String = Traduzioni.Trad(caa.ccm.VX()) & CStr(versione.Numero) & Traduzioni.Trad(caa.ccm.Vx())
         If codiciMancanti.Count > 0 Then
@@ -302,6 +297,11 @@ Partial Public Class frmFormule
                         Traduzioni.Trad(caa.ccm.VY()) & caa.ccm.dw() & String.Join(caa.ccm.bf(), codiciMancanti)
         End If
         MessageBox.Show(messaggio, Traduzioni.Trad("VersioniTitle"), MessageBoxButtons.OK, MessageBoxIcon.Information)
+    End Sub
+
+    ''' <summary>Shows a status message in the header's subtitle.</summary>
+    Private Sub MostraStato(testo As String)
+        lblStileSottotitolo.Text = testo
     End Sub
 
 #End Region
@@ -312,52 +312,57 @@ Partial Public Class frmFormule
         btnLimitiVOC.Text = Traduzioni.Trad("LimitiVOC")
         ' The flag and the handler attached at the end keep the initial SelectedIndex = 0 from
         ' marking the formula as changed or starting a recalculation.
-        caricamentoInCorso = True
+        cuIsInitializing = True
         Try
-            cmbCategoriaVOC.DataSource = LimitiVOC.Categorie()
-            cmbCategoriaVOC.DisplayMember = caa.ccm.ed()
-            cmbCategoriaVOC.ValueMember = caa.ccm.eD()
-            cmbCategoriaVOC.SelectedIndex = 0
+            cboCategoriaVoc.DataSource = LimitiVOC.Categorie()
+            cboCategoriaVoc.DisplayMember = caa.ccm.ed()
+            cboCategoriaVoc.ValueMember = caa.ccm.eD()
+            cboCategoriaVoc.SelectedIndex = 0
         Finally
-            caricamentoInCorso = False
+            cuIsInitializing = False
         End Try
 
         Dim ttLimitiVOC As New ToolTip()
-        ttLimitiVOC.SetToolTip(cmbCategoriaVOC, Traduzioni.Trad("SelezionaCategoriaVOC"))
+        ttLimitiVOC.SetToolTip(cboCategoriaVoc, Traduzioni.Trad("SelezionaCategoriaVOC"))
 
-        AddHandler cmbCategoriaVOC.SelectedIndexChanged, AddressOf CategoriaVOC_SelectedIndexChanged
+        AddHandler cboCategoriaVoc.SelectedIndexChanged, AddressOf CategoriaVOC_SelectedIndexChanged
+    End Sub
+
+    Private Sub btnLimitiVOC_Click(sender As Object, e As EventArgs) Handles btnLimitiVOC.Click
+        ' The VOC of the last calculation against the selected category's limit.
+        MessageBox.Show(ILimiteTooltip(cpa.VOCGL), Traduzioni.Trad("LimitiVOC"), MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
     Private Sub CategoriaVOC_SelectedIndexChanged(sender As Object, e As EventArgs)
-        If caricamentoInCorso Then Return
-        modificheNonSalvate = True
+        If cuIsInitializing Then Return
+        cuHasUnsavedChanges = True
         ' Stop followed by Start restarts the countdown. Quick successive selections end up in a
         ' single recalculation when the timer fires.
-        timerRicalcolo.Stop()
-        timerRicalcolo.Start()
+        _timerRicalcolo.Stop()
+        _timerRicalcolo.Start()
     End Sub
 
     Private Sub SelezionaCategoriaVOC(ByVal siglaCat As String)
 
         ' Controlla se ci sono elementi nel combo box, se non ne ci sono la funzione termina subito per eviatety di dare errori
-        If cmbCategoriaVOC.Items.Count = 0 Then Return
+        If cboCategoriaVoc.Items.Count = 0 Then Return
 
-        For i = 0 To cmbCategoriaVOC.Items.Count - 1
-            Dim ivoc1 As LimitiVOC.CategoriaVOC = TryCast(cmbCategoriaVOC.Items(i), LimitiVOC.CategoriaVOC)
+        For i As Integer = 0 To cboCategoriaVoc.Items.Count - 1
+            Dim ivoc1 As LimitiVOC.CategoriaVOC = TryCast(cboCategoriaVoc.Items(i), LimitiVOC.CategoriaVOC)
             ' The match ignores case, and a Nothing code is compared as an empty string. With no
             ' match the first entry is selected.
             If ivoc1 IsNot Nothing _
                 AndAlso String.Equals(ivoc1.Codice, If(siglaCat, String.Empty), StringComparison.OrdinalIgnoreCase) Then
-                cmbCategoriaVOC.SelectedIndex = i
+                cboCategoriaVoc.SelectedIndex = i
                 Return
             End If
         Next
 
-        cmbCategoriaVOC.SelectedIndex = 0
+        cboCategoriaVoc.SelectedIndex = 0
     End Sub
 
     Private Function LeggiCategoriaVOC() As LimitiVOC.CategoriaVOC
-        Dim ivoc1 As LimitiVOC.CategoriaVOC = TryCast(cmbCategoriaVOC?.SelectedItem, LimitiVOC.CategoriaVOC)
+        Dim ivoc1 As LimitiVOC.CategoriaVOC = TryCast(cboCategoriaVoc?.SelectedItem, LimitiVOC.CategoriaVOC)
         ' The entry whose Codice equals Bv() counts as "no category". LeggiSiglaCategoriaVOC
         ' returns Bv() in that case, so the code round-trips through SelezionaCategoriaVOC.
         If ivoc1 Is Nothing OrElse ivoc1.Codice = caa.ccm.Bv() Then Return Nothing
@@ -407,7 +412,7 @@ Partial Public Class frmFormule
         Dim statoCol As Color = If(nvCompreso = 2, Color.Firebrick,
                              If(nvCompreso = 1, Color.DarkOrange, Color.DarkGreen))
 
-        AppendColoredText(rtb,
+        ScriviVoce(rtb,
             Traduzioni.Trad(caa.ccm.OC()) & caa.ccm.ez() & ivoc1.Lettera & caa.ccm.qJ() & ivoc1.Tipo & caa.ccm.bH(),
             ivoc1.LimiteGL.ToString(caa.ccm.Or(), CultureInfo.CurrentCulture) & caa.ccm.Vz() & stato, statoCol)
     End Sub

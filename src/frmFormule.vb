@@ -16,8 +16,8 @@ Partial Public Class frmFormule
     Private ReadOnly _tooltipAvvisi As New ToolTip()
 
     Private components As System.ComponentModel.IContainer
-    Friend WithEvents Label5 As Label
-    Friend WithEvents nudIndice As NumericUpDown
+    Friend WithEvents lblIndurenteMode As Label
+    Friend WithEvents nudIndurenteMode As NumericUpDown
     Friend WithEvents ctlIndurenti As SuggerimentiIndurenti
     Friend WithEvents txtWarnings As TextBox
 
@@ -32,8 +32,6 @@ Partial Public Class frmFormule
     Private _modalita As ModalitaFormula
     Private _versioneCorrente As Integer = 0
     Public FormulaIDToLoad As Integer = 0
-    Private _modificabile As Boolean
-    Private _modificata As Boolean
     Private _salvataggioInCorso As Boolean
     Private Const CATEGORIE_INDURENTI As String = "('hardener','crosslinker')"
     Private _nudLotto As NumericUpDown
@@ -49,7 +47,7 @@ Partial Public Class frmFormule
     Private _valoreMedio As Double
     Private ReadOnly _avvisi As New List(Of VoceAvviso)
     Private ReadOnly _avvisiStampa As New List(Of VoceAvviso)
-    Private ReadOnly _campiProprieta As String() = {T.CampoProprieta1, T.CampoProprieta2, T.CampoProprieta3, T.CampoProprieta4, T.CampoProprieta5, T.CampoProprieta6, T.CampoProprieta7, T.CampoProprieta8, T.CampoProprieta9, T.CampoProprieta10, T.CampoProprieta11, T.CampoProprieta12, T.CampoProprieta13, T.CampoProprieta14}
+    Private ReadOnly _campiProprieta As String() = {caa.ccm.Ok(), caa.ccm.qs(), caa.ccm.qT(), caa.ccm.qt(), caa.ccm.qU(), caa.ccm.OL(), caa.ccm.qu(), caa.ccm.qV(), caa.ccm.qv(), caa.ccm.qW(), caa.ccm.qw(), caa.ccm.qX(), caa.ccm.Ol(), caa.ccm.OM()}
     Private ReadOnly _coloreIntestazione As Color = Color.FromArgb(25, 65, 105)
     Private Const COLORE_BLU_SCURO As String = "#194169"
     Private Const COLORE_BLU As String = "#2E75B6"
@@ -93,7 +91,7 @@ Partial Public Class frmFormule
     ''' </summary>
     Private Function RigheValide() As List(Of DataGridViewRow)
         Return (From r As DataGridViewRow In dgvFormula.Rows
-                Where Not r.IsNewRow AndAlso CInt(ValoreNumerico(r, T.ColonnaIDMateria)) > 0).ToList()
+                Where Not r.IsNewRow AndAlso CInt(ValoreCella(r, caa.ccm.RA())) > 0).ToList()
     End Function
 
     Private Sub CaricaPrezziAttuali()
@@ -101,7 +99,7 @@ Partial Public Class frmFormule
         _idObsoleti.Clear()
         ' Each material is looked up once even if it appears on several rows. With no valid rows,
         ' no connection is opened, and both collections stay empty after the clears above.
-        Dim ids As List(Of Integer) = (From r In RigheValide() Select CInt(ValoreNumerico(r, T.ColonnaIDMateria))).Distinct().ToList()
+        Dim ids As List(Of Integer) = (From r In RigheValide() Select CInt(ValoreCella(r, caa.ccm.RA()))).Distinct().ToList()
         If ids.Count = 0 Then Return
         Using conn As SqliteConnection = ApriConnessione()
             Using comando As New SqliteCommand(T.SqlPrezziInizio & String.Join(T.SeparatoreId, ids) & T.SqlPrezziFine, conn)
@@ -127,13 +125,13 @@ Partial Public Class frmFormule
                                        Dim prezzo As Double = 0
                                        ' Materials with no row in the price query are never
                                        ' reported as changed.
-                                       If Not _prezziAttuali.TryGetValue(CInt(ValoreNumerico(r, T.ColonnaIDMateria)), prezzo) Then
+                                       If Not _prezziAttuali.TryGetValue(CInt(ValoreCella(r, caa.ccm.RA())), prezzo) Then
                                            Return False
                                        End If
                                        ' This tolerance ignores floating-point noise. A price
                                        ' counts as changed only if it differs from the stored cost
                                        ' by more than half a millionth.
-                                       Return Math.Abs(prezzo - ValoreNumerico(r, T.ColonnaCosto)) > 0.0000005
+                                       Return Math.Abs(prezzo - ValoreCella(r, caa.ccm.nN())) > 0.0000005
                                    End Function).ToList()
     End Function
 
@@ -145,12 +143,12 @@ Partial Public Class frmFormule
         Dim totalePercentuale As Double = 0
         Dim totaleCosto As Double = 0
         For Each r As DataGridViewRow In RigheValide()
-            Dim pct = ValoreNumerico(r, T.ColonnaPercentuale)
-            Dim costo = ValoreNumerico(r, T.ColonnaCosto)
+            Dim pct = ValoreCella(r, caa.ccm.QV())
+            Dim costo = ValoreCella(r, caa.ccm.nN())
             Dim prezzo As Double
             ' Only rows that have a current price use it. The other rows keep their stored cost,
             ' so both averages cover the same rows.
-            If usaPrezziAttuali AndAlso _prezziAttuali.TryGetValue(CInt(ValoreNumerico(r, T.ColonnaIDMateria)), prezzo) Then costo = prezzo
+            If usaPrezziAttuali AndAlso _prezziAttuali.TryGetValue(CInt(ValoreCella(r, caa.ccm.RA())), prezzo) Then costo = prezzo
             totalePercentuale += pct
             totaleCosto += pct * costo
         Next
@@ -182,9 +180,9 @@ Partial Public Class frmFormule
 
             Dim dettagli As New List(Of String)
             For Each r As DataGridViewRow In righeCambiate
-                Dim id = CInt(ValoreNumerico(r, T.ColonnaIDMateria))
-                dettagli.Add(Convert.ToString(r.Cells(T.ColonnaCodice).Value) & T.SeparatoreDettaglio &
-                ValoreNumerico(r, T.ColonnaCosto).ToString(T.FormatoPrezzo, Globalization.CultureInfo.CurrentCulture) & T.SeparatoreVariazione &
+                Dim id = CInt(ValoreCella(r, caa.ccm.RA()))
+                dettagli.Add(Convert.ToString(r.Cells(caa.ccm.mr()).Value) & T.SeparatoreDettaglio &
+                ValoreCella(r, caa.ccm.nN()).ToString(T.FormatoPrezzo, Globalization.CultureInfo.CurrentCulture) & T.SeparatoreVariazione &
                 _prezziAttuali(id).ToString(T.FormatoPrezzo, Globalization.CultureInfo.CurrentCulture))
             Next
             _tooltipAvvisi.SetToolTip(lblAvvisoPrezzi, String.Join(Environment.NewLine, dettagli))
@@ -192,19 +190,19 @@ Partial Public Class frmFormule
         lblAvvisoPrezzi.Visible = prezziCambiati
         ' The update button needs both a change and an editable formula. The notice alone still
         ' shows on read-only formulas.
-        btnAggiornaPrezzi.Visible = prezziCambiati AndAlso _modificabile
+        btnAggiornaPrezzi.Visible = prezziCambiati AndAlso cuCanEdit
 
         ' The same material on several rows is listed once per row.
-        Dim righeObsolete = (From r In RigheValide() Where _idObsoleti.Contains(CInt(ValoreNumerico(r, T.ColonnaIDMateria)))).ToList()
+        Dim righeObsolete = (From r In RigheValide() Where _idObsoleti.Contains(CInt(ValoreCella(r, caa.ccm.RA())))).ToList()
         Dim ciSonoObsolete = righeObsolete.Count > 0
 
         If ciSonoObsolete Then
             lblAvvisoObsolete.Text = Traduzioni.Trad(T.ChiaveAvvisoObsolete) &
-            String.Join(T.SeparatoreElenco, righeObsolete.Select(Function(r) Convert.ToString(r.Cells(T.ColonnaDescrizione).Value))) &
+            String.Join(T.SeparatoreElenco, righeObsolete.Select(Function(r) Convert.ToString(r.Cells(caa.ccm.mS()).Value))) &
             Traduzioni.Trad(T.ChiaveAvvisoObsoleteFine)
         End If
         lblAvvisoObsolete.Visible = ciSonoObsolete
-        btnSostituisciObsolete.Visible = ciSonoObsolete AndAlso _modificabile
+        btnSostituisciObsolete.Visible = ciSonoObsolete AndAlso cuCanEdit
 
         ' Without a price notice, the obsolete notice moves up into its slot. Otherwise it sits 30
         ' pixels below it.
@@ -225,22 +223,22 @@ Partial Public Class frmFormule
         ' The early return on an empty set skips the lookup for every cell while nothing is
         ' obsolete.
         If e.RowIndex < 0 Or e.RowIndex >= dgvFormula.Rows.Count OrElse _idObsoleti.Count = 0 Then Return
-        Dim id As Integer = CInt(ValoreNumerico(dgvFormula.Rows(e.RowIndex), T.ColonnaIDMateria))
+        Dim id As Integer = CInt(ValoreCella(dgvFormula.Rows(e.RowIndex), caa.ccm.RA()))
         If _idObsoleti.Contains(id) Then e.CellStyle.BackColor = _coloreObsoleto
     End Sub
 
     Private Sub btnAggiornaPrezzi_Click(sender As Object, e As EventArgs) Handles btnAggiornaPrezzi.Click
-        If Not _modificabile Then Return
+        If Not cuCanEdit Then Return
         ' Commits any cell still being edited, so its value is read before costs are compared.
         dgvFormula.EndEdit()
         Dim aggiornate As Integer = 0
         For Each r As DataGridViewRow In RighePrezzoCambiato()
-            r.Cells(T.ColonnaCosto).Value = _prezziAttuali(CInt(ValoreNumerico(r, T.ColonnaIDMateria)))
+            r.Cells(caa.ccm.nN()).Value = _prezziAttuali(CInt(ValoreCella(r, caa.ccm.RA())))
             aggiornate += 1
         Next
         ' Everything after Then runs only when at least one row changed. Totals are recalculated
         ' before the warnings refresh, so the price notice hides once costs match.
-        If aggiornate > 0 Then _modificata = True : RegistraModifica(Traduzioni.Trad(T.ChiaveNotaPrezziAggiornati)) : RicalcolaTotali() : AggiornaAvvisi()
+        If aggiornate > 0 Then cuHasUnsavedChanges = True : RegistraModifica(Traduzioni.Trad(T.ChiaveNotaPrezziAggiornati)) : CalcolaFormula() : AggiornaAvvisi()
     End Sub
 
     ''' <summary>
@@ -258,24 +256,24 @@ Partial Public Class frmFormule
 
                     ' The id is stored as Double, like the other numeric cells read through
                     ' ValoreNumerico.
-                    riga.Cells(T.ColonnaIDMateria).Value = CDbl(idMateria)
+                    riga.Cells(caa.ccm.RA()).Value = CDbl(idMateria)
 
                     Dim campiTesto() As String = {
-                        T.ColonnaCodice,
-                        T.ColonnaDescrizione,
-                        T.ColonnaTipo,
-                        T.ColonnaFornitore
+                        caa.ccm.mr(),
+                        caa.ccm.mS(),
+                        caa.ccm.Qu(),
+                        caa.ccm.Rd()
                     }
 
                     For i As Integer = 0 To campiTesto.Length - 1
                         Dim campo As String = campiTesto(i)
-                        riga.Cells(campo).Value = LeggiValore(reader, campo)
+                        riga.Cells(campo).Value = LeggiStringa(reader, campo)
                     Next
 
-                    riga.Cells(T.ColonnaCosto).Value = LeggiNumero(reader, T.ColonnaCosto)
+                    riga.Cells(caa.ccm.nN()).Value = LeggiDouble(reader, caa.ccm.nN())
 
                     For Each campoProprieta As String In _campiProprieta
-                        riga.Cells(campoProprieta).Value = LeggiNumero(reader, campoProprieta)
+                        riga.Cells(campoProprieta).Value = LeggiDouble(reader, campoProprieta)
                     Next
                 End Using
             End Using
@@ -284,7 +282,7 @@ Partial Public Class frmFormule
     End Function
 
     Private Function MateriaPrimaPresente(idMateria As Integer) As Boolean
-        Return RigheValide().Any(Function(r) ValoreNumerico(r, T.ColonnaIDMateria) = idMateria)
+        Return RigheValide().Any(Function(r) ValoreCella(r, caa.ccm.RA()) = idMateria)
     End Function
 
     ''' <summary>
@@ -292,22 +290,22 @@ Partial Public Class frmFormule
     ''' Otherwise every valid row is offered.
     ''' </summary>
     Private Sub OttimizzaCosto(soloObsoleti As Boolean)
-        If Not _modificabile Then Return
+        If Not cuCanEdit Then Return
         dgvFormula.EndEdit()
 
         Dim righe As New List(Of FrmOttimizzaCosto.RigaFormula)
         ' The total covers every valid row, so each offered row carries the percentage of the
         ' whole formula.
-        Dim totalePercentuale As Double = RigheValide().Sum(Function(r) ValoreNumerico(r, T.ColonnaPercentuale))
+        Dim totalePercentuale As Double = RigheValide().Sum(Function(r) ValoreCella(r, caa.ccm.QV()))
         For Each r As DataGridViewRow In RigheValide()
-            Dim id As Integer = CInt(ValoreNumerico(r, T.ColonnaIDMateria))
+            Dim id As Integer = CInt(ValoreCella(r, caa.ccm.RA()))
             If Not soloObsoleti OrElse _idObsoleti.Contains(id) Then
                 righe.Add(New FrmOttimizzaCosto.RigaFormula() With {
                 .IndiceRiga = r.Index,
                 .RawMaterialID = id,
-                .Codice = Convert.ToString(r.Cells(T.ColonnaCodice).Value),
-                .Descrizione = Convert.ToString(r.Cells(T.ColonnaDescrizione).Value),
-                .Percentuale = ValoreNumerico(r, T.ColonnaPercentuale),
+                .Codice = Convert.ToString(r.Cells(caa.ccm.mr()).Value),
+                .Descrizione = Convert.ToString(r.Cells(caa.ccm.mS()).Value),
+                .Percentuale = ValoreCella(r, caa.ccm.QV()),
                 .PercentualeTotale = totalePercentuale})
             End If
         Next
@@ -335,7 +333,7 @@ Partial Public Class frmFormule
         Dim riga As DataGridViewRow = dgvFormula.Rows(indiceRiga)
         ' The old code is captured before the overwrite, so the change log can record old and new
         ' codes.
-        Dim codicePrecedente As String = Convert.ToString(riga.Cells(T.ColonnaCodice).Value)
+        Dim codicePrecedente As String = Convert.ToString(riga.Cells(caa.ccm.mr()).Value)
         Try
             If Not SostituisciMateriaPrima(riga, equivalente) Then Return
         Catch ex As Exception
@@ -345,9 +343,9 @@ Partial Public Class frmFormule
         End Try
         ' Reached only after a successful replacement. Failures and unknown ids leave the formula
         ' unmodified.
-        _modificata = True
-        RegistraModifica(codicePrecedente & T.SeparatoreVariazione & Convert.ToString(riga.Cells(T.ColonnaCodice).Value))
-        RicalcolaTotali()
+        cuHasUnsavedChanges = True
+        RegistraModifica(codicePrecedente & T.SeparatoreVariazione & Convert.ToString(riga.Cells(caa.ccm.mr()).Value))
+        CalcolaFormula()
         AggiornaAvvisi()
         dgvFormula.ClearSelection()
         riga.Selected = True

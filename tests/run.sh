@@ -6,7 +6,8 @@ if ! pgrep -f "Xvfb :97" >/dev/null; then
     Xvfb :97 -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
     sleep 2
 fi
-dotnet test tests/MacroMix.Tests 2>&1 | tee /tmp/macromix-test.log
+# A test left waiting on a window fails the run instead of hanging it.
+timeout 1800 dotnet test tests/MacroMix.Tests 2>&1 | tee /tmp/macromix-test.log
 rc=${PIPESTATUS[0]}
 riga=$(grep -E "^(Passed|Failed)!|Failed: +[0-9]+, Passed: +[0-9]+" /tmp/macromix-test.log | tail -1)
 passati=$(echo "$riga" | sed -nE 's/.*Passed: +([0-9]+).*/\1/p')

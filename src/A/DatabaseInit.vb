@@ -208,12 +208,12 @@ Friend Module DatabaseInit
             AggiungiColonnaSeMancante(conn, caa.ccm.cb(), caa.ccm.Nu(), caa.ccm.aKM())
             AggiungiColonnaSeMancante(conn, caa.ccm.cb(), caa.ccm.NV(), caa.ccm.aKM())
 
-            VersioniFormule.A(conn)
+            VersioniFormule.InizializzaTabelleVersioni(conn)
 
             CreaUtenteAdminPredefinito(conn)
 
-            FrasiCLP.A(conn)
-            FrasiCLP.a(conn)
+            FrasiCLP.TabellaApp(conn)
+            FrasiCLP.RiempiTabelleApp(conn)
 
             FilmProprieta.CreaTabellaFamiglieFilm(conn)
 
@@ -224,7 +224,7 @@ Friend Module DatabaseInit
             If TabellaVuota(conn, caa.ccm.bJ()) AndAlso TabellaVuota(conn, caa.ccm.cb()) AndAlso LeggiImpostazione(conn, caa.ccm.aKN()) = caa.ccm.Bv() Then
                 Dim accetto As Boolean = ChiediDatiDemo()
                 If accetto Then
-                    f.A(conn)
+                    DemoData.SeedDemoData(conn)
                     creaDatiDemo = True
                 End If
                 ScriviImpostazione(conn, caa.ccm.aKN(), If(accetto, caa.ccm.[do](), caa.ccm.[Or]()))
@@ -232,7 +232,7 @@ Friend Module DatabaseInit
 
             Fornitori.CreaTabellaFornitori(conn)
             ' Demo data for suppliers waits until its table exists.
-            If creaDatiDemo Then f.a(conn)
+            If creaDatiDemo Then DemoData.SeedSuppliers(conn)
 
             FileMaterie.CreaTabellaFileMaterie(conn)
 

@@ -154,7 +154,7 @@ Module DemoData
         entityId As Integer,
         message As String)
         Using command As New SqliteCommand(caa.ccm.bM(), connection, transaction)
-            command.Parameters.AddWithValue(caa.ccm.bm(), g.A())
+            command.Parameters.AddWithValue(caa.ccm.bm(), Adesso())
             command.Parameters.AddWithValue(caa.ccm.bN(), entityType)
             command.Parameters.AddWithValue(caa.ccm.bn(), action)
             command.Parameters.AddWithValue(caa.ccm.bO(), entityId)
@@ -395,7 +395,7 @@ Module DemoData
             Using command As New SqliteCommand(caa.ccm.bQ(), connection, transaction)
                 command.Parameters.AddWithValue(caa.ccm.bq(), firstId)
                 command.Parameters.AddWithValue(caa.ccm.bR(), secondId)
-                command.Parameters.AddWithValue(caa.ccm.bm(), g.A())
+                command.Parameters.AddWithValue(caa.ccm.bm(), Adesso())
                 command.ExecuteNonQuery()
             End Using
 

@@ -26,7 +26,7 @@ Namespace Global.A
 
         ''' <summary>Cartella in cui risiedono documento e stato della prova.</summary>
         Private Function CartellaLicenza() As String
-            Return IO.Path.Combine(IO.Path.GetDirectoryName(g.c), caa.ccm.aHn())
+            Return IO.Path.Combine(IO.Path.GetDirectoryName(A.DatabaseInit.DbPath), caa.ccm.aHn())
         End Function
 
         ''' <summary>Percorso del documento firmato importato.</summary>
@@ -61,10 +61,10 @@ Namespace Global.A
             End If
             ' The id is trimmed and lowercased before hashing, so case or whitespace differences
             ' do not change the result.
-            hash = SHA256.HashData(Encoding.UTF8.GetBytes(caa.ccm.aHQ() & id.Trim().ToLowerInvariant()))
+            hash = SHA256.Create().ComputeHash(Encoding.UTF8.GetBytes(caa.ccm.aHQ() & id.Trim().ToLowerInvariant()))
             ' 20 hex characters are the first 10 bytes of the hash. They are split into five
             ' groups of four, e.g. "0123456789ABCDEF0123" becomes 0123, 4567, 89AB, CDEF, 0123.
-            esadecimale = Convert.ToHexString(hash).Substring(0, 20)
+            esadecimale = BitConverter.ToString(hash).Replace("-", "").Substring(0, 20)
             Return String.Join(caa.ccm.[on](), Enumerable.Range(0, 5).Select(Function(indice As Integer) esadecimale.Substring(indice * 4, 4)))
         End Function
 
@@ -119,7 +119,7 @@ Namespace Global.A
             Dim risultato As New StatoLicenza With {.Stato = TipoStato.NonValida}
             ' This is checked before the document is parsed. When it holds, every document is
             ' reported not valid, whatever its content.
-            If caa.ccm.aHR().StartsWith(caa.ccm.aHr(), StringComparison.Ordinal) Then
+            If ChiavePubblica.StartsWith(caa.ccm.aHr(), StringComparison.Ordinal) Then
                 risultato.Messaggio = MacroMix.Traduzioni.Trad(caa.ccm.aHS())
                 Return risultato
             End If
@@ -138,18 +138,18 @@ Namespace Global.A
                 Return risultato
             End Try
             Try
-                Using verificatore As ECDsa = ECDsa.Create()
-                    Dim letti As Integer
-                    verificatore.ImportSubjectPublicKeyInfo(Convert.FromBase64String(caa.ccm.aHR()), letti)
-                    ' The signature is checked over the exact decoded payload bytes before any
-                    ' field is read, so no value ever comes from unsigned data. This overload
-                    ' expects the signature as r followed by s (IEEE P1363), which is 64 bytes for
-                    ' P-256.
-                    If Not verificatore.VerifyData(dati, firma, HashAlgorithmName.SHA256) Then
-                        risultato.Messaggio = MacroMix.Traduzioni.Trad(caa.ccm.aHU())
-                        Return risultato
-                    End If
-                End Using
+                ' Mono has no ECDsa: the same P-256 check (r||s over the payload) runs through BouncyCastle.
+                Dim verificatore As Org.BouncyCastle.Crypto.ISigner = Org.BouncyCastle.Security.SignerUtilities.GetSigner("SHA-256withPLAIN-ECDSA")
+                verificatore.Init(False, Org.BouncyCastle.Security.PublicKeyFactory.CreateKey(Convert.FromBase64String(ChiavePubblica)))
+                verificatore.BlockUpdate(dati, 0, dati.Length)
+                ' The signature is checked over the exact decoded payload bytes before any
+                ' field is read, so no value ever comes from unsigned data. The PLAIN-ECDSA signer
+                ' expects the signature as r followed by s (IEEE P1363), which is 64 bytes for
+                ' P-256.
+                If Not verificatore.VerifySignature(firma) Then
+                    risultato.Messaggio = MacroMix.Traduzioni.Trad(caa.ccm.aHU())
+                    Return risultato
+                End If
             Catch ex As Exception
                 risultato.Messaggio = MacroMix.Traduzioni.Trad(caa.ccm.aHu())
                 Return risultato
@@ -318,12 +318,12 @@ Namespace Global.A
         Private Function ChiaveIntegrita() As Byte()
             ' The key depends on the machine id. A trial file or registry value copied from
             ' another computer fails verification and is treated as tampering.
-            Return SHA256.HashData(Encoding.UTF8.GetBytes(caa.ccm.ahK() & IdMacchina()))
+            Return SHA256.Create().ComputeHash(Encoding.UTF8.GetBytes(caa.ccm.ahK() & IdMacchina()))
         End Function
 
         ''' <summary>Firma HMAC di un intervallo.</summary>
         Private Function FirmaIntervallo(testo As String) As String
-            Return Convert.ToHexString(HMACSHA256.HashData(ChiaveIntegrita(), Encoding.UTF8.GetBytes(testo)))
+            Return BitConverter.ToString(New HMACSHA256(ChiaveIntegrita()).ComputeHash(Encoding.UTF8.GetBytes(testo))).Replace("-", "")
         End Function
 
         ''' <summary>Legge un intervallo registrato; vero se la firma corrisponde e le date sono valide.</summary>
@@ -411,7 +411,7 @@ Namespace Global.A
                 Case Else : query = caa.ccm.ahp()
             End Select
             ' Each call opens its own connection.
-            Using connessione As New SqliteConnection(g.D)
+            Using connessione As New SqliteConnection(A.DatabaseInit.ConnectionString)
                 connessione.Open()
                 Using comando As New SqliteCommand(query, connessione)
                     Return Convert.ToInt32(comando.ExecuteScalar())
@@ -420,7 +420,7 @@ Namespace Global.A
         End Function
 
         ''' <summary>Nome del limite da mostrare all'utente.</summary>
-        Private Function NomeLimite(tipo As TipoLimite) As String
+        Public Function NomeLimite(tipo As TipoLimite) As String
             Select Case tipo
                 Case TipoLimite.Elementi : Return MacroMix.Traduzioni.Trad(caa.ccm.ahQ())
                 Case TipoLimite.Raccolte : Return MacroMix.Traduzioni.Trad(caa.ccm.ahq())
@@ -441,7 +441,7 @@ Namespace Global.A
             ' For elements with a parent, only that parent's records are counted against the
             ' limit.
             If tipo = TipoLimite.Elementi AndAlso idPadre > 0 Then
-                Using connessione As New SqliteConnection(g.D)
+                Using connessione As New SqliteConnection(A.DatabaseInit.ConnectionString)
                     connessione.Open()
                     Using comando As New SqliteCommand(caa.ccm.ahs(), connessione)
                         comando.Parameters.AddWithValue(caa.ccm.Cr(), idPadre)

@@ -15,15 +15,15 @@ Partial Public NotInheritable Class CCDefaultValori
     Public Shared ReadOnly Property FontPredefinitoMenu As String = NameOf(FontPredefinitoMenu)
     Public Shared ReadOnly Property OrigineBackupMenu As String = NameOf(OrigineBackupMenu)
     Public Shared ReadOnly Property PrefissoDettaglio As String = NameOf(PrefissoDettaglio)
-    Public Shared ReadOnly Property ValoreAssenteTesto As String = NameOf(ValoreAssenteTesto)
+    Public Shared ReadOnly Property ValoreAssenteTesto As String = caa.ccm.Bv ' Menu compares it with what EseguiBackup and ValidaFileBackup return, caa.ccm.Bv(): one marker, so one value.
 End Class
 
 Partial Public NotInheritable Class CCFeature
-    Public Shared ReadOnly Property Backup As String = NameOf(Backup)
-    Public Shared ReadOnly Property Formulas As String = NameOf(Formulas)
-    Public Shared ReadOnly Property RawMaterials As String = NameOf(RawMaterials)
+    Public Shared ReadOnly Property Backup As String = caa.ccm.aJs ' Menu's backup key is the one module that Permessi's licence gate spares: one key, so one value.
+    Public Shared ReadOnly Property Formulas As String = caa.ccm.cb ' The formulas module key of Permessi.Moduli: one key, so one value.
+    Public Shared ReadOnly Property RawMaterials As String = caa.ccm.bJ ' The raw-materials module key of Permessi.Moduli: one key, so one value.
     Public Shared ReadOnly Property Suppliers As String = caa.ccm.Wp ' Menu checks this key and FrmFornitori checks caa.ccm.Wp: one permission key, so one value.
-    Public Shared ReadOnly Property Warehouse As String = NameOf(Warehouse)
+    Public Shared ReadOnly Property Warehouse As String = caa.ccm.Sc ' The warehouse module key of Permessi.Moduli: one key, so one value.
 End Class
 
 Partial Public NotInheritable Class CCFileFilter
@@ -110,7 +110,7 @@ Partial Public NotInheritable Class CCParametriDati
 End Class
 
 Partial Public NotInheritable Class CCProfiliPrincipali
-    Public Shared ReadOnly Property Owner As String = NameOf(Owner)
+    Public Shared ReadOnly Property Owner As String = caa.ccm.Yl ' Menu shows user management and licence for this role, and FrmGestioneUtenti and Permessi check caa.ccm.Yl: one role, so one value.
 End Class
 
 Partial Public NotInheritable Class CCSqlFragments
@@ -347,6 +347,26 @@ Partial Public NotInheritable Class ElementiLingua
     Public Shared ReadOnly Property FrmEsportaMaterieTitoloErrore As String = NameOf(FrmEsportaMaterieTitoloErrore)
     Public Shared ReadOnly Property FrmEsportaMaterieTitolo_imposibileImportare As String = NameOf(FrmEsportaMaterieTitolo_imposibileImportare)
     Public Shared ReadOnly Property FrmImportaMaterieIntro As String = NameOf(FrmImportaMaterieIntro)
+    Public Shared ReadOnly Property FrmLicenza As String = NameOf(FrmLicenza)
+    Public Shared ReadOnly Property FrmLicenzaAggiornamentiFino As String = NameOf(FrmLicenzaAggiornamentiFino)
+    Public Shared ReadOnly Property FrmLicenzaButtonChiudi As String = NameOf(FrmLicenzaButtonChiudi)
+    Public Shared ReadOnly Property FrmLicenzaButtonCopia As String = NameOf(FrmLicenzaButtonCopia)
+    Public Shared ReadOnly Property FrmLicenzaButtonImporta As String = NameOf(FrmLicenzaButtonImporta)
+    Public Shared ReadOnly Property FrmLicenzaColLimite As String = NameOf(FrmLicenzaColLimite)
+    Public Shared ReadOnly Property FrmLicenzaColMassimo As String = NameOf(FrmLicenzaColMassimo)
+    Public Shared ReadOnly Property FrmLicenzaColPresenti As String = NameOf(FrmLicenzaColPresenti)
+    Public Shared ReadOnly Property FrmLicenzaDataEmissione As String = NameOf(FrmLicenzaDataEmissione)
+    Public Shared ReadOnly Property FrmLicenzaEdizione As String = NameOf(FrmLicenzaEdizione)
+    Public Shared ReadOnly Property FrmLicenzaGiorniRimasti As String = NameOf(FrmLicenzaGiorniRimasti)
+    Public Shared ReadOnly Property FrmLicenzaIdLicenza As String = NameOf(FrmLicenzaIdLicenza)
+    Public Shared ReadOnly Property FrmLicenzaIdMacchina As String = NameOf(FrmLicenzaIdMacchina)
+    Public Shared ReadOnly Property FrmLicenzaIllimitato As String = NameOf(FrmLicenzaIllimitato)
+    Public Shared ReadOnly Property FrmLicenzaIntestatario As String = NameOf(FrmLicenzaIntestatario)
+    Public Shared ReadOnly Property FrmLicenzaMacchine As String = NameOf(FrmLicenzaMacchine)
+    Public Shared ReadOnly Property FrmLicenzaMsgImportata As String = NameOf(FrmLicenzaMsgImportata)
+    Public Shared ReadOnly Property FrmLicenzaScadenza As String = NameOf(FrmLicenzaScadenza)
+    Public Shared ReadOnly Property FrmLicenzaSottotitolo As String = NameOf(FrmLicenzaSottotitolo)
+    Public Shared ReadOnly Property FrmLicenzaTitoloErrore As String = NameOf(FrmLicenzaTitoloErrore)
     Public Shared ReadOnly Property ImportMacroMatSuccessTitolo As String = NameOf(ImportMacroMatSuccessTitolo)
     Public Shared ReadOnly Property MacropUnitPlanImportInfoItemsSelected As String = NameOf(MacropUnitPlanImportInfoItemsSelected)
     Public Shared ReadOnly Property NomeFileBackupDatiDatatime As String = NameOf(NomeFileBackupDatiDatatime)
@@ -369,7 +389,9 @@ Partial Public NotInheritable Class FormulaArchivio
     Public Shared ReadOnly Property cFormDataModifica As String = NameOf(cFormDataModifica)
     Public Shared ReadOnly Property cFormFuoriStdIndicec As String = NameOf(cFormFuoriStdIndicec)
     Public Shared ReadOnly Property cFormFuoriStdModc As String = NameOf(cFormFuoriStdModc)
+    Public Shared ReadOnly Property cFormNote As String = NameOf(cFormNote)
     Public Shared ReadOnly Property cFormPotenziale As String = NameOf(cFormPotenziale)
+    Public Shared ReadOnly Property cFormProfilo As String = NameOf(cFormProfilo)
     Public Shared ReadOnly Property cFormStato As String = NameOf(cFormStato)
 End Class
 
@@ -525,7 +547,7 @@ Partial Public NotInheritable Class T
     Public Shared ReadOnly Property SqlMateriaInizio As String = NameOf(SqlMateriaInizio)
     Public Shared ReadOnly Property SqlPrezziFine As String = NameOf(SqlPrezziFine)
     Public Shared ReadOnly Property SqlPrezziInizio As String = NameOf(SqlPrezziInizio)
-    Public Shared ReadOnly Property Vuoto As String = NameOf(Vuoto)
+    Public Shared ReadOnly Property Vuoto As String = caa.ccm.Bv ' frmFormule starts its change log at T.Vuoto and resets it to caa.ccm.Bv() after a save: one empty marker, so one value.
 End Class
 
 Partial Public NotInheritable Class Testi
@@ -566,6 +588,7 @@ Partial Public NotInheritable Class Testi
     Public Shared ReadOnly Property cevColor As String = NameOf(cevColor)
     Public Shared ReadOnly Property cevJoinA As String = NameOf(cevJoinA)
     Public Shared ReadOnly Property cevLblConfronto As String = NameOf(cevLblConfronto)
+    Public Shared ReadOnly Property cevLblConteggio As String = NameOf(cevLblConteggio)
     Public Shared ReadOnly Property cevLblConfrontoVersioni As String = NameOf(cevLblConfrontoVersioni)
     Public Shared ReadOnly Property cevLblFiltro As String = NameOf(cevLblFiltro)
     Public Shared ReadOnly Property cevLblFiltroCliente As String = NameOf(cevLblFiltroCliente)
@@ -587,8 +610,9 @@ Partial Public NotInheritable Class Testi
     Public Shared ReadOnly Property cevMsgVocMaxSuperalimiteGL As String = NameOf(cevMsgVocMaxSuperalimiteGL)
     Public Shared ReadOnly Property cevMsgVocMaxVerge As String = NameOf(cevMsgVocMaxVerge)
     Public Shared ReadOnly Property cevParChiudi As String = NameOf(cevParChiudi)
-    Public Shared ReadOnly Property cevRsrcArchivio As String = NameOf(cevRsrcArchivio)
+    Public Shared ReadOnly Property cevRsrcArchivio As String = caa.ccm.cb ' The archive checks this permission key and the permission table keys the formulas module as caa.ccm.cb: one module, so one value.
     Public Shared ReadOnly Property cevShortDateFormatA As String = NameOf(cevShortDateFormatA)
+    Public Shared ReadOnly Property cevSqlDettagliFormula As String = NameOf(cevSqlDettagliFormula)
     Public Shared ReadOnly Property cevStatoApprovata As String = NameOf(cevStatoApprovata)
     Public Shared ReadOnly Property cevStatoApprovata_it As String = NameOf(cevStatoApprovata_it)
     Public Shared ReadOnly Property cevStatoBozza As String = NameOf(cevStatoBozza)
@@ -609,10 +633,10 @@ End Class
 
 Partial Public NotInheritable Class clsCostanti
     Partial Public NotInheritable Class Azione_Produzione_Indicazioni_Leggi
-        Public Shared ReadOnly Property Nome As String = NameOf(Nome)
+        Public Shared ReadOnly Property Nome As String = caa.ccm.Sc ' frmFormule checks the production permission on it, and producing draws from the warehouse, the module caa.ccm.Sc of Permessi.Moduli: one key, so one value.
     End Class
     Partial Public NotInheritable Class Azione_Produzione_Indicazioni_Modifica
-        Public Shared ReadOnly Property Nome As String = NameOf(Nome)
+        Public Shared ReadOnly Property Nome As String = caa.ccm.Sc ' frmFormule checks the production permission on it, and producing draws from the warehouse, the module caa.ccm.Sc of Permessi.Moduli: one key, so one value.
     End Class
     Partial Public NotInheritable Class Bottone_ModificaIndicazioniProduzione
         Public Shared ReadOnly Property Testo As String = NameOf(Testo)

@@ -34,6 +34,9 @@ Public Module TestiNascosti
     Public ReadOnly Property FiltroRicercaFine As String = NameOf(FiltroRicercaFine)
     Public ReadOnly Property FiltroRicercaInizio As String = NameOf(FiltroRicercaInizio)
     Public ReadOnly Property FiltroSoloFrasiSelezionate As String = NameOf(FiltroSoloFrasiSelezionate)
+    Public ReadOnly Property FiltroTipoFrasi1 As String = NameOf(FiltroTipoFrasi1)
+    Public ReadOnly Property FiltroTipoFrasi2 As String = NameOf(FiltroTipoFrasi2)
+    Public ReadOnly Property FiltroTipoFrasi3 As String = NameOf(FiltroTipoFrasi3)
     Public ReadOnly Property FORMATO_DOSE As String = NameOf(FORMATO_DOSE)
     Public ReadOnly Property FormatoARegistrazione As String = NameOf(FormatoARegistrazione)
     Public ReadOnly Property FormatoDataCorto As String = NameOf(FormatoDataCorto)
@@ -162,6 +165,7 @@ Public Module TestiNascosti
     Public ReadOnly Property TestoNessunaMateriaSelezionata As String = NameOf(TestoNessunaMateriaSelezionata)
     Public ReadOnly Property TestoVariazione As String = NameOf(TestoVariazione)
     Public ReadOnly Property TestoVuoto As String = NameOf(TestoVuoto)
+    Public ReadOnly Property tl As String = caa.ccm.Bv ' VersioniFormule treats tl as "no value" where its callers pass caa.ccm.Bv() for no date: one empty marker, so one value.
     Public ReadOnly Property titFinestraMacroMix As String = NameOf(titFinestraMacroMix)
     Public ReadOnly Property TitoloColonnaCostoCronologia As String = NameOf(TitoloColonnaCostoCronologia)
     Public ReadOnly Property TitoloColonnaDataCronologia As String = NameOf(TitoloColonnaDataCronologia)

@@ -16,7 +16,7 @@ Public Class DatiTests
 
     <Fact>
     Public Sub ParametriDiOgniTipoEReaderPerNome()
-        Using cn As New SqliteConnection(Connessione)
+        Using cn As New SqliteConnection(A.DatabaseInit.ConnectionString)
             cn.Open()
             Using cmd As New SqliteCommand("INSERT INTO t (n, r, s, b) VALUES (@n, @r, @s, @b)", cn)
                 cmd.Parameters.Add("@n", SqliteType.Integer).Value = 42
@@ -46,7 +46,7 @@ Public Class DatiTests
 
     <Fact>
     Public Sub CommitRollbackEDisposeSenzaCommit()
-        Using cn As New SqliteConnection(Connessione)
+        Using cn As New SqliteConnection(A.DatabaseInit.ConnectionString)
             cn.Open()
             Using tr = cn.BeginTransaction()
                 Using cmd As New SqliteCommand("INSERT INTO t (s) VALUES ('a')", cn, tr)
@@ -71,7 +71,7 @@ Public Class DatiTests
 
     <Fact>
     Public Sub ErroreSqliteArrivaComeDatiSqliteExceptionConIlCodice()
-        Using cn As New SqliteConnection(Connessione)
+        Using cn As New SqliteConnection(A.DatabaseInit.ConnectionString)
             cn.Open()
             Using cmd As New SqliteCommand("INSERT INTO t (s) VALUES ('x')", cn)
                 cmd.ExecuteNonQuery()
