@@ -197,9 +197,19 @@ Partial Public Class FrmFormulaArchive
             Dim idFormula As Integer = Convert.ToInt32(riga(caa.ccm.mq()))
             ' The edit permission is passed along, so the dialog gets the same rights as this
             ' form.
+            Dim versione As VersioniFormule.VersioneFormula = Nothing
             Using frm As New FrmVersioniFormula(idFormula, Convert.ToString(riga(caa.ccm.NN())) & caa.ccm.bK() & Convert.ToString(riga(caa.ccm.Nn())), haPermessoModifica)
-                frm.ShowDialog(Me)
+                If frm.ShowDialog(Me) = DialogResult.OK Then versione = frm.VersioneDaRipristinare
             End Using
+            ' A version chosen for restore is loaded into the formula editor, as the editor's own
+            ' versions button does; saving it there records the restore.
+            If versione IsNot Nothing Then
+                Using frmF As New frmFormule()
+                    frmF.FormulaIDToLoad = idFormula
+                    AddHandler frmF.Shown, Sub() frmF.RipristinoVersione(versione)
+                    frmF.ShowDialog(Me)
+                End Using
+            End If
             ' Reloads whatever way the dialog closed, keeping this formula selected.
             CaricaGrigliaFormule(idFormula)
         End If

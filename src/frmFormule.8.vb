@@ -249,7 +249,7 @@ Partial Public Class frmFormule
         If versioneSelezionata IsNot Nothing Then RipristinoVersione(versioneSelezionata)
     End Sub
 
-    Private Sub RipristinoVersione(ByVal versione As VersioniFormule.VersioneFormula)
+    Friend Sub RipristinoVersione(ByVal versione As VersioniFormule.VersioneFormula)
         ' In read-only mode a restore request is ignored silently.
         If Not cuCanEdit Then Return
 

@@ -2,7 +2,7 @@ Partial Class frmFormule
     Inherits System.Windows.Forms.Form
 
     Public Sub New()
-        ' La chiamata è richiesta dalla finestra di progettazione.
+        ' Creates the controls of the form.
         InitializeComponent()
     End Sub
 
@@ -965,7 +965,7 @@ Partial Class frmFormule
 
     Friend WithEvents txtFormulaNotes As RichTextBox
 
-    ' Controlli usati dal codice della maschera
+    ' Controls used by the form's code
     Friend WithEvents TabPage2 As TabPage
     Friend WithEvents lblNomeFormula As Label
     Friend WithEvents lblVersione As Label

@@ -65,9 +65,11 @@ Public Class ServerRemotoAvviato
 
 End Class
 
-''' <summary>The data layer in remote mode: every call goes over HTTP to the server stand-in, which
-''' runs it on its own SQLite file. Config goes back to local mode after each test.</summary>
+''' <summary>The data layer in remote mode: the cases of DatiTests, each call going over HTTP to the
+''' server stand-in, which runs it on its own SQLite file. Config goes back to local mode after
+''' each test.</summary>
 Public Class ServerRemotoTests
+    Inherits DatiTests
     Implements IClassFixture(Of ServerRemotoAvviato), IDisposable
 
     Private ReadOnly _percorsoConfig As String = Config.PercorsoConfig
@@ -83,93 +85,6 @@ Public Class ServerRemotoTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Config.Salva(ModalitaAccesso.Locale)
         Config.PercorsoConfig = _percorsoConfig
-    End Sub
-
-    Private Shared Function Conta(cn As SqliteConnection) As Long
-        Using cmd As New SqliteCommand("SELECT COUNT(*) FROM t", cn)
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
-
-    <Fact>
-    Public Sub ParametriDiOgniTipoEReaderPerNome()
-        Using cn As New SqliteConnection(A.DatabaseInit.ConnectionString)
-            cn.Open()
-            Using cmd As New SqliteCommand("INSERT INTO t (n, r, s, b, x) VALUES (@n, @r, @s, @b, @x)", cn)
-                cmd.Parameters.Add("@n", SqliteType.Integer).Value = 42
-                cmd.Parameters.AddWithValue("@r", 0.1)
-                cmd.Parameters.AddWithValue("@s", "àè ""q""")
-                cmd.Parameters.Add("@b", SqliteType.Blob).Value = New Byte() {1, 2, 3}
-                cmd.Parameters.AddWithValue("@x", Nothing)
-                Assert.Equal(1, cmd.ExecuteNonQuery())
-            End Using
-            Using cmd As New SqliteCommand("SELECT n, r, s, b, x FROM t WHERE n = @n", cn)
-                cmd.Parameters.AddWithValue("@n", 42L)
-                Using rd = cmd.ExecuteReader()
-                    Assert.True(rd.Read())
-                    ' The indexer by name ignores case, as in local mode.
-                    Assert.Equal(Of Object)(42L, rd("N"))
-                    Assert.Equal(Of Object)(0.1, rd("r"))
-                    Assert.Equal(Of Object)("àè ""q""", rd("s"))
-                    Assert.Equal(New Byte() {1, 2, 3}, CType(rd("b"), Byte()))
-                    Assert.Same(DBNull.Value, rd("x"))
-                    Assert.False(rd.Read())
-                End Using
-            End Using
-            Using cmd As New SqliteCommand("SELECT s FROM t WHERE r = @r", cn)
-                cmd.Parameters.AddWithValue("@r", 0.1)
-                Assert.Equal(Of Object)("àè ""q""", cmd.ExecuteScalar())
-            End Using
-            Using cmd As New SqliteCommand("SELECT id, s FROM t", cn)
-                Dim tabella As New DataTable()
-                tabella.Load(cmd.ExecuteReader())
-                Assert.Equal(1, tabella.Rows.Count)
-                Assert.Equal("àè ""q""", tabella.Rows(0)("s"))
-            End Using
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub CommitRollbackEDisposeSenzaCommit()
-        Using cn As New SqliteConnection(A.DatabaseInit.ConnectionString), altra As New SqliteConnection(A.DatabaseInit.ConnectionString)
-            cn.Open()
-            altra.Open()
-            Using tr = cn.BeginTransaction()
-                Using cmd As New SqliteCommand("INSERT INTO t (s) VALUES ('a')", cn, tr)
-                    cmd.ExecuteNonQuery()
-                End Using
-                ' Later calls on the same connection id run inside the transaction; another id
-                ' does not see it before the commit.
-                Assert.Equal(1L, Conta(cn))
-                Assert.Equal(0L, Conta(altra))
-                tr.Commit()
-            End Using
-            Assert.Equal(1L, Conta(altra))
-            Using tr = cn.BeginTransaction()
-                Using cmd As New SqliteCommand("INSERT INTO t (s) VALUES ('b')", cn, tr)
-                    cmd.ExecuteNonQuery()
-                End Using
-                tr.Rollback()
-            End Using
-            Using tr = cn.BeginTransaction()
-                Using cmd As New SqliteCommand("INSERT INTO t (s) VALUES ('c')", cn, tr)
-                    cmd.ExecuteNonQuery()
-                End Using
-            End Using
-            Assert.Equal(1L, Conta(cn))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ErroreSqliteArrivaComeDatiSqliteExceptionConIlCodice()
-        Using cn As New SqliteConnection(A.DatabaseInit.ConnectionString)
-            cn.Open()
-            Using cmd As New SqliteCommand("INSERT INTO t (s) VALUES ('x')", cn)
-                cmd.ExecuteNonQuery()
-                Dim ex = Assert.Throws(Of Dati.SqliteException)(Sub() cmd.ExecuteNonQuery())
-                Assert.Equal(19, ex.SqliteErrorCode)
-            End Using
-        End Using
     End Sub
 
     <Fact>
