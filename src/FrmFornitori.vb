@@ -114,8 +114,8 @@ Partial Public Class FrmFornitori
         dgvMateriali.AutoGenerateColumns = False
         ' The row height is scaled from the 96 DPI design value; for example, at 144 DPI, 48
         ' becomes 72.
-        dgvSuppliers.RowTemplate.Height = CInt(48 * dgvSuppliers.CreateGraphics().DpiX / 96.0R)
-        dgvMateriali.RowTemplate.Height = CInt(42 * dgvMateriali.CreateGraphics().DpiX / 96.0R)
+        dgvSuppliers.RowTemplate.Height = CInt(48 * StileApp.DpiControllo(dgvSuppliers) / 96.0R)
+        dgvMateriali.RowTemplate.Height = CInt(42 * StileApp.DpiControllo(dgvMateriali) / 96.0R)
         colFMat.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         colMpFormule.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         colMpPrezzo.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight

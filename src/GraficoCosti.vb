@@ -106,7 +106,7 @@ Public Class GraficoCosti
 
     Private Function Scalato(ByVal valore As Single) As Single
         ' Values are in 96-DPI units, e.g. 4 becomes 6 at 144 DPI.
-        Return valore * CreateGraphics().DpiX / 96
+        Return valore * StileApp.DpiControllo(Me) / 96
     End Function
 
     Private Function FormattaCosto(ByVal valore As Double) As String

@@ -373,7 +373,7 @@ Public Class GraficoFilm
 
     Private Function Scala(ByVal valore As Single) As Single
         ' Converts 96-DPI design pixels to device pixels; at 144 DPI, 22 becomes 33.
-        Return valore * Me.CreateGraphics().DpiX / 96.0F
+        Return valore * StileApp.DpiControllo(Me) / 96.0F
     End Function
 
 #Region "Rendering"

@@ -377,7 +377,7 @@ Public Class RiepilogoFormula
 
     Private Function Scala(valore As Single) As Single
         ' Converts 96-DPI pixel sizes to the current DPI. At 144 DPI, 10 becomes 15.
-        Return valore * CreateGraphics().DpiX / 96.0F
+        Return valore * StileApp.DpiControllo(Me) / 96.0F
     End Function
 
     ''' <summary>Percorso di rettangolo con angoli arrotondati. Se lo spazio

@@ -322,7 +322,14 @@ Public Module StileApp
 	''' <summary>Applica un ridimensionamento in pixel in relazione all'impostazione DPI dell'ambiente.</summary>
 	Private Function DimPx(controllo As Control, pixel As Integer) As Integer
 		' 96 DPI is 100% scaling, so 24 becomes 36 at 144 DPI.
-		Return CInt(pixel * controllo.CreateGraphics().DpiX / 96)
+		Return CInt(pixel * DpiControllo(controllo) / 96)
+	End Function
+
+	''' <summary>DPI of the control's display; Control.DeviceDpi is missing in Mono's Windows Forms.</summary>
+	Public Function DpiControllo(controllo As Control) As Single
+		Using g As Graphics = controllo.CreateGraphics()
+			Return g.DpiX
+		End Using
 	End Function
 #End Region
 End Module

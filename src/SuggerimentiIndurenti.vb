@@ -282,7 +282,7 @@ Public Class SuggerimentiIndurenti
     Private Function S(valore As Single) As Single
         ' Layout constants are 96-DPI pixels. At 144 DPI, S(12) = 18. Font sizes are in points and
         ' are not passed through here.
-        Return valore * CreateGraphics().DpiX / 96.0F
+        Return valore * StileApp.DpiControllo(Me) / 96.0F
     End Function
 
     Private Function NumeroColonne(sezioneCorrente As Sezione) As Integer

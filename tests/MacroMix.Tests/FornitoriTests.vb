@@ -6,8 +6,7 @@ Public Class FornitoriTests
 
     ''' <summary>
     ''' Fills the editor, runs the private ValidaDati and returns its result and the parsed delivery
-    ''' days. A failed check shows a message box: a timer closes every window other than the form,
-    ''' so the modal box does not block the test.
+    ''' days. A failed check shows a message box, which MessaggiDurante closes.
     ''' </summary>
     Private Shared Function Valida(codice As String, nome As String, email As String, consegna As String, ByRef giorni As Integer) As Boolean
         Using frm As New FrmFornitori()
@@ -17,17 +16,10 @@ Public Class FornitoriTests
             frm.txtConsegna.Text = consegna
             Dim metodo = GetType(FrmFornitori).GetMethod("ValidaDati", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic)
             Dim argomenti As Object() = {0}
-            Using chiusura As New System.Windows.Forms.Timer With {.Interval = 100}
-                AddHandler chiusura.Tick, Sub()
-                                              For Each f As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).ToList()
-                                                  If f IsNot frm Then f.Close()
-                                              Next
-                                          End Sub
-                chiusura.Start()
-                Dim esito = CBool(metodo.Invoke(frm, argomenti))
-                giorni = CInt(argomenti(0))
-                Return esito
-            End Using
+            Dim esito As Boolean
+            MessaggiDurante(Sub() esito = CBool(metodo.Invoke(frm, argomenti)))
+            giorni = CInt(argomenti(0))
+            Return esito
         End Using
     End Function
 
