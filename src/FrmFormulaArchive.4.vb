@@ -118,7 +118,7 @@ Partial Public Class FrmFormulaArchive
         Return True
     End Function
 
-    Private Function ApriConnessione() As SqliteConnection
+    Private Shared Function ApriConnessione() As SqliteConnection
         ' The connection is returned already open, and the caller owns and disposes it (see the
         ' Using in CaricaGrigliaFormule).
         Dim conn As New SqliteConnection(A.DatabaseInit.ConnectionString)

@@ -263,33 +263,7 @@ Partial Public Class FrmFormulaArchive
            Traduzioni.Trad(caa.ccm.qn()),
            MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Return
         Try
-            Using conn = ApriConnessione()
-                ' All three statements and the log entry share one transaction: either every
-                ' change commits or none does.
-                Using tx = conn.BeginTransaction()
-                    Try
-                        Using cmd As New SqliteCommand(caa.ccm.qO(), conn, tx)
-                            cmd.Parameters.AddWithValue(caa.ccm.Cr(), idFormula) : cmd.ExecuteNonQuery()
-                        End Using
-                        Using cmd As New SqliteCommand(caa.ccm.qo(), conn, tx)
-                            cmd.Parameters.AddWithValue(caa.ccm.Cr(), idFormula) : cmd.ExecuteNonQuery()
-                        End Using
-                        Using cmd As New SqliteCommand(caa.ccm.qP(), conn, tx)
-                            cmd.Parameters.AddWithValue(caa.ccm.Cr(), idFormula)
-                            ' Zero affected rows makes the archive fail on purpose, so the two
-                            ' earlier statements roll back and no log entry is written.
-                            If cmd.ExecuteNonQuery() = 0 Then Throw New InvalidOperationException(Traduzioni.Trad(caa.ccm.qp()))
-                        End Using
-                        RegistraOperazione(conn, tx, caa.ccm.qQ(), idFormula, caa.ccm.cC() & nome & caa.ccm.bK() & codice)
-                        tx.Commit()
-                    Catch
-                        ' Rethrowing after the rollback sends the error to the outer handler,
-                        ' which skips the reload and shows the message.
-                        tx.Rollback()
-                        Throw
-                    End Try
-                End Using
-            End Using
+            ArchiviaFormula(idFormula, nome, codice)
             ' Reload runs only after a successful commit.
             CaricaGrigliaFormule(0) : SelezionaRigaIndice(indiceRiga) : OnCambioSelezione()
             MessageBox.Show(Traduzioni.Trad(caa.ccm.qq()), Traduzioni.Trad(caa.ccm.qR()), MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -299,10 +273,44 @@ Partial Public Class FrmFormulaArchive
     End Sub
 
     ''' <summary>
+    ''' Archives a formula: the three statements and the log entry in one transaction. Also used by
+    ''' frmFormule's delete button.
+    ''' </summary>
+    Friend Shared Sub ArchiviaFormula(idFormula As Integer, nome As String, codice As String)
+        Using conn = ApriConnessione()
+            ' All three statements and the log entry share one transaction: either every
+            ' change commits or none does.
+            Using tx = conn.BeginTransaction()
+                Try
+                    Using cmd As New SqliteCommand(caa.ccm.qO(), conn, tx)
+                        cmd.Parameters.AddWithValue(caa.ccm.Cr(), idFormula) : cmd.ExecuteNonQuery()
+                    End Using
+                    Using cmd As New SqliteCommand(caa.ccm.qo(), conn, tx)
+                        cmd.Parameters.AddWithValue(caa.ccm.Cr(), idFormula) : cmd.ExecuteNonQuery()
+                    End Using
+                    Using cmd As New SqliteCommand(caa.ccm.qP(), conn, tx)
+                        cmd.Parameters.AddWithValue(caa.ccm.Cr(), idFormula)
+                        ' Zero affected rows makes the archive fail on purpose, so the two
+                        ' earlier statements roll back and no log entry is written.
+                        If cmd.ExecuteNonQuery() = 0 Then Throw New InvalidOperationException(Traduzioni.Trad(caa.ccm.qp()))
+                    End Using
+                    RegistraOperazione(conn, tx, caa.ccm.qQ(), idFormula, caa.ccm.cC() & nome & caa.ccm.bK() & codice)
+                    tx.Commit()
+                Catch
+                    ' Rethrowing after the rollback sends the error to the outer handler,
+                    ' which skips the reload and shows the message.
+                    tx.Rollback()
+                    Throw
+                End Try
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Takes the caller's connection and transaction, so the log row commits or rolls back together
     ''' with the archive.
     ''' </summary>
-    Private Sub RegistraOperazione(ByVal conn As SqliteConnection, ByVal tx As SqliteTransaction, ByVal azione As String, ByVal idRiferimento As Long, ByVal dettaglio As String)
+    Private Shared Sub RegistraOperazione(ByVal conn As SqliteConnection, ByVal tx As SqliteTransaction, ByVal azione As String, ByVal idRiferimento As Long, ByVal dettaglio As String)
         Using cmd As New SqliteCommand(caa.ccm.qS(), conn, tx)
             cmd.Parameters.AddWithValue(caa.ccm.bm(), A.DatabaseInit.Adesso())
             ' A Nothing value is replaced by caa.ccm.Bv().

@@ -637,18 +637,11 @@ Partial Public Class FrmMateriePrime
 
     ''' <summary>
     ''' Writes one activity-log row for a raw material, on the caller's connection and transaction,
-    ''' so it commits or rolls back with the change it records. The area is the raw-materials module
-    ''' key, as the demo data logs these actions.
+    ''' so it commits or rolls back with the change it records: the demo data's log writer, with the
+    ''' raw-materials module key as the area.
     ''' </summary>
     Private Sub RegistraAzione(conn As SqliteConnection, trans As SqliteTransaction, azione As String, idMateria As Integer, dettaglio As String)
-        Using cmd As New SqliteCommand(ccm.bM, conn, trans)
-            cmd.Parameters.AddWithValue(ccm.bm, Global.A.DatabaseInit.Adesso())
-            cmd.Parameters.AddWithValue(ccm.bN, azione)
-            cmd.Parameters.AddWithValue(ccm.bn, ccm.bJ)
-            cmd.Parameters.AddWithValue(ccm.bO, idMateria)
-            cmd.Parameters.AddWithValue(ccm.bo, dettaglio)
-            cmd.ExecuteNonQuery()
-        End Using
+        Global.A.DemoData.LogActivity(conn, trans, azione, ccm.bJ, idMateria, dettaglio)
     End Sub
 
     ' After a filter change the current row may be hidden: the first visible row is selected.

@@ -231,21 +231,15 @@ Public Module Magazzino
 
 #Region "Scritture"
 
-    ''' <summary>Reads one lot inside the transaction; Nothing when it does not exist.</summary>
-    Private Function LottoPerID(conn As SqliteConnection, tr As SqliteTransaction, lottoID As Integer) As LottoMateria
+    ''' <summary>Reads one lot inside the transaction; a lot that no longer exists throws.</summary>
+    Private Function LottoEsistente(conn As SqliteConnection, tr As SqliteTransaction, lottoID As Integer) As LottoMateria
         Using cmd As New SqliteCommand("SELECT " & ColonneLotto & " FROM MagazzinoLotti WHERE ID = @id", conn, tr)
             cmd.Parameters.AddWithValue("@id", lottoID)
             Using r = cmd.ExecuteReader()
                 If r.Read() Then Return LeggiLotto(r)
             End Using
         End Using
-        Return Nothing
-    End Function
-
-    Private Function LottoEsistente(conn As SqliteConnection, tr As SqliteTransaction, lottoID As Integer) As LottoMateria
-        Dim lotto = LottoPerID(conn, tr, lottoID)
-        If lotto Is Nothing Then Throw New InvalidOperationException(Traduzioni.Trad("Lotto non trovato: potrebbe essere stato eliminato."))
-        Return lotto
+        Throw New InvalidOperationException(Traduzioni.Trad("Lotto non trovato: potrebbe essere stato eliminato."))
     End Function
 
     Private Sub AggiornaResiduo(conn As SqliteConnection, tr As SqliteTransaction, lottoID As Integer, residuoKg As Double)

@@ -346,8 +346,8 @@ Partial Public Class frmFormule
     End Sub
 
     ''' <summary>
-    ''' Archives the open formula with the confirmation, statements and log entry of the formula
-    ''' archive's delete, in one transaction, then closes the form. No is the default answer.
+    ''' Archives the open formula with the confirmation of the formula archive's delete and its
+    ''' FrmFormulaArchive.ArchiviaFormula, then closes the form. No is the default answer.
     ''' </summary>
     Private Sub btnDeleteFormula_Click(sender As Object, args As EventArgs) Handles btnDeleteFormula.Click
 
@@ -359,23 +359,7 @@ Partial Public Class frmFormule
                            MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Return
 
         Try
-            Using conn As SqliteConnection = ApriConnessione()
-                Using trans As SqliteTransaction = conn.BeginTransaction()
-                    Try
-                        For Each sql As String In New String() {caa.ccm.qO(), caa.ccm.qo(), caa.ccm.qP()}
-                            Using cmd As New SqliteCommand(sql, conn, trans)
-                                cmd.Parameters.AddWithValue(caa.ccm.Cr(), cop)
-                                cmd.ExecuteNonQuery()
-                            End Using
-                        Next
-                        A(conn, trans, caa.ccm.qQ(), cop, caa.ccm.cC() & nome & caa.ccm.bK() & codice)
-                        trans.Commit()
-                    Catch
-                        trans.Rollback()
-                        Throw
-                    End Try
-                End Using
-            End Using
+            FrmFormulaArchive.ArchiviaFormula(cop, nome, codice)
         Catch ex As Exception
             MessageBox.Show(ex.Message, Traduzioni.Trad(caa.ccm.qn()), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return

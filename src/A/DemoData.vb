@@ -146,7 +146,7 @@ Module DemoData
     ''' Log rows share the caller's transaction, so they roll back together with the change they
     ''' describe.
     ''' </summary>
-    Private Sub LogActivity(
+    Friend Sub LogActivity(
         connection As SqliteConnection,
         transaction As SqliteTransaction,
         entityType As String,
