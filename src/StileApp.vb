@@ -325,11 +325,20 @@ Public Module StileApp
 		Return CInt(pixel * DpiControllo(controllo) / 96)
 	End Function
 
-	''' <summary>DPI of the control's display; Control.DeviceDpi is missing in Mono's Windows Forms.</summary>
+	Private _dpi As Single
+
+	''' <summary>
+	''' DPI of the display, read once through the first control asked about and kept, as the scaling
+	''' runs many times in every paint: Control.DeviceDpi is missing in Mono's Windows Forms, and the
+	''' program is not per-monitor aware, so every control has the one system DPI.
+	''' </summary>
 	Public Function DpiControllo(controllo As Control) As Single
-		Using g As Graphics = controllo.CreateGraphics()
-			Return g.DpiX
-		End Using
+		If _dpi = 0 Then
+			Using g As Graphics = controllo.CreateGraphics()
+				_dpi = g.DpiX
+			End Using
+		End If
+		Return _dpi
 	End Function
 #End Region
 End Module
