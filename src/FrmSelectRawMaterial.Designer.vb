@@ -63,6 +63,7 @@ Partial Class FrmSelectRawMaterial
         ' dgvMaterials
         ' 
         DataGridViewCellStyle1.BackColor = Color.FromArgb(CByte(247), CByte(249), CByte(252))
+        dgvMaterials.AllowUserToAddRows = False
         dgvMaterials.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle1
         dgvMaterials.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
         dgvMaterials.BackgroundColor = Color.White

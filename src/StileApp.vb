@@ -131,6 +131,9 @@ Public Module StileApp
 		For Each c As Control In radice.Controls
 			If TypeOf c Is DataGridView Then
 				StileGriglia(CType(c, DataGridView))
+			ElseIf TypeOf c Is Button Then
+				' Mono draws no caption on a button shorter than its text line and 10 px of border and margin.
+				c.Height = Math.Max(c.Height, c.Font.Height + 10)
 			ElseIf TypeOf c Is TabControl Then
 				StileTab(CType(c, TabControl))
 			ElseIf TypeOf c Is TabPage Then

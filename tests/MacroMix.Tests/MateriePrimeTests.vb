@@ -136,4 +136,18 @@ Public Class MateriePrimeTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SelezioneMateriaElencaLaTabellaInOrdineDiCodiceConLeNote()
+        DbNuovo()
+        Esegui("CREATE TABLE NomeTabellaAnagraficaMateriePrime (NomeColonnaId INTEGER, NomeColonnaCodice TEXT, NomeColonnaCategoria TEXT, NomeColonnaSottoCategoria TEXT, NomeColonnaCostoKg REAL, NomeColonnaNoteTecniche TEXT);" &
+               "INSERT INTO NomeTabellaAnagraficaMateriePrime VALUES (7, 'mp-b', 'Pigmenti', 'Bianchi', 3.5, ''), (8, 'MP-A', 'Pigmenti', 'Bianchi', 1.25, 'Rutilo')")
+        Using f As New FrmSelectRawMaterial()
+            Assert.Empty(MessaggiDurante(Sub() f.Show()))
+            Assert.Equal(2, f.dgvMaterials.Rows.Count)
+            ' The code sorts without regard to case.
+            Assert.Equal("MP-A", f.dgvMaterials.Rows(0).Cells("NomeColonnaCodice").Value)
+            Assert.Equal("Rutilo", f.txtTechnicalNotes.Text)
+        End Using
+    End Sub
+
 End Class
