@@ -305,6 +305,9 @@ Partial Public Class FrmFormulaArchive
         colNegozio.DataPropertyName = Testi.cevColDataModifica
         colStato.DataPropertyName = Testi.cevColTooltip
         colCategoria.DataPropertyName = FormulaArchivio.cFormCategoria
+        ' The profile and the note as the filters read them; no code names the version, product or file column.
+        colNomeProfilo.DataPropertyName = FormulaArchivio.cFormProfilo
+        colNoteVersione.DataPropertyName = FormulaArchivio.cFormNote
         colIndicatoreVoc.DataPropertyName = Testi.cevColIconaVoc
         colFamiglia.DefaultCellStyle.Format = Testi.cevCellStyleFormatC2
         colFamiglia.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter

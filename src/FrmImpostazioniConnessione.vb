@@ -21,6 +21,8 @@ Public Class FrmImpostazioniConnessione
         rbRemoto.Checked = Config.Modalita = ModalitaAccesso.Remoto
         rbLocale.Checked = Not rbRemoto.Checked
         txtServerUrl.Text = Config.ServerUrl
+        ' CheckedChanged does not fire for the initial state.
+        txtServerUrl.Enabled = rbRemoto.Checked
     End Sub
 
     Private Sub rbRemoto_CheckedChanged(sender As Object, e As EventArgs) Handles rbRemoto.CheckedChanged

@@ -11,7 +11,7 @@ Public Class FrmImpostazioniLingua
     End Sub
 
     Private Sub FrmImpostazioniLingua_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Text = Traduzioni.NomeLingua(Traduzioni.LinguaCorrente)
+        Text = Traduzioni.Trad(CCMessaggiInColonna.BtnImpostazioniLingua)
         btnOk.Text = DialogResult.OK.ToString()
         btnAnnulla.Text = DialogResult.Cancel.ToString()
         ' The list index is the LinguaApp value.

@@ -218,6 +218,7 @@ Partial Public Class FrmMateriePrime
             End If
             ' Called explicitly because the selection changes made while loading were ignored.
             AggiornaScheda()       ' aggiorna la scheda dettaglio con la riga selezionata
+            AggiornaStatoPulsanti()
         Catch ex As Exception
             MessageBox.Show(ex.Message, Traduzioni.Trad(ccm.adD), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -675,8 +676,7 @@ Partial Public Class FrmMateriePrime
 
     ''' <summary>
     ''' Deletes the selected material after confirmation. A row never saved is only dropped from
-    ''' the table; a material still used by a formula is not deleted. The delete and its log row
-    ''' share one transaction.
+    ''' the table. The delete and its log row share one transaction.
     ''' </summary>
     Private Sub EliminaMateria(sender As Object, e As EventArgs) Handles BtnEliminaMP.Click
         If Not puoEliminare Then Return
@@ -691,11 +691,6 @@ Partial Public Class FrmMateriePrime
         End If
         Dim descrizione As String = Convert.ToString(drv(ccm.mr)) & ccm.bK & Convert.ToString(drv(ccm.mS))
         Try
-            Dim formule As Integer = FormuleConMateria(idMateria).Count
-            If formule > 0 Then
-                MessageBox.Show(Traduzioni.Trad("Materia prima usata in formule: ") & formule.ToString(), BtnEliminaMP.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Return
-            End If
             If MessageBox.Show(Traduzioni.Trad("Eliminare la materia prima ") & descrizione & "?", BtnEliminaMP.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Return
             Using conn = ApriConnessione()
                 Using trans = conn.BeginTransaction()

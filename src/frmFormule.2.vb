@@ -707,7 +707,7 @@ Partial Public Class frmFormule
             dgvIndurentiDose.Columns.Add(caa.ccm.mS(), Traduzioni.Trad("FOR-GRD-003"))
             dgvIndurentiDose.Columns.Add(caa.ccm.QV(), Traduzioni.Trad("FOR-GRD-006"))
             dgvIndurentiDose.Columns.Add(caa.ccm.Se(), Traduzioni.Trad("FOR-GRD-007"))
-            dgvIndurentiDose.Columns.Add(clsCostanti.Colonna_Indurente_NecessarioProduzione.Nome, Traduzioni.Trad(clsCostanti.Colonna_Indurente_NecessarioProduzione.Nome))
+            dgvIndurentiDose.Columns.Add(clsCostanti.Colonna_Indurente_NecessarioProduzione.Nome, Traduzioni.Trad(clsCostanti.Colonna_Indurente_NecessarioProduzione.Traduzione))
             dgvIndurentiDose.Columns(caa.ccm.RA()).Visible = False
         End If
 

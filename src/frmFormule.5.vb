@@ -99,6 +99,8 @@ Partial Public Class frmFormule
         TextBoxName.Text = nome
         txtVersione.Text = versione
         cuHasUnsavedChanges = False
+        ' The code is given by the database: the new formula is read back, so the label, file name and titles have it.
+        LoadFormula(cop)
 
         MessageBox.Show(Traduzioni.Trad(caa.ccm.Tw()), Traduzioni.Trad(caa.ccm.TX()), MessageBoxButtons.OK, MessageBoxIcon.Information)
 

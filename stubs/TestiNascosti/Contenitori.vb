@@ -661,6 +661,7 @@ Partial Public NotInheritable Class clsCostanti
     End Class
     Partial Public NotInheritable Class Colonna_Indurente_NecessarioProduzione
         Public Shared ReadOnly Property Nome As String = NameOf(Nome)
+        Public Shared ReadOnly Property Traduzione As String = NameOf(Traduzione)
     End Class
     Partial Public NotInheritable Class Colonna_Indurenti_Percentuale
         Public Shared ReadOnly Property Nome As String = NameOf(Nome)

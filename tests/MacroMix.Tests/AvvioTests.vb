@@ -10,6 +10,7 @@ Public Class AvvioTests
         Using f As New FrmImpostazioniConnessione()
             f.Show()
             Assert.True(f.rbLocale.Checked)
+            Assert.False(f.txtServerUrl.Enabled)
             f.rbRemoto.Checked = True
             f.txtServerUrl.Text = " http://127.0.0.1:8099/ "
             f.btnOk.PerformClick()
