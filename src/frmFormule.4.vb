@@ -755,9 +755,6 @@ Partial Public Class frmFormule
                 End If
 
                 InserisciFormula(nome, versione)
-
-                ' The files tab now lists the attachments of the new id.
-                LayoutProporzionato()
             Else
                 am()
             End If
