@@ -480,7 +480,7 @@ Module DemoData
 
             ' Distinct drops exact repeats, such as a statement present in both the base list and
             ' the extra list, so each is written once.
-            For Each statement In statements.Distinct()
+            For Each statement In statements.Select(Function(s) s.Trim()).Distinct()
                 Using statementCommand As New SqliteCommand(caa.ccm.Ct(), connection, transaction)
                     statementCommand.Parameters.AddWithValue(caa.ccm.Cr(), materialId)
                     statementCommand.Parameters.AddWithValue(caa.ccm.bL(), statement.Trim())
