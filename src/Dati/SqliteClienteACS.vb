@@ -457,6 +457,7 @@ Public Class SqliteDataReader
 
     Public Function GetBytes(ByVal i As Integer, fieldOffset As Long, ByVal buffer() As Byte, bufferoffset As Integer, length As Integer) As Long Implements IDataRecord.GetBytes
         Dim blob() As Byte = CType(GetValue(i), Byte())
+        If buffer Is Nothing Then Return blob.Length
         ' Copies at most length bytes from fieldOffset. For a 10-byte blob with offset 4 and
         ' length 8, 6 bytes are copied.
         Dim copiati = Math.Min(length, blob.Length - CInt(fieldOffset))
