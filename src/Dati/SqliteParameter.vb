@@ -77,7 +77,11 @@ Namespace Dati
                 Dim tipoReale = CType([Enum].Parse(GetType(Microsoft.Data.Sqlite.SqliteType),
                                              NomeTipo(tipo), ignoreCase:=True), Microsoft.Data.Sqlite.SqliteType)
                 ' Later assignments to Value reach the real command through this reference.
-                p.ParametroReale = _comando.ComandoReale.Parameters.Add(nome, tipoReale)
+                If p.ParametroReale Is Nothing Then
+                    p.ParametroReale = _comando.ComandoReale.Parameters.Add(nome, tipoReale)
+                Else
+                    p.ParametroReale.SqliteType = tipoReale
+                End If
             End If
             Return p
         End Function
