@@ -300,7 +300,7 @@ Partial Public Class FrmFormulaArchive
             Return False
         End If
         For Each riga As DataGridViewRow In dgvElenco.Rows
-            If Convert.ToInt32(riga.Cells(colId.Index).Value) = id Then
+            If riga.Cells(colId.Index).Value IsNot DBNull.Value AndAlso Convert.ToInt32(riga.Cells(colId.Index).Value) = id Then
                 dgvElenco.ClearSelection()
                 riga.Selected = True
                 ' Setting CurrentCell moves CurrentRow as well, which RigaCorrente and
