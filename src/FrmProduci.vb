@@ -580,12 +580,14 @@ Partial Public Class FrmProduci
                         MessageBox.Show(ex.Message & Environment.NewLine & Environment.NewLine &
                                         Trad("Verifica lo stato del lotto e riprova."), Trad("Produzione"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                         ' After a failure, lots and the FEFO proposal are reloaded from the
-                        ' database. Errors here are ignored so the grids are still redrawn below.
+                        ' database. If reloading fails, production is disabled as on load, and
+                        ' the grids are still redrawn below.
                         Try
                             lblLottoValore.Text = AnteprimaCodiceLotto()
                             CaricaLottiPerMateria()
                             InizializzaPrelievo()
                         Catch
+                            btnProduci.Enabled = False
                         End Try
                         PopolaMaterie()
                         Return
