@@ -81,7 +81,9 @@ Public Class GraficoCosti
         Me.punti = If(punti, Enumerable.Empty(Of PuntoCosto)()).OrderBy(Function(c) c.Data).ToList()
         Me.simboloValuta = If(simboloValuta, "")
         indiceEvidenziato = -1
-        ' The highlighted index and the open tooltip refer to the old list, so both are cleared.
+        ' The highlighted index, the pixel positions and the open tooltip refer to the old list,
+        ' so all are cleared.
+        pixelPunto.Clear()
         suggerimento.Hide(Me)
         Invalidate()
     End Sub
@@ -253,8 +255,9 @@ Public Class GraficoCosti
             pLine.Add(pp)
             pixelPunto.Add(pp)
         Next
-        ' The last cost is carried on horizontally up to today's position.
-        pLine.Add(New PointF(punto(DateTime.Now), pLine.Last.Y))
+        ' The last cost is carried on horizontally up to today's position, unless the last point
+        ' is dated later.
+        pLine.Add(New PointF(Math.Max(punto(DateTime.Now), pLine.Last.X), pLine.Last.Y))
 
         ' Area di riempimento linea
         Dim pAreaRiemp As New List(Of PointF)(pLine)

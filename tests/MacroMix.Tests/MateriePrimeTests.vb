@@ -150,4 +150,23 @@ Public Class MateriePrimeTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub GraficoCostiSvuotatoNonCercaIPuntiDelDisegnoPrecedente()
+        Using f As New Form() With {.Size = New Size(800, 400)}
+            Dim grafico As New GraficoCosti() With {.Dock = DockStyle.Fill}
+            f.Controls.Add(grafico)
+            f.Show()
+            grafico.ImpostaDati({New GraficoCosti.PuntoCosto With {.Data = Today.AddMonths(-6), .Costo = 2.0},
+                                 New GraficoCosti.PuntoCosto With {.Data = Today.AddMonths(-3), .Costo = 2.5},
+                                 New GraficoCosti.PuntoCosto With {.Data = Today.AddMonths(-1), .Costo = 3.0}}, "EUR")
+            grafico.Refresh()
+            ' Another material without prices is chosen, and the mouse crosses the chart before it is painted again.
+            grafico.Svuota("")
+            Dim movimento = GetType(Control).GetMethod("OnMouseMove", BindingFlags.NonPublic Or BindingFlags.Instance)
+            For x = 0 To grafico.Width Step 4
+                movimento.Invoke(grafico, {New MouseEventArgs(MouseButtons.None, 0, x, grafico.Height \ 2, 0)})
+            Next
+        End Using
+    End Sub
+
 End Class
