@@ -132,6 +132,7 @@ Public Class GraficoFilm
         End Get
         Set(value As Color)
             Me._coloreBrillantezza = value
+            Me.CostruisciCurve()
             Me.Invalidate()
         End Set
     End Property
@@ -146,6 +147,7 @@ Public Class GraficoFilm
         End Get
         Set(value As Color)
             Me._coloreCopertura = value
+            Me.CostruisciCurve()
             Me.Invalidate()
         End Set
     End Property
@@ -160,6 +162,7 @@ Public Class GraficoFilm
         End Get
         Set(value As Color)
             Me._coloreAssorbimento = value
+            Me.CostruisciCurve()
             Me.Invalidate()
         End Set
     End Property
@@ -174,6 +177,7 @@ Public Class GraficoFilm
         End Get
         Set(value As Color)
             Me._coloreResistenzaChimica = value
+            Me.CostruisciCurve()
             Me.Invalidate()
         End Set
     End Property
@@ -188,6 +192,7 @@ Public Class GraficoFilm
         End Get
         Set(value As Color)
             Me._coloreFlessibilita = value
+            Me.CostruisciCurve()
             Me.Invalidate()
         End Set
     End Property
