@@ -474,7 +474,7 @@ Partial Public Class Menu
             Try
                 ' The subtitle and the user row read lblUtente.Text and lblRuolo.Text, so
                 ' Menu_Load must fill those labels before it calls RicaricaDashboard.
-                lblSottotitolo.Text = Traduzioni.Trad(CCMessaggiInColonna.LblSottoTitolo) & CCDefaultValori.DueEntries & lblUtente.Text & CCMessaggiInColonna.MnDashTagLine & DateTime.Now.ToString(CCDataFormati.DataOraEstesa, Traduzioni.CulturaLingua(Traduzioni.LinguaCorrente))
+                lblSottotitolo.Text = Traduzioni.Trad(CCMessaggiInColonna.LblSottoTitolo) & CCDefaultValori.DueEntries & lblUtente.Text & Traduzioni.Trad(CCMessaggiInColonna.MnDashTagLine) & DateTime.Now.ToString(CCDataFormati.DataOraEstesa, Traduzioni.CulturaLingua(Traduzioni.LinguaCorrente))
 
                 RimuoviTutti(flpKpi)
                 RimuoviTutti(tlpInfo)
