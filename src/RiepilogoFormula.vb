@@ -302,8 +302,9 @@ Public Class RiepilogoFormula
             Dim nuovaPosizione As Integer = -AutoScrollPosition.Y - CInt(e.Delta / 120.0 * Scala(40.0F))
             AutoScrollPosition = New Point(0, Math.Max(0, nuovaPosizione))
             Invalidate()
+        Else
+            MyBase.OnMouseWheel(e)
         End If
-        MyBase.OnMouseWheel(e)
     End Sub
 
 #End Region
