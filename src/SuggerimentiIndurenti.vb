@@ -228,8 +228,8 @@ Public Class SuggerimentiIndurenti
         ' Nothing falls back to the default title.
         _titolo = If(titolo, "[testo predefinito]")
         _messaggioVuoto = "[testo predefinito]"
-        ' The list is held by reference. MostraMessaggio clears this same list, which also empties
-        ' the caller's list.
+        ' The list is held by reference. MostraMessaggio swaps in a new empty list, so the
+        ' caller's list keeps its contents.
         _sezioni = If(sezioni, New List(Of Sezione))
         AggiornaLayout()
         Invalidate()
@@ -238,8 +238,8 @@ Public Class SuggerimentiIndurenti
     Public Sub MostraMessaggio(titolo As String, messaggio As String)
         _titolo = If(titolo, "[testo predefinito]")
         _messaggioVuoto = If(messaggio, "[testo predefinito]")
-        ' This empties the list object last passed to Imposta.
-        _sezioni.Clear()
+        ' A new empty list leaves the list object last passed to Imposta untouched.
+        _sezioni = New List(Of Sezione)
         AggiornaLayout()
         Invalidate()
     End Sub
