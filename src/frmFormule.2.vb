@@ -196,9 +196,9 @@ Partial Public Class frmFormule
             Exit Sub
         End If
 
-        If Not FileMaterie.EstensioniImmagine.Contains(percorsoFileFormula) Then
+        If Not FileMaterie.EstensioniImmagine.Contains(Path.GetExtension(percorsoFileFormula)) Then
             MostraAnteprimaContenuto(Nothing,
-                                     Traduzioni.Trad(clsCostanti.Testo_EstensioneNonMostrabileInAnteprima.msg) & percorsoFileFormula & Traduzioni.Trad(clsCostanti.Testo_EstensioneNonMostrabileInAnteprimaDue.msg) & clsCostanti.Variabili.EOL & Traduzioni.Trad(clsCostanti.Testo_UsaEstrai.msg))
+                                     Traduzioni.Trad(clsCostanti.Testo_EstensioneNonMostrabileInAnteprima.msg) & Path.GetExtension(percorsoFileFormula) & Traduzioni.Trad(clsCostanti.Testo_EstensioneNonMostrabileInAnteprimaDue.msg) & clsCostanti.Variabili.EOL & Traduzioni.Trad(clsCostanti.Testo_UsaEstrai.msg))
             Exit Sub
         End If
 
