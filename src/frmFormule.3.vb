@@ -15,6 +15,7 @@ Partial Public Class frmFormule
     Private cuIsInitializing As Boolean
     Private cuIndurenteModeValue As NumericUpDown
     Private cuIndurenteModeLabel As Label
+    Private cuIndurenteTooltip As ToolTip
     Private cuAppFont As Font
     Private cuAppFontBold As Font
     Private cuAppFontTitle As Font
@@ -265,6 +266,7 @@ Partial Public Class frmFormule
         cuAppFont?.Dispose()
         cuAppFontBold?.Dispose()
         cuAppFontTitle?.Dispose()
+        cuIndurenteTooltip?.Dispose()
     End Sub
 
     Private Function VerificaPermessoForm() As Boolean
@@ -541,7 +543,8 @@ Partial Public Class frmFormule
     End Sub
 
     Private Sub ImpostaTooltipIndurente(controllo As Control)
-        Dim tt As New ToolTip()
+        Dim tt As ToolTip = If(cuIndurenteTooltip, New ToolTip())
+        cuIndurenteTooltip = tt
         tt.SetToolTip(controllo, Traduzioni.Trad("FOR-IND-002"))
     End Sub
 
