@@ -339,10 +339,9 @@ Public Class RiepilogoFormula
         If _messaggio Is Nothing Then
             _messaggio = caa.ccm.Bv()
         End If
-        ' These may be the lists given to Imposta, so clearing them empties the caller's lists
-        ' too.
-        _riquadri.Clear()
-        _sezioni.Clear()
+        ' New empty lists leave the lists last passed to Imposta untouched.
+        _riquadri = New List(Of Riquadro)
+        _sezioni = New List(Of Sezione)
         Invalidate()
     End Sub
 
