@@ -7,7 +7,7 @@ Partial Public Class FrmFornitori
     ' === STATO PRIVATO ===
     Private _tabellaFornitori As DataTable
     Private _idFornitoreCorrente As Integer = 0
-    Private _fornitoreCodiceCorrente As String = caa.ccm.Bv()
+    Private _fornitoreNomeCorrente As String = caa.ccm.Bv()
     Private _isBinding As Boolean = False
     Private _isDirty As Boolean = False
     Private _canEdit As Boolean
@@ -663,7 +663,7 @@ Partial Public Class FrmFornitori
                         chkAttivo.Checked = (Stringa(lettore, caa.ccm.wK()) = caa.ccm.[do]())
                         ' This is a snapshot of the name as loaded. Save, delete and the materials
                         ' reload after the detail dialog use it instead of the live field.
-                        _fornitoreCodiceCorrente = txtNome.Text
+                        _fornitoreNomeCorrente = txtNome.Text
                     End Using
                 End Using
             End Using
@@ -753,16 +753,16 @@ Partial Public Class FrmFornitori
 
     ' === MATERIALI: ASPETTO E DATI ===
 
-    Private Sub CaricaMateriali(ByVal codice As String)
+    Private Sub CaricaMateriali(ByVal nome As String)
         Dim tabella As New DataTable
-        Dim codiceTrim As String = codice.Trim()
+        Dim nomeTrim As String = nome.Trim()
         ' A blank name skips the query. A failing query leaves the table empty without showing a
         ' message.
-        If codiceTrim <> caa.ccm.Bv() Then
+        If nomeTrim <> caa.ccm.Bv() Then
             Try
                 Using connessione = ApriConnessione()
                     Using comando As New SqliteCommand(caa.ccm.XD(), connessione)
-                        comando.Parameters.AddWithValue(caa.ccm.CS(), codiceTrim)
+                        comando.Parameters.AddWithValue(caa.ccm.CS(), nomeTrim)
                         Using lettore = comando.ExecuteReader()
                             tabella.Load(lettore)
                         End Using
@@ -776,7 +776,7 @@ Partial Public Class FrmFornitori
         ApplicaColonneMaterie(tabella)
         dgvMateriali.DataSource = tabella
         lblMateriali.Text = Traduzioni.Trad(caa.ccm.Xd()) & tabella.Rows.Count.ToString()
-        MostraRiepilogoFornitore(tabella, codiceTrim)
+        MostraRiepilogoFornitore(tabella, nomeTrim)
     End Sub
 
     Private Shared Sub ApplicaColonneMaterie(ByVal tabella As DataTable)
@@ -842,9 +842,9 @@ Partial Public Class FrmFornitori
 
 #Region "Riepilogo forma cablato ai materiali"
 
-    Private Sub MostraRiepilogoFornitore(ByVal tabella As DataTable, ByVal codice As String)
+    Private Sub MostraRiepilogoFornitore(ByVal tabella As DataTable, ByVal nome As String)
         ' Without a saved record or a name, a message is shown instead of figures.
-        If _idFornitoreCorrente = 0 OrElse codice = caa.ccm.Bv() Then
+        If _idFornitoreCorrente = 0 OrElse nome = caa.ccm.Bv() Then
             ctlKpi.MostraMessaggio(Traduzioni.Trad(caa.ccm.XK()), Traduzioni.Trad(caa.ccm.Xk()))
             Exit Sub
         End If
@@ -865,7 +865,7 @@ Partial Public Class FrmFornitori
         Try
             Using connessione = ApriConnessione()
                 Using comando As New SqliteCommand(caa.ccm.XL(), connessione)
-                    comando.Parameters.AddWithValue(caa.ccm.CS(), codice)
+                    comando.Parameters.AddWithValue(caa.ccm.CS(), nome)
                     formTot = Convert.ToInt32(comando.ExecuteScalar())
                 End Using
             End Using
@@ -913,7 +913,7 @@ Partial Public Class FrmFornitori
         ' With no unsaved edits, the whole list is reloaded, because the dialog may have changed
         ' counts and warnings. Otherwise only the materials are reloaded so the edits are kept.
         Dim idMemoria As Integer = _idFornitoreCorrente
-        If Not _isDirty Then CaricaLista(idMemoria) Else CaricaMateriali(_fornitoreCodiceCorrente)
+        If Not _isDirty Then CaricaLista(idMemoria) Else CaricaMateriali(_fornitoreNomeCorrente)
     End Sub
 
 #End Region
@@ -965,7 +965,7 @@ Partial Public Class FrmFornitori
         _isBinding = True
         Try
             _idFornitoreCorrente = 0
-            _fornitoreCodiceCorrente = caa.ccm.Bv()
+            _fornitoreNomeCorrente = caa.ccm.Bv()
             Dim campi() As TextBox = {txtCodice, txtNome, txtReferente, txtEmail, txtTelefono, txtIndirizzo, txtCitta, txtPaese, txtPartitaIva, txtPagamento, txtNote}
             For Each control In campi
                 control.Clear()
@@ -990,25 +990,25 @@ Partial Public Class FrmFornitori
     End Sub
 
     ''' <summary>
-    ''' On success, costo receives the parsed txtConsegna value. Blank is replaced by [Or]().
+    ''' On success, giorniConsegna receives the parsed txtConsegna value. Blank is replaced by [Or]().
     ''' Negative values and numbers outside the Integer range are rejected.
     ''' </summary>
-    Private Function ValidaDati(ByRef costo As Integer) As Boolean
+    Private Function ValidaDati(ByRef giorniConsegna As Integer) As Boolean
         If txtCodice.Text.Trim() = caa.ccm.Bv() Then
             AvvisoValidazione(Traduzioni.Trad(caa.ccm.Xr()), txtCodice) : Return False
         End If
         If txtNome.Text.Trim() = caa.ccm.Bv() Then
             AvvisoValidazione(Traduzioni.Trad(caa.ccm.XS()), txtNome) : Return False
         End If
-        Dim sito As String = txtEmail.Text.Trim()
+        Dim email As String = txtEmail.Text.Trim()
         ' A non-blank address must contain bh() and must not start or end with it.
-        If sito <> caa.ccm.Bv() AndAlso (Not sito.Contains(caa.ccm.bh()) OrElse sito.EndsWith(caa.ccm.bh()) OrElse sito.StartsWith(caa.ccm.bh())) Then
+        If email <> caa.ccm.Bv() AndAlso (Not email.Contains(caa.ccm.bh()) OrElse email.EndsWith(caa.ccm.bh()) OrElse email.StartsWith(caa.ccm.bh())) Then
             AvvisoValidazione(Traduzioni.Trad(caa.ccm.Xs()), txtEmail) : Return False
         End If
 
-        Dim sconto As String = txtConsegna.Text.Trim()
-        If sconto = caa.ccm.Bv() Then sconto = caa.ccm.[Or]()
-        If Not Integer.TryParse(sconto, costo) OrElse costo < 0 Then
+        Dim consegna As String = txtConsegna.Text.Trim()
+        If consegna = caa.ccm.Bv() Then consegna = caa.ccm.[Or]()
+        If Not Integer.TryParse(consegna, giorniConsegna) OrElse giorniConsegna < 0 Then
             AvvisoValidazione(Traduzioni.Trad(caa.ccm.XT()), txtConsegna) : Return False
         End If
         Return True
@@ -1022,18 +1022,18 @@ Partial Public Class FrmFornitori
     Private Function TentativoSalvataggio() As Boolean
         ' Without edit rights this always returns False, and callers treat that as a failed save.
         If Not _canEdit Then Return False
-        Dim scontoPct As Integer
-        If Not ValidaDati(scontoPct) Then Return False
+        Dim giorniConsegna As Integer
+        If Not ValidaDati(giorniConsegna) Then Return False
 
         Dim codice As String = txtCodice.Text.Trim()
-        Dim email As String = txtNome.Text.Trim()
+        Dim nome As String = txtNome.Text.Trim()
         Dim idMemoria As Integer = _idFornitoreCorrente
         Try
             Using connessione = ApriConnessione()
                 Using transazione = connessione.BeginTransaction()
                     Dim controlli() As (String, String, String) = {
                         (caa.ccm.mr(), codice, Traduzioni.Trad(caa.ccm.Xt())),
-                        (caa.ccm.Pd(), email, Traduzioni.Trad(caa.ccm.XU()))}
+                        (caa.ccm.Pd(), nome, Traduzioni.Trad(caa.ccm.XU()))}
                     ' The uniqueness checks run inside the save transaction and exclude the
                     ' record's own id through Cr(). A new record passes 0 as its id. A clash
                     ' throws, the transaction is disposed without Commit and nothing is written,
@@ -1050,7 +1050,7 @@ Partial Public Class FrmFornitori
 
                     If _idFornitoreCorrente = 0 Then
                         Using comando As New SqliteCommand(caa.ccm.Xw(), connessione, transazione)
-                            ParametriFornitore(comando, codice, email, scontoPct)
+                            ParametriFornitore(comando, codice, nome, giorniConsegna)
                             ' Falls back to Bv() when dtl is Nothing.
                             comando.Parameters.AddWithValue(caa.ccm.NX(), If(Global.A.DatabaseInit.CurrentUser, caa.ccm.Bv()))
                             idMemoria = Convert.ToInt32(comando.ExecuteScalar())
@@ -1058,10 +1058,10 @@ Partial Public Class FrmFornitori
                         ' The audit entry is written on the same connection and transaction as the
                         ' insert, so the record and its log entry are committed together or not at
                         ' all.
-                        Log(connessione, transazione, caa.ccm.bi(), idMemoria, caa.ccm.XX() & codice & caa.ccm.bK() & email)
+                        Log(connessione, transazione, caa.ccm.bi(), idMemoria, caa.ccm.XX() & codice & caa.ccm.bK() & nome)
                     Else
                         Using comando As New SqliteCommand(caa.ccm.Xx(), connessione, transazione)
-                            ParametriFornitore(comando, codice, email, scontoPct)
+                            ParametriFornitore(comando, codice, nome, giorniConsegna)
                             comando.Parameters.AddWithValue(caa.ccm.Cr(), _idFornitoreCorrente)
                             comando.ExecuteNonQuery()
                         End Using
@@ -1069,14 +1069,14 @@ Partial Public Class FrmFornitori
                         ' bound to the new value and XZ() bound to the snapshot taken at load. The
                         ' two writes commit or roll back together. The comparison is ordinal, so a
                         ' change of letter case alone also triggers this statement.
-                        If _fornitoreCodiceCorrente <> caa.ccm.Bv() AndAlso Not String.Equals(_fornitoreCodiceCorrente, email, StringComparison.Ordinal) Then
+                        If _fornitoreNomeCorrente <> caa.ccm.Bv() AndAlso Not String.Equals(_fornitoreNomeCorrente, nome, StringComparison.Ordinal) Then
                             Using comando As New SqliteCommand(caa.ccm.XY(), connessione, transazione)
-                                comando.Parameters.AddWithValue(caa.ccm.Xy(), email)
-                                comando.Parameters.AddWithValue(caa.ccm.XZ(), _fornitoreCodiceCorrente)
+                                comando.Parameters.AddWithValue(caa.ccm.Xy(), nome)
+                                comando.Parameters.AddWithValue(caa.ccm.XZ(), _fornitoreNomeCorrente)
                                 comando.ExecuteNonQuery()
                             End Using
                         End If
-                        Log(connessione, transazione, caa.ccm.br(), _idFornitoreCorrente, caa.ccm.XX() & codice & caa.ccm.bK() & email)
+                        Log(connessione, transazione, caa.ccm.br(), _idFornitoreCorrente, caa.ccm.XX() & codice & caa.ccm.bK() & nome)
 
                     End If
                     transazione.Commit()
@@ -1093,9 +1093,9 @@ Partial Public Class FrmFornitori
         End Try
     End Function
 
-    Private Sub ParametriFornitore(ByVal comando As SqliteCommand, ByVal codice As String, ByVal email As String, ByVal costo As Integer)
+    Private Sub ParametriFornitore(ByVal comando As SqliteCommand, ByVal codice As String, ByVal nome As String, ByVal giorniConsegna As Integer)
         comando.Parameters.AddWithValue(caa.ccm.CV(), codice)
-        comando.Parameters.AddWithValue(caa.ccm.Cv(), email)
+        comando.Parameters.AddWithValue(caa.ccm.Cv(), nome)
         comando.Parameters.AddWithValue(caa.ccm.xA(), txtReferente.Text.Trim())
         comando.Parameters.AddWithValue(caa.ccm.xa(), txtEmail.Text.Trim())
         comando.Parameters.AddWithValue(caa.ccm.xB(), txtTelefono.Text.Trim())
@@ -1104,7 +1104,7 @@ Partial Public Class FrmFornitori
         comando.Parameters.AddWithValue(caa.ccm.xc(), txtPaese.Text.Trim())
         comando.Parameters.AddWithValue(caa.ccm.xD(), txtPartitaIva.Text.Trim())
         comando.Parameters.AddWithValue(caa.ccm.xd(), txtPagamento.Text.Trim())
-        comando.Parameters.AddWithValue(caa.ccm.xE(), costo)
+        comando.Parameters.AddWithValue(caa.ccm.xE(), giorniConsegna)
         comando.Parameters.AddWithValue(caa.ccm.xe(), txtNote.Text.Trim())
         ' The active flag is stored as 1 or 0, and every text value is trimmed.
         comando.Parameters.AddWithValue(caa.ccm.xF(), If(chkAttivo.Checked, 1, 0))
@@ -1125,12 +1125,12 @@ Partial Public Class FrmFornitori
             Exit Sub
         End If
 
-        Dim codice As String = _fornitoreCodiceCorrente
-        Dim email As String = txtNome.Text.Trim()
+        Dim nomeCaricato As String = _fornitoreNomeCorrente
+        Dim nome As String = txtNome.Text.Trim()
         Try
             Using connessione = ApriConnessione()
                 Using comando As New SqliteCommand(caa.ccm.xG(), connessione)
-                    comando.Parameters.AddWithValue(caa.ccm.CS(), codice)
+                    comando.Parameters.AddWithValue(caa.ccm.CS(), nomeCaricato)
                     Dim molti As Integer = Convert.ToInt32(comando.ExecuteScalar())
                     If molti > 0 Then
                         MessageBox.Show(Traduzioni.Trad(caa.ccm.xg()) & molti.ToString() & Traduzioni.Trad(caa.ccm.xH()) & Environment.NewLine & Environment.NewLine & Traduzioni.Trad(caa.ccm.xh()),
@@ -1138,14 +1138,14 @@ Partial Public Class FrmFornitori
                         Exit Sub
                     End If
                 End Using
-                If MessageBox.Show(Traduzioni.Trad(caa.ccm.xI()) & codice & Traduzioni.Trad(caa.ccm.xi()), Traduzioni.Trad(caa.ccm.xJ()), MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+                If MessageBox.Show(Traduzioni.Trad(caa.ccm.xI()) & nomeCaricato & Traduzioni.Trad(caa.ccm.xi()), Traduzioni.Trad(caa.ccm.xJ()), MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
 
                 Using transazione = connessione.BeginTransaction()
                     Using comando As New SqliteCommand(caa.ccm.xj(), connessione, transazione)
                         comando.Parameters.AddWithValue(caa.ccm.Cr(), _idFornitoreCorrente)
                         comando.ExecuteNonQuery()
                     End Using
-                    Log(connessione, transazione, caa.ccm.qQ(), _idFornitoreCorrente, caa.ccm.XX() & email & caa.ccm.bK() & codice)
+                    Log(connessione, transazione, caa.ccm.qQ(), _idFornitoreCorrente, caa.ccm.XX() & nome & caa.ccm.bK() & nomeCaricato)
                     transazione.Commit()
                 End Using
             End Using
@@ -1162,13 +1162,13 @@ Partial Public Class FrmFornitori
     ''' Runs on the caller's connection and transaction, so the entry commits with the change it
     ''' records.
     ''' </summary>
-    Private Sub Log(ByVal connessione As SqliteConnection, transazione As SqliteTransaction, ByVal azione As String, ByVal id As Integer, ByVal affidabilita As String)
+    Private Sub Log(ByVal connessione As SqliteConnection, transazione As SqliteTransaction, ByVal azione As String, ByVal id As Integer, ByVal descrizione As String)
         Using comando As New SqliteCommand(caa.ccm.xk(), connessione, transazione)
             comando.Parameters.AddWithValue(caa.ccm.bm(), Global.A.DatabaseInit.Adesso())
             comando.Parameters.AddWithValue(caa.ccm.dx(), If(Global.A.DatabaseInit.CurrentUser, caa.ccm.Bv()))
             comando.Parameters.AddWithValue(caa.ccm.bN(), azione)
             comando.Parameters.AddWithValue(caa.ccm.bO(), id)
-            comando.Parameters.AddWithValue(caa.ccm.bo(), affidabilita)
+            comando.Parameters.AddWithValue(caa.ccm.bo(), descrizione)
             comando.ExecuteNonQuery()
         End Using
     End Sub
