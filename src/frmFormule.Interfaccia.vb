@@ -78,7 +78,7 @@ Partial Public Class frmFormule
             For Each prel In prelievi
                 ' A LottoID of zero or less means the draw has no specific lot. It gets a fixed
                 ' label and always shows its quantity.
-                Dim parte As String = If(prel.LottoID > 0, prel.BatchCode, "GEN-LOT-007: " & Traduzioni.Trad("GEN-LOT-013"))
+                Dim parte As String = If(prel.LottoID > 0, prel.BatchCode, Traduzioni.Trad("GEN-LOT-007") & ": " & Traduzioni.Trad("GEN-LOT-013"))
 
                 ' Se c'è più di un prelievo, aggiunge anche quantità
                 If piuLotti OrElse prel.LottoID <= 0 Then
@@ -207,11 +207,11 @@ Partial Public Class frmFormule
 
             ' Se la combo è vuota aggiunge la descrizione di default del tipo vernice
             If String.IsNullOrWhiteSpace(cmbTipoVernice.Text) Then
-                cmbTipoVernice.Text = "FOR-UI-031"
+                cmbTipoVernice.Text = Traduzioni.Trad("FOR-UI-031")
             End If
 
             If String.IsNullOrWhiteSpace(txtFormulaNotes.Text) Then
-                txtFormulaNotes.Text = "FOR-UI-012"
+                txtFormulaNotes.Text = Traduzioni.Trad("FOR-UI-012")
             End If
 
         Finally
