@@ -7,20 +7,20 @@ Partial Public Class frmFormule
     ' Stato della pagina corrente
     ' -------------------------------------------------------------------------
 
-    Private cop As Integer                  ' ID formula corrente (0 se nuova)
-    Private coq As Boolean                  ' True quando l'interfaccia è pronta
+    Private idFormulaAperta As Integer                  ' ID formula corrente (0 se nuova)
+    Private interfacciaPronta As Boolean                  ' True quando l'interfaccia è pronta
     ' Totali dell'ultimo calcolo
-    Private cpa As TotaliFormula
-    Private cpc As Double                   ' Equivalenti da reticolare con isocianati
-    Private cpd As Double                   ' Equivalenti da reticolare con ammine
-    Private cpe As Double                   ' Grammi totali della formula
+    Private totaliCalcolo As TotaliFormula
+    Private equivalentiIsocianati As Double                   ' Equivalenti da reticolare con isocianati
+    Private equivalentiAmmine As Double                   ' Equivalenti da reticolare con ammine
+    Private grammiFormula As Double                   ' Grammi totali della formula
 
     ' Indurenti disponibili
-    Private ReadOnly cpf As New List(Of Indurente)
-    Private ReadOnly cpg As New List(Of Indurente)
+    Private ReadOnly indurentiIsocianati As New List(Of Indurente)
+    Private ReadOnly indurentiAmmine As New List(Of Indurente)
 
     ' Colore predefinito del testo
-    Private ReadOnly cpi As Color
+    Private ReadOnly coloreTestoPredefinito As Color
 
     ''' <summary>
     ''' Esegue i calcoli dei totali e delle percentuali della formula
@@ -44,14 +44,14 @@ Partial Public Class frmFormule
         End If
 
         ' Reset totali
-        cpc = 0.0
-        cpd = 0.0
-        cpe = 0.0
-        cpa = Nothing
+        equivalentiIsocianati = 0.0
+        equivalentiAmmine = 0.0
+        grammiFormula = 0.0
+        totaliCalcolo = Nothing
 
         quantita = ParseNumero(TextBoxKg.Text)
-        ' With no positive quantity, only a message is shown. The grid, the warnings and cpa stay
-        ' as they are, with cpa left Nothing.
+        ' With no positive quantity, only a message is shown. The grid, the warnings and totaliCalcolo stay
+        ' as they are, with totaliCalcolo left Nothing.
         If quantita <= 0.0 Then
             ctlRiepilogo.MostraMessaggio(Traduzioni.Trad(caa.ccm.sM()), Traduzioni.Trad(caa.ccm.SJ()))
             Return
@@ -199,10 +199,10 @@ Partial Public Class frmFormule
 
         ' These keep the equivalents to be crosslinked and the total grams of the last
         ' calculation. SuggerisciIndurenti reads them later without recalculating.
-        cpc = equivalentiOH
-        cpd = equivalentiEpossidici
-        cpe = grammiTotali
-        cpa = New TotaliFormula With {
+        equivalentiIsocianati = equivalentiOH
+        equivalentiAmmine = equivalentiEpossidici
+        grammiFormula = grammiTotali
+        totaliCalcolo = New TotaliFormula With {
             .Densita = densita,
             .PVC = pvc,
             .CPVC = cpvc,
@@ -237,12 +237,12 @@ Partial Public Class frmFormule
 
     Private Sub ScriviParagrafo(casella As RichTextBox, testo As String)
         ' A paragraph ends with a blank line after the text.
-        ScriviTesto(casella, testo & Environment.NewLine & Environment.NewLine, cpi, cuAppFontTitle)
+        ScriviTesto(casella, testo & Environment.NewLine & Environment.NewLine, coloreTestoPredefinito, cuAppFontTitle)
     End Sub
 
     Private Sub ScriviVoce(casella As RichTextBox, etichetta As String, valore As String, Optional colore As Color = Nothing)
-        ' The Nothing default arrives as Color.Empty, which selects the default text colour cpi.
-        Dim coloreValore As Color = If(colore.IsEmpty, cpi, colore)
+        ' The Nothing default arrives as Color.Empty, which selects the default text colour coloreTestoPredefinito.
+        Dim coloreValore As Color = If(colore.IsEmpty, coloreTestoPredefinito, colore)
 
         ScriviTesto(casella, etichetta & caa.ccm.nh(), Color.Black, cuAppFont)
         ScriviTesto(casella, valore & Environment.NewLine, coloreValore, cuAppFontBold)
@@ -483,13 +483,13 @@ Partial Public Class frmFormule
         End If
 
         ' Verifica limiti VOC
-        Select Case LeggiStimoloVOC(cpa.VOCGL)
+        Select Case LeggiStimoloVOC(totaliCalcolo.VOCGL)
             Case 1
-                AggiungiAvviso(ILimiteTooltip(cpa.VOCGL))
+                AggiungiAvviso(ILimiteTooltip(totaliCalcolo.VOCGL))
                 avviso = True
 
             Case 2
-                AggiungiAvviso(ILimiteTooltip(cpa.VOCGL))
+                AggiungiAvviso(ILimiteTooltip(totaliCalcolo.VOCGL))
                 errore = True
         End Select
 
@@ -532,8 +532,8 @@ Partial Public Class frmFormule
     Private Sub CaricaIndurenti()
         ' Both lists are emptied first, so reloading does not duplicate entries. If the read
         ' fails, they keep only the rows read before the error.
-        cpf.Clear()
-        cpg.Clear()
+        indurentiIsocianati.Clear()
+        indurentiAmmine.Clear()
 
         Try
             Using connessione As SqliteConnection = ApriConnessione()
@@ -550,8 +550,8 @@ Partial Public Class frmFormule
 
                             ' A hardener with both equivalent weights positive appears in both
                             ' lists.
-                            If pesoNCO > 0.0 Then cpf.Add(New Indurente With {.Codice = codice, .Descrizione = descrizione, .PesoEquivalente = pesoNCO})
-                            If pesoAmminico > 0.0 Then cpg.Add(New Indurente With {.Codice = codice, .Descrizione = descrizione, .PesoEquivalente = pesoAmminico})
+                            If pesoNCO > 0.0 Then indurentiIsocianati.Add(New Indurente With {.Codice = codice, .Descrizione = descrizione, .PesoEquivalente = pesoNCO})
+                            If pesoAmminico > 0.0 Then indurentiAmmine.Add(New Indurente With {.Codice = codice, .Descrizione = descrizione, .PesoEquivalente = pesoAmminico})
                         End While
                     End Using
                 End Using
@@ -571,23 +571,23 @@ Partial Public Class frmFormule
             Return
         End If
 
-        ' cpc and cpd come from the last CalcolaFormula. When both are zero, there is nothing to
+        ' equivalentiIsocianati and equivalentiAmmine come from the last CalcolaFormula. When both are zero, there is nothing to
         ' dose.
-        If cpc <= 0 AndAlso cpd <= 0 Then
+        If equivalentiIsocianati <= 0 AndAlso equivalentiAmmine <= 0 Then
             ctlIndurenti.MostraMessaggio(titolo, Traduzioni.Trad(caa.ccm.TH()))
             Return
         End If
 
         Dim sezioni As New List(Of SuggerimentiIndurenti.Sezione)()
         ' The base grams are the total grams of the formula, as computed in CalcolaFormula.
-        If cpc > 0 Then sezioni.Add(CreaSezioneIndurente(True, cpc, cpe)) ' Isocianati
-        If cpd > 0 Then sezioni.Add(CreaSezioneIndurente(False, cpd, cpe)) ' Ammine
+        If equivalentiIsocianati > 0 Then sezioni.Add(CreaSezioneIndurente(True, equivalentiIsocianati, grammiFormula)) ' Isocianati
+        If equivalentiAmmine > 0 Then sezioni.Add(CreaSezioneIndurente(False, equivalentiAmmine, grammiFormula)) ' Ammine
 
         ctlIndurenti.Imposta(titolo, sezioni)
     End Sub
 
     Private Function CreaSezioneIndurente(isocianati As Boolean, equivalenti As Double, grammiBase As Double) As SuggerimentiIndurenti.Sezione
-        Dim elenco As List(Of Indurente) = If(isocianati, cpf, cpg)
+        Dim elenco As List(Of Indurente) = If(isocianati, indurentiIsocianati, indurentiAmmine)
         Dim sezione As New SuggerimentiIndurenti.Sezione() With {
             .Titolo = If(isocianati, Traduzioni.Trad(caa.ccm.TI()),
                          Traduzioni.Trad(caa.ccm.Th())).TrimEnd(":"c, " "c),
@@ -661,7 +661,7 @@ Partial Public Class frmFormule
                             Throw New InvalidOperationException(Traduzioni.Trad(caa.ccm.Tn()))
                         End If
 
-                        cop = LeggiIntero(lettore, caa.ccm.mq())
+                        idFormulaAperta = LeggiIntero(lettore, caa.ccm.mq())
                         TextBoxCode.Text = LeggiStringa(lettore, caa.ccm.NN())
                         TextBoxName.Text = LeggiStringa(lettore, caa.ccm.Nn())
                         txtFormulaNotes.Text = LeggiStringa(lettore, caa.ccm.mS())
@@ -736,7 +736,7 @@ Partial Public Class frmFormule
 
         ' Nothing is saved until the interface is ready. This also keeps events raised during
         ' setup from saving.
-        If Not coq Then Return False
+        If Not interfacciaPronta Then Return False
 
         Try
             ' Verifica tutti i dati inseriti
@@ -745,7 +745,7 @@ Partial Public Class frmFormule
             End If
 
             ' Nuovo record
-            If cop = 0 Then
+            If idFormulaAperta = 0 Then
                 Dim nome As String = TextBoxName.Text.Trim()
                 Dim versione As String = txtVersione.Text.Trim()
 

@@ -173,13 +173,13 @@ Partial Public Class frmFormule
 
         A(sheet, 15, 9, Traduzioni.Trad(Literals.Str.KeySectionTotals))
         A(sheet, 16, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyTotalQuantity), ParseNumero(TextBoxKg.Text), Literals.Str.NumberFormatQuantity)
-        A(sheet, 16, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPercentA), cpa.SolidiPeso, Literals.Str.NumberFormatPercent)
-        A(sheet, 17, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPercentB), cpa.SolidiVolume, Literals.Str.NumberFormatPercent)
-        A(sheet, 17, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyDensity), cpa.Densita, Literals.Str.NumberFormatPrecise)
-        A(sheet, 18, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyRatio), cpa.RapportoPB, Literals.Str.NumberFormatRatio)
-        A(sheet, 18, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPercentC), cpa.VOCPercento, Literals.Str.NumberFormatPercent)
-        A(sheet, 19, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPercentD), cpa.PVC, Literals.Str.NumberFormatPercent)
-        A(sheet, 19, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyWeight), cpe, Literals.Str.NumberFormatQuantity)
+        A(sheet, 16, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPercentA), totaliCalcolo.SolidiPeso, Literals.Str.NumberFormatPercent)
+        A(sheet, 17, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPercentB), totaliCalcolo.SolidiVolume, Literals.Str.NumberFormatPercent)
+        A(sheet, 17, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyDensity), totaliCalcolo.Densita, Literals.Str.NumberFormatPrecise)
+        A(sheet, 18, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyRatio), totaliCalcolo.RapportoPB, Literals.Str.NumberFormatRatio)
+        A(sheet, 18, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPercentC), totaliCalcolo.VOCPercento, Literals.Str.NumberFormatPercent)
+        A(sheet, 19, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPercentD), totaliCalcolo.PVC, Literals.Str.NumberFormatPercent)
+        A(sheet, 19, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyWeight), grammiFormula, Literals.Str.NumberFormatQuantity)
         sheet.Row(20).Height = 8
 
         A(sheet, 21, 9, Traduzioni.Trad(Literals.Str.KeySectionMaterials))

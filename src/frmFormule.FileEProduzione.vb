@@ -51,7 +51,7 @@ Partial Public Class frmFormule
 
 #Region "Tab File Formule"
     Private Function IdFormulaCorrente() As Integer
-        Return cop
+        Return idFormulaAperta
     End Function
     Private Function PuoEliminare() As Boolean
         Return Permessi.HaPermesso(CCFeature.Formulas, Permessi.AzionePermesso.Eliminazione)
@@ -557,7 +557,7 @@ Partial Public Class frmFormule
         ' A new or unsaved formula must be saved before producing. After SalvaFormula the id and
         ' the flag are checked again, since a save that returns True still has to leave a saved id
         ' with no pending changes.
-        If cop = 0 OrElse cuHasUnsavedChanges Then
+        If idFormulaAperta = 0 OrElse cuHasUnsavedChanges Then
             If Not cuCanEdit Then
                 MessageBox.Show(Traduzioni.Trad(clsCostanti.Testo_FormulaNonSalvataSolaLettura.msg),
                                 Traduzioni.Trad(clsCostanti.Testo_ProduzioneTitolo.msg),
@@ -568,7 +568,7 @@ Partial Public Class frmFormule
             If MessageBox.Show(Traduzioni.Trad(clsCostanti.Testo_SalvareFormulaPrimaDiProdurre.msg),
                                Traduzioni.Trad(clsCostanti.Testo_ProduzioneTitolo.msg),
                                MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes OrElse
-               Not SalvaFormula() OrElse cop = 0 OrElse cuHasUnsavedChanges Then
+               Not SalvaFormula() OrElse idFormulaAperta = 0 OrElse cuHasUnsavedChanges Then
                 Exit Sub
             End If
         End If
@@ -640,7 +640,7 @@ Partial Public Class frmFormule
         Try
             Using connessione As Dati.SqliteConnection = ApriConnessione()
                 Using comando As New Dati.SqliteCommand(clsCostanti.Query_VersioneStatoFormula.Valore, connessione)
-                    comando.Parameters.AddWithValue(clsCostanti.Parametro_ID.Nome, cop)
+                    comando.Parameters.AddWithValue(clsCostanti.Parametro_ID.Nome, idFormulaAperta)
                     Using lettore As Dati.SqliteDataReader = comando.ExecuteReader()
                         If lettore.Read() Then
                             versione = LeggiIntero(lettore, clsCostanti.Colonna_Versione.Nome)
@@ -665,7 +665,7 @@ Partial Public Class frmFormule
         End If
 
         ' Code and description are passed trimmed.
-        Using frm As New FrmProduci(cop, TextBoxCode.Text.Trim(), TextBoxName.Text.Trim(), versione, quantita, fabbisogni)
+        Using frm As New FrmProduci(idFormulaAperta, TextBoxCode.Text.Trim(), TextBoxName.Text.Trim(), versione, quantita, fabbisogni)
             frm.StartPosition = FormStartPosition.CenterParent
             frm.ShowInTaskbar = False
 

@@ -262,7 +262,7 @@ Partial Public Class frmFormule
     End Sub
 
     ''' <summary>
-    ''' Builds the checks sheet. Its target values are read from the fields of cpa when the sheet is
+    ''' Builds the checks sheet. Its target values are read from the fields of totaliCalcolo when the sheet is
     ''' built.
     ''' </summary>
     Private Sub AggiungiFoglioControlli(wb As XLWorkbook)
@@ -309,10 +309,10 @@ Partial Public Class frmFormule
         righeDati.Add(New String() {Trad(caa.ccm.uS), Trad(caa.ccm.us), Trad(caa.ccm.uT)})
         ' Each target is shown only when its parameter is above zero. A zero or negative value
         ' gives the same fallback text as rows that have no target.
-        righeDati.Add(New String() {Trad(caa.ccm.ut), Trad(caa.ccm.uU), If(cpa.Densita > 0, FormatInvariant(cpa.Densita, caa.ccm.no) & Trad(caa.ccm.uu), Trad(caa.ccm.uT))})
-        righeDati.Add(New String() {Trad(caa.ccm.uV), Trad(caa.ccm.uv), If(cpa.Viscosita > 0, Trad(caa.ccm.uW) & FormatInvariant(cpa.Viscosita, caa.ccm.[Or]) & Trad(caa.ccm.uw), Trad(caa.ccm.uT))})
-        righeDati.Add(New String() {Trad(caa.ccm.uX), Trad(caa.ccm.ux), If(cpa.PH > 0, Trad(caa.ccm.uW) & FormatInvariant(cpa.PH, caa.ccm.FA) & Trad(caa.ccm.uY), Trad(caa.ccm.uT))})
-        righeDati.Add(New String() {Trad(caa.ccm.uy), Trad(caa.ccm.uZ), If(cpa.SolidiPeso > 0, FormatInvariant(cpa.SolidiPeso, caa.ccm.FA) & Trad(caa.ccm.uz), Trad(caa.ccm.uT))})
+        righeDati.Add(New String() {Trad(caa.ccm.ut), Trad(caa.ccm.uU), If(totaliCalcolo.Densita > 0, FormatInvariant(totaliCalcolo.Densita, caa.ccm.no) & Trad(caa.ccm.uu), Trad(caa.ccm.uT))})
+        righeDati.Add(New String() {Trad(caa.ccm.uV), Trad(caa.ccm.uv), If(totaliCalcolo.Viscosita > 0, Trad(caa.ccm.uW) & FormatInvariant(totaliCalcolo.Viscosita, caa.ccm.[Or]) & Trad(caa.ccm.uw), Trad(caa.ccm.uT))})
+        righeDati.Add(New String() {Trad(caa.ccm.uX), Trad(caa.ccm.ux), If(totaliCalcolo.PH > 0, Trad(caa.ccm.uW) & FormatInvariant(totaliCalcolo.PH, caa.ccm.FA) & Trad(caa.ccm.uY), Trad(caa.ccm.uT))})
+        righeDati.Add(New String() {Trad(caa.ccm.uy), Trad(caa.ccm.uZ), If(totaliCalcolo.SolidiPeso > 0, FormatInvariant(totaliCalcolo.SolidiPeso, caa.ccm.FA) & Trad(caa.ccm.uz), Trad(caa.ccm.uT))})
         righeDati.Add(New String() {Trad(caa.ccm.VA), Trad(caa.ccm.Va), Trad(caa.ccm.VB)})
         righeDati.Add(New String() {Trad(caa.ccm.Vb), Trad(caa.ccm.VC), Trad(caa.ccm.Vc)})
         righeDati.Add(New String() {Trad(caa.ccm.VD), Trad(caa.ccm.Vd), Trad(caa.ccm.VE)})

@@ -219,7 +219,7 @@ Partial Public Class frmFormule
         End Try
 
         ' From here on the form is ready, so saving is allowed.
-        coq = True
+        interfacciaPronta = True
 
         ' Se richiesto, carica una formula esistente
         If FormulaIDToLoad > 0 Then
@@ -688,7 +688,7 @@ Partial Public Class frmFormule
         btnMPGiu.Enabled = cuCanEdit
         btnNormalizza.Enabled = cuCanEdit
         btnOttimizzaCosto.Enabled = cuCanEdit AndAlso componenti > 0
-        btnVersioni.Enabled = cop > 0
+        btnVersioni.Enabled = idFormulaAperta > 0
         btnProduci.Enabled = componenti > 0
     End Sub
 

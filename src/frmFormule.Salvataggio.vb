@@ -90,9 +90,9 @@ Partial Public Class frmFormule
             End Using
         End Using
 
-        ' Form state changes only after Commit. After a failed insert cop stays 0, so the next
+        ' Form state changes only after Commit. After a failed insert idFormulaAperta stays 0, so the next
         ' save still takes the INSERT path.
-        cop = idFormula
+        idFormulaAperta = idFormula
         AggiornaAbilitazioni()
         ' am reads name and version back from these fields, so later updates use the values just
         ' inserted.
@@ -100,7 +100,7 @@ Partial Public Class frmFormule
         txtVersione.Text = versione
         cuHasUnsavedChanges = False
         ' The code is given by the database: the new formula is read back, so the label, file name and titles have it.
-        LoadFormula(cop)
+        LoadFormula(idFormulaAperta)
 
         MessageBox.Show(Traduzioni.Trad(caa.ccm.Tw()), Traduzioni.Trad(caa.ccm.TX()), MessageBoxButtons.OK, MessageBoxIcon.Information)
 
@@ -109,9 +109,9 @@ Partial Public Class frmFormule
     ''' <summary>UPDATE formula + cancellazione/reinserimento dettagli + snapshot.</summary>
     Private Sub am()
 
-        ' cop 0 means the formula was never inserted, so it must go through InserisciFormula
+        ' idFormulaAperta 0 means the formula was never inserted, so it must go through InserisciFormula
         ' first.
-        If cop <= 0 Then Throw New InvalidOperationException(Traduzioni.Trad(caa.ccm.Tx()))
+        If idFormulaAperta <= 0 Then Throw New InvalidOperationException(Traduzioni.Trad(caa.ccm.Tx()))
 
         Dim nome As String = TextBoxName.Text.Trim
         Dim versione As String = txtVersione.Text.Trim
@@ -126,7 +126,7 @@ Partial Public Class frmFormule
                     ' Pre-check duplicato: escluso l'id corrente
                     Using cmd As New SqliteCommand(caa.ccm.TZ(), conn, trans)
                         cmd.Parameters.AddWithValue(caa.ccm.CV(), nome)
-                        cmd.Parameters.AddWithValue(caa.ccm.Cr(), cop)
+                        cmd.Parameters.AddWithValue(caa.ccm.Cr(), idFormulaAperta)
                         ' The current id is excluded, so saving under the formula's own name is
                         ' not a duplicate.
                         Dim conteggio As Integer = Convert.ToInt32(cmd.ExecuteScalar())
@@ -134,10 +134,10 @@ Partial Public Class frmFormule
                     End Using
 
                     ' Registra snapshot precedente prima del salvataggio
-                    VersioniFormule.RegistraVersione(conn, trans, cop, caa.ccm.Bv(), caa.ccm.Bv(), Nothing)
+                    VersioniFormule.RegistraVersione(conn, trans, idFormulaAperta, caa.ccm.Bv(), caa.ccm.Bv(), Nothing)
 
                     ' UPDATE formula
-                    Dim cambiata As Boolean = A(conn, trans, cop)
+                    Dim cambiata As Boolean = A(conn, trans, idFormulaAperta)
                     ' The change flag is taken before the details are deleted and reinserted
                     ' below. Taken after that step, the saved rows would already match the grid
                     ' and it would always be False.
@@ -147,7 +147,7 @@ Partial Public Class frmFormule
                         cmd.Parameters.AddWithValue(caa.ccm.CW(), note)
                         cmd.Parameters.AddWithValue(caa.ccm.nS(), Global.A.DatabaseInit.Adesso())
                         cmd.Parameters.AddWithValue(caa.ccm.ta(), If(cambiata, 1, 0))
-                        cmd.Parameters.AddWithValue(caa.ccm.Cr(), cop)
+                        cmd.Parameters.AddWithValue(caa.ccm.Cr(), idFormulaAperta)
                         ' When no row is updated, the throw rolls back the version record written
                         ' before the update.
                         If cmd.ExecuteNonQuery() = 0 Then
@@ -157,17 +157,17 @@ Partial Public Class frmFormule
 
                     ' DELETE + re-INSERT dettagli
                     Using cmd As New SqliteCommand(caa.ccm.qO(), conn, trans)
-                        cmd.Parameters.AddWithValue(caa.ccm.Cr(), cop)
+                        cmd.Parameters.AddWithValue(caa.ccm.Cr(), idFormulaAperta)
                         cmd.ExecuteNonQuery()
                     End Using
-                    InserisciDettagli(conn, trans, cop)
-                    B(conn, trans, cop)
+                    InserisciDettagli(conn, trans, idFormulaAperta)
+                    B(conn, trans, idFormulaAperta)
 
                     ' Versionatura
-                    VersioniFormule.RegistraVersione(conn, trans, cop, NoteModifiche(), caa.ccm.Bv(), Nothing)
+                    VersioniFormule.RegistraVersione(conn, trans, idFormulaAperta, NoteModifiche(), caa.ccm.Bv(), Nothing)
 
                     ' Log UPDATE
-                    A(conn, trans, caa.ccm.br(), cop, caa.ccm.cC() & nome & caa.ccm.bK() & versione)
+                    A(conn, trans, caa.ccm.br(), idFormulaAperta, caa.ccm.cC() & nome & caa.ccm.bK() & versione)
 
                     trans.Commit()
                 Catch
@@ -268,19 +268,19 @@ Partial Public Class frmFormule
 
         Using cmd As New SqliteCommand(caa.ccm.tD(), conn, trans)
             ' Snapshot dei settaggi globali combinati nella versione della formula
-            cmd.Parameters.AddWithValue(caa.ccm.bm(), cpa.Densita)
-            cmd.Parameters.AddWithValue(caa.ccm.Cs(), cpa.PVC)
-            cmd.Parameters.AddWithValue(caa.ccm.bL(), cpa.CPVC)
-            cmd.Parameters.AddWithValue(caa.ccm.cF(), cpa.VOCGL)
-            cmd.Parameters.AddWithValue(caa.ccm.ca(), cpa.CostoGrammo)
-            cmd.Parameters.AddWithValue(caa.ccm.cf(), cpa.CostoPer100)
+            cmd.Parameters.AddWithValue(caa.ccm.bm(), totaliCalcolo.Densita)
+            cmd.Parameters.AddWithValue(caa.ccm.Cs(), totaliCalcolo.PVC)
+            cmd.Parameters.AddWithValue(caa.ccm.bL(), totaliCalcolo.CPVC)
+            cmd.Parameters.AddWithValue(caa.ccm.cF(), totaliCalcolo.VOCGL)
+            cmd.Parameters.AddWithValue(caa.ccm.ca(), totaliCalcolo.CostoGrammo)
+            cmd.Parameters.AddWithValue(caa.ccm.cf(), totaliCalcolo.CostoPer100)
             cmd.Parameters.AddWithValue(caa.ccm.td(), Global.A.DatabaseInit.Adesso())
-            cmd.Parameters.AddWithValue(caa.ccm.cG(), cpa.VOCPercento)
-            cmd.Parameters.AddWithValue(caa.ccm.cg(), cpa.SolidiPeso)
-            cmd.Parameters.AddWithValue(caa.ccm.cH(), cpa.SolidiVolume)
-            cmd.Parameters.AddWithValue(caa.ccm.ch(), cpa.RapportoPB)
-            cmd.Parameters.AddWithValue(caa.ccm.cI(), cpa.PH)
-            cmd.Parameters.AddWithValue(caa.ccm.ci(), cpa.Viscosita)
+            cmd.Parameters.AddWithValue(caa.ccm.cG(), totaliCalcolo.VOCPercento)
+            cmd.Parameters.AddWithValue(caa.ccm.cg(), totaliCalcolo.SolidiPeso)
+            cmd.Parameters.AddWithValue(caa.ccm.cH(), totaliCalcolo.SolidiVolume)
+            cmd.Parameters.AddWithValue(caa.ccm.ch(), totaliCalcolo.RapportoPB)
+            cmd.Parameters.AddWithValue(caa.ccm.cI(), totaliCalcolo.PH)
+            cmd.Parameters.AddWithValue(caa.ccm.ci(), totaliCalcolo.Viscosita)
             ' Snapshot dei parametri della formula: VOC category, hardener index and film profile,
             ' the three values LoadFormula sets back.
             cmd.Parameters.AddWithValue(caa.ccm.tE(), LeggiSiglaCategoriaVOC())
@@ -308,8 +308,8 @@ Partial Public Class frmFormule
 
     Private Sub btnSaveAs_Click(sender As Object, args As EventArgs) Handles btnSaveAs.Click
 
-        ' When coq is False the handler does nothing.
-        If Not coq Then Return
+        ' When interfacciaPronta is False the handler does nothing.
+        If Not interfacciaPronta Then Return
 
         Try
             If Not ValidaFormula() Then Return
@@ -321,12 +321,12 @@ Partial Public Class frmFormule
             Dim versione As String = InputBox(Traduzioni.Trad(caa.ccm.tG()), Traduzioni.Trad(caa.ccm.TR()), caa.ccm.Bv()).Trim
             If versione = caa.ccm.Bv() Then Return
 
-            Dim idPrecedente As Integer = cop
+            Dim idPrecedente As Integer = idFormulaAperta
 
             InserisciFormula(nome, versione)
 
             ' Se l'ID è cambiato propone di copiare i file della formula precedente
-            If idPrecedente > 0 AndAlso cop <> idPrecedente Then
+            If idPrecedente > 0 AndAlso idFormulaAperta <> idPrecedente Then
                 Dim numeroFile As Integer = FileFormule.ContaFileFormula(idPrecedente)
                 If numeroFile > 0 Then
                     If MessageBox.Show(
@@ -334,7 +334,7 @@ Partial Public Class frmFormule
                         Traduzioni.Trad(caa.ccm.TR()),
                         MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
 
-                        FileFormule.CopiaFileFormula(idPrecedente, cop)
+                        FileFormule.CopiaFileFormula(idPrecedente, idFormulaAperta)
                     End If
                 End If
             End If
@@ -353,7 +353,7 @@ Partial Public Class frmFormule
     ''' </summary>
     Private Sub btnDeleteFormula_Click(sender As Object, args As EventArgs) Handles btnDeleteFormula.Click
 
-        If cop <= 0 OrElse Not cuCanEdit OrElse Not PuoEliminare() Then Return
+        If idFormulaAperta <= 0 OrElse Not cuCanEdit OrElse Not PuoEliminare() Then Return
 
         Dim nome As String = TextBoxName.Text.Trim, codice As String = TextBoxCode.Text.Trim
         If MessageBox.Show(Traduzioni.Trad(caa.ccm.ql()) & nome & Traduzioni.Trad(caa.ccm.qM()) & codice & Traduzioni.Trad(caa.ccm.qm()) & caa.ccm.cJ() & Traduzioni.Trad(caa.ccm.qN()),
@@ -361,7 +361,7 @@ Partial Public Class frmFormule
                            MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Return
 
         Try
-            FrmFormulaArchive.ArchiviaFormula(cop, nome, codice)
+            FrmFormulaArchive.ArchiviaFormula(idFormulaAperta, nome, codice)
         Catch ex As Exception
             MessageBox.Show(ex.Message, Traduzioni.Trad(caa.ccm.qn()), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return

@@ -224,7 +224,7 @@ Partial Public Class frmFormule
     ' ── APERTURA SELETTORE VERSIONI ──────────────────────────────────────────
     Private Sub EditVersioni_Click(sender As Object, e As EventArgs) Handles btnVersioni.Click
 
-        If cop <= 0 Then
+        If idFormulaAperta <= 0 Then
             MessageBox.Show(
                 Traduzioni.Trad("VersioniNonDisponibiliABCar"),
                 Traduzioni.Trad("VersioniTitle"), MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -237,7 +237,7 @@ Partial Public Class frmFormule
 
         Dim versioneSelezionata As VersioniFormule.VersioneFormula = Nothing
 
-        Using frmV As New FrmVersioniFormula(cop, TextBoxCode.Text & caa.ccm.bK() & TextBoxName.Text, cuCanEdit)
+        Using frmV As New FrmVersioniFormula(idFormulaAperta, TextBoxCode.Text & caa.ccm.bK() & TextBoxName.Text, cuCanEdit)
             frmV.StartPosition = FormStartPosition.CenterParent
             frmV.ShowInTaskbar = False
             ' Returning here still disposes the dialog through Using. The chosen version is read
@@ -330,7 +330,7 @@ Partial Public Class frmFormule
 
     Private Sub btnLimitiVOC_Click(sender As Object, e As EventArgs) Handles btnLimitiVOC.Click
         ' The VOC of the last calculation against the selected category's limit.
-        MessageBox.Show(ILimiteTooltip(cpa.VOCGL), Traduzioni.Trad("LimitiVOC"), MessageBoxButtons.OK, MessageBoxIcon.Information)
+        MessageBox.Show(ILimiteTooltip(totaliCalcolo.VOCGL), Traduzioni.Trad("LimitiVOC"), MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
     Private Sub CategoriaVOC_SelectedIndexChanged(sender As Object, e As EventArgs)

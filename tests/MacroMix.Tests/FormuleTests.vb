@@ -58,7 +58,7 @@ Public Class FormuleTests
     End Function
 
     Private Shared Function Totali(frm As frmFormule) As TotaliFormula
-        Return CType(Campo(frm, "cpa"), TotaliFormula)
+        Return CType(Campo(frm, "totaliCalcolo"), TotaliFormula)
     End Function
 
     ''' <summary>Binder 50% (density 1, 50% solids, 20% VOC), pigment 30% (density 4, CPVC 50) and solvent 20%.</summary>
@@ -92,7 +92,7 @@ Public Class FormuleTests
         ' The binder's volume solids share their stand-in column name with the type, so they
         ' read 0 and the pigment is the whole PVC.
         Assert.Equal(100, t.PVC, 6)
-        Assert.Equal(200.0, CDbl(Campo(frm, "cpe")))
+        Assert.Equal(200.0, CDbl(Campo(frm, "grammiFormula")))
     End Sub
 
     <Fact>
@@ -126,7 +126,7 @@ Public Class FormuleTests
         Dim frm = Apri()
         ' 400 g at an OH equivalent weight of 400 give 1 equivalent.
         Riga(frm, caa.ccm.RA(), 1.0, caa.ccm.QV(), 100.0, caa.ccm.Ok(), 1.0, caa.ccm.qW(), 400.0)
-        CType(Campo(frm, "cpf"), List(Of Indurente)).Add(New Indurente With {.Codice = "H1", .PesoEquivalente = 100})
+        CType(Campo(frm, "indurentiIsocianati"), List(Of Indurente)).Add(New Indurente With {.Codice = "H1", .PesoEquivalente = 100})
         frm.TextBoxKg.Text = "400"
         Chiama(frm, "CalcolaFormula")
         Chiama(frm, "SuggerisciIndurenti")
@@ -265,7 +265,7 @@ Public Class FormuleTests
             Dim testi = Ambiente.MessaggiDurante(Sub() Chiama(frm, "InserisciFormula", "Nome", "1"))
             ' Only the licence's own notice: no database error, and no new formula id.
             Assert.Single(testi)
-            Assert.Equal(0, CInt(Campo(frm, "cop")))
+            Assert.Equal(0, CInt(Campo(frm, "idFormulaAperta")))
         Finally
             stato.SetValue(Nothing, prima)
         End Try

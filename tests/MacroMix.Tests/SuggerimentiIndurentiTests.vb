@@ -24,7 +24,7 @@ Public Class SuggerimentiIndurentiTests
     <Fact>
     Public Sub Dose_IndiceNeutro_ParteBDaEquivalentiPerPesoEquivalente()
         Using frm As New frmFormule()
-            Elenco(frm, "cpf").Add(New Indurente With {.Codice = "ISO1", .Descrizione = "Isocianato", .PesoEquivalente = 200})
+            Elenco(frm, "indurentiIsocianati").Add(New Indurente With {.Codice = "ISO1", .Descrizione = "Isocianato", .PesoEquivalente = 200})
             ' 0.5 eq x 200 g/eq = 100 g of part B on 400 g of base: 100 / 500 of the mix.
             Dim sezione = CType(Chiama(frm, "CreaSezioneIndurente", True, 0.5, 400.0), SuggerimentiIndurenti.Sezione)
             Assert.Single(sezione.Schede)
@@ -36,7 +36,7 @@ Public Class SuggerimentiIndurentiTests
     <Fact>
     Public Sub Dose_Ammine_UsaLElencoAmminicoESenzaIndurentiNessunaScheda()
         Using frm As New frmFormule()
-            Elenco(frm, "cpg").Add(New Indurente With {.Codice = "AM1", .Descrizione = "Ammina", .PesoEquivalente = 100})
+            Elenco(frm, "indurentiAmmine").Add(New Indurente With {.Codice = "AM1", .Descrizione = "Ammina", .PesoEquivalente = 100})
             ' 0.5 eq x 100 g/eq = 50 g on 400 g: 50 / 450.
             Assert.Equal(50.0 / 450.0, FrazioneB(frm, False), 9)
             Dim isocianati = CType(Chiama(frm, "CreaSezioneIndurente", True, 0.5, 400.0), SuggerimentiIndurenti.Sezione)
@@ -52,7 +52,7 @@ Public Class SuggerimentiIndurentiTests
     Public Sub Dose_IndiceIndurente_MoltiplicaLaParteBEntro05E2(indice As Double, applicato As Double)
         Using frm As New frmFormule()
             Chiama(frm, "SetupIndurenteModeControl")
-            Elenco(frm, "cpf").Add(New Indurente With {.Codice = "ISO1", .Descrizione = "Isocianato", .PesoEquivalente = 200})
+            Elenco(frm, "indurentiIsocianati").Add(New Indurente With {.Codice = "ISO1", .Descrizione = "Isocianato", .PesoEquivalente = 200})
             Chiama(frm, "ImpostaMoltiplicatoreIndurente", indice)
             Dim parteB = 100.0 * applicato
             Assert.Equal(parteB / (400.0 + parteB), FrazioneB(frm, True), 9)
