@@ -756,7 +756,7 @@ Partial Public Class frmFormule
 
                 InserisciFormula(nome, versione)
             Else
-                am()
+                AggiornaFormula()
             End If
 
             Return True
@@ -776,7 +776,7 @@ Partial Public Class frmFormule
         RinumeraRighe()
 
         ' Verifica se esistono componenti
-        If aN() = 0 Then
+        If ContaIngredienti() = 0 Then
             MessageBox.Show(Traduzioni.Trad(caa.ccm.TS()), Traduzioni.Trad(caa.ccm.Ts()),
                             MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return False

@@ -123,7 +123,7 @@ Partial Public Class frmFormule
         sheet.ShowGridLines = False
         sheet.TabColor = XLColor.FromHtml(Literals.Str.ColorTab)
 
-        ' Widths are tuned to the line lengths passed to CountLines for the name and safety
+        ' Widths are tuned to the line lengths passed to ContaRighe for the name and safety
         ' columns below.
         sheet.Column(1).Width = 7
         sheet.Column(2).Width = 14
@@ -135,54 +135,54 @@ Partial Public Class frmFormule
         sheet.Column(8).Width = 16
         sheet.Column(9).Width = 9
 
-        A(sheet, 9, Traduzioni.Trad(Literals.Str.KeyComplianceTitle))
+        ScriviIntestazione(sheet, 9, Traduzioni.Trad(Literals.Str.KeyComplianceTitle))
         sheet.Row(3).Height = 8
 
         Dim formulaCode As String = TextBoxCode.Text.Trim
         Dim formulaName As String = TextBoxName.Text.Trim
         Dim notes As String = txtFormulaNotes.Text.Trim
 
-        A(sheet, 4, 9, Traduzioni.Trad(Literals.Str.KeySectionFormula))
+        ScriviSezione(sheet, 4, 9, Traduzioni.Trad(Literals.Str.KeySectionFormula))
 
-        A(sheet, 5, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyFormulaCode), formulaCode)
-        A(sheet, 5, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyFormulaName), formulaName)
-        A(sheet, 6, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyBatchQuantity), ParseNumero(TextBoxKg.Text), Literals.Str.NumberFormatQuantity)
-        A(sheet, 6, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyTargetValue), ParseNumero(TextBoxDFT.Text), Literals.Str.NumberFormatPrecise)
-        A(sheet, 7, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPrintDate), DateTime.Now.ToString(Literals.Str.DateTimeFormat, CultureInfo.InvariantCulture))
+        ScriviCoppia(sheet, 5, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyFormulaCode), formulaCode)
+        ScriviCoppia(sheet, 5, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyFormulaName), formulaName)
+        ScriviCoppia(sheet, 6, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyBatchQuantity), ParseNumero(TextBoxKg.Text), Literals.Str.NumberFormatQuantity)
+        ScriviCoppia(sheet, 6, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyTargetValue), ParseNumero(TextBoxDFT.Text), Literals.Str.NumberFormatPrecise)
+        ScriviCoppia(sheet, 7, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPrintDate), DateTime.Now.ToString(Literals.Str.DateTimeFormat, CultureInfo.InvariantCulture))
         ' The two-argument If substitutes the empty value when FullName is Nothing.
-        A(sheet, 7, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPreparedBy), If(Global.A.DatabaseInit.CurrentFullName, Literals.Str.EmptyValue))
-        A(sheet, 8, 1, 2, 3, 9, Traduzioni.Trad(Literals.Str.KeyNotes), notes)
+        ScriviCoppia(sheet, 7, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPreparedBy), If(Global.A.DatabaseInit.CurrentFullName, Literals.Str.EmptyValue))
+        ScriviCoppia(sheet, 8, 1, 2, 3, 9, Traduzioni.Trad(Literals.Str.KeyNotes), notes)
         ' The notes row grows with the number of lines the notes need, from a 22-point minimum.
-        sheet.Row(8).Height = RowHeight(A(notes, 110), 15, 22)
+        sheet.Row(8).Height = RowHeight(ContaRighe(notes, 110), 15, 22)
         sheet.Row(9).Height = 8
 
-        A(sheet, 10, 9, Traduzioni.Trad(Literals.Str.KeySectionApproval))
-        A(sheet, 11, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyApprovedBy), If(_approval Is Nothing, Literals.Str.EmptyValue, _approval.UserName))
-        A(sheet, 11, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyApprovalDate), If(_approval Is Nothing, Literals.Str.EmptyValue, _approval.ApprovedAt.ToString(Literals.Str.DateTimeFormat, CultureInfo.InvariantCulture)))
-        A(sheet, 12, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyCheckedBy), Literals.Str.EmptyValue)
+        ScriviSezione(sheet, 10, 9, Traduzioni.Trad(Literals.Str.KeySectionApproval))
+        ScriviCoppia(sheet, 11, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyApprovedBy), If(_approval Is Nothing, Literals.Str.EmptyValue, _approval.UserName))
+        ScriviCoppia(sheet, 11, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyApprovalDate), If(_approval Is Nothing, Literals.Str.EmptyValue, _approval.ApprovedAt.ToString(Literals.Str.DateTimeFormat, CultureInfo.InvariantCulture)))
+        ScriviCoppia(sheet, 12, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyCheckedBy), Literals.Str.EmptyValue)
         ' Only an existing approval gets a bold approver name; without one the cell holds the
         ' empty value.
         If _approval IsNot Nothing Then sheet.Cell(11, 3).Style.Font.Bold = True
-        A(sheet, 12, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyCheckDate), Literals.Str.EmptyValue)
-        A(sheet, 13, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyReleasedBy), Literals.Str.EmptyValue)
-        A(sheet, 13, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyReleaseDate), Literals.Str.EmptyValue)
+        ScriviCoppia(sheet, 12, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyCheckDate), Literals.Str.EmptyValue)
+        ScriviCoppia(sheet, 13, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyReleasedBy), Literals.Str.EmptyValue)
+        ScriviCoppia(sheet, 13, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyReleaseDate), Literals.Str.EmptyValue)
         For r As Integer = 11 To 13
             sheet.Row(r).Height = 26
         Next
         sheet.Row(14).Height = 8
 
-        A(sheet, 15, 9, Traduzioni.Trad(Literals.Str.KeySectionTotals))
-        A(sheet, 16, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyTotalQuantity), ParseNumero(TextBoxKg.Text), Literals.Str.NumberFormatQuantity)
-        A(sheet, 16, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPercentA), totaliCalcolo.SolidiPeso, Literals.Str.NumberFormatPercent)
-        A(sheet, 17, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPercentB), totaliCalcolo.SolidiVolume, Literals.Str.NumberFormatPercent)
-        A(sheet, 17, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyDensity), totaliCalcolo.Densita, Literals.Str.NumberFormatPrecise)
-        A(sheet, 18, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyRatio), totaliCalcolo.RapportoPB, Literals.Str.NumberFormatRatio)
-        A(sheet, 18, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPercentC), totaliCalcolo.VOCPercento, Literals.Str.NumberFormatPercent)
-        A(sheet, 19, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPercentD), totaliCalcolo.PVC, Literals.Str.NumberFormatPercent)
-        A(sheet, 19, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyWeight), grammiFormula, Literals.Str.NumberFormatQuantity)
+        ScriviSezione(sheet, 15, 9, Traduzioni.Trad(Literals.Str.KeySectionTotals))
+        ScriviCoppia(sheet, 16, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyTotalQuantity), ParseNumero(TextBoxKg.Text), Literals.Str.NumberFormatQuantity)
+        ScriviCoppia(sheet, 16, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPercentA), totaliCalcolo.SolidiPeso, Literals.Str.NumberFormatPercent)
+        ScriviCoppia(sheet, 17, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPercentB), totaliCalcolo.SolidiVolume, Literals.Str.NumberFormatPercent)
+        ScriviCoppia(sheet, 17, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyDensity), totaliCalcolo.Densita, Literals.Str.NumberFormatPrecise)
+        ScriviCoppia(sheet, 18, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyRatio), totaliCalcolo.RapportoPB, Literals.Str.NumberFormatRatio)
+        ScriviCoppia(sheet, 18, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyPercentC), totaliCalcolo.VOCPercento, Literals.Str.NumberFormatPercent)
+        ScriviCoppia(sheet, 19, 1, 2, 3, 3, Traduzioni.Trad(Literals.Str.KeyPercentD), totaliCalcolo.PVC, Literals.Str.NumberFormatPercent)
+        ScriviCoppia(sheet, 19, 4, 4, 5, 9, Traduzioni.Trad(Literals.Str.KeyWeight), grammiFormula, Literals.Str.NumberFormatQuantity)
         sheet.Row(20).Height = 8
 
-        A(sheet, 21, 9, Traduzioni.Trad(Literals.Str.KeySectionMaterials))
+        ScriviSezione(sheet, 21, 9, Traduzioni.Trad(Literals.Str.KeySectionMaterials))
 
         Dim headers As String() = {Traduzioni.Trad(Literals.Str.KeyHeaderNumber), Traduzioni.Trad(Literals.Str.KeyHeaderCode), Traduzioni.Trad(Literals.Str.KeyHeaderName), Traduzioni.Trad(Literals.Str.KeyHeaderPhase), Literals.Str.HeaderPercent, Traduzioni.Trad(Literals.Str.KeyHeaderQuantity), Traduzioni.Trad(Literals.Str.KeyHeaderWeighed), Traduzioni.Trad(Literals.Str.KeyHeaderSafety), Traduzioni.Trad(Literals.Str.KeyHeaderCheck)}
         For col As Integer = 0 To headers.Length - 1
@@ -226,7 +226,7 @@ Partial Public Class frmFormule
             If item.SafetyText.Contains(Traduzioni.Trad(Literals.Str.KeyNotRegistered)) Then sheet.Cell(rowIndex, 8).Style.Font.FontColor = XLColor.DarkRed : sheet.Cell(rowIndex, 8).Style.Font.Bold = True
             ' The taller of the wrapped name and the wrapped safety text sets the height. Example:
             ' 4 safety lines at 13 gives 56, beating a one-line name at 22.
-            sheet.Row(rowIndex).Height = Math.Max(RowHeight(A(item.Name, 36), 15, 22), RowHeight(A(item.SafetyText, 18), 13, 22))
+            sheet.Row(rowIndex).Height = Math.Max(RowHeight(ContaRighe(item.Name, 36), 15, 22), RowHeight(ContaRighe(item.SafetyText, 18), 13, 22))
 
             totalPercentage += item.Percentage
             totalQuantity += item.Quantity
@@ -259,7 +259,7 @@ Partial Public Class frmFormule
         sheet.Row(rowIndex).Height = 22
 
         ' Borders cover the header, every data row and the total row.
-        A(sheet.Range(22, 1, rowIndex, 9))
+        ApplicaBordi(sheet.Range(22, 1, rowIndex, 9))
 
         ' Skips one blank row between the table and the phase note.
         rowIndex += 2
@@ -273,10 +273,10 @@ Partial Public Class frmFormule
         ' Skips one blank row before the signature boxes, which take columns 1-3, 4-6 and 7-9.
         rowIndex += 2
 
-        A(sheet, rowIndex, 1, 3, Traduzioni.Trad(Literals.Str.KeySignPreparer))
-        A(sheet, rowIndex, 4, 6, Traduzioni.Trad(Literals.Str.KeySignChecker))
-        A(sheet, rowIndex, 7, 9, Traduzioni.Trad(Literals.Str.KeySignApprover))
-        A(sheet, Traduzioni.Trad(Literals.Str.KeyFooter) & Literals.Str.FooterSeparator & formulaCode & Literals.Str.NameSeparator & formulaName)
+        ScriviFirma(sheet, rowIndex, 1, 3, Traduzioni.Trad(Literals.Str.KeySignPreparer))
+        ScriviFirma(sheet, rowIndex, 4, 6, Traduzioni.Trad(Literals.Str.KeySignChecker))
+        ScriviFirma(sheet, rowIndex, 7, 9, Traduzioni.Trad(Literals.Str.KeySignApprover))
+        ScriviPiePagina(sheet, Traduzioni.Trad(Literals.Str.KeyFooter) & Literals.Str.FooterSeparator & formulaCode & Literals.Str.NameSeparator & formulaName)
 
     End Sub
 

@@ -30,7 +30,7 @@ Partial Public Class frmFormule
         Dim testo1 As String = TextBoxName.Text.Trim
         Dim testo2 As String = txtVersione.Text.Trim
 
-        A(ws, 10, Trad(caa.ccm.US) + caa.ccm.Us + testo1 + caa.ccm.bK + testo2)
+        ScriviIntestazione(ws, 10, Trad(caa.ccm.US) + caa.ccm.Us + testo1 + caa.ccm.bK + testo2)
 
         ws.Row(3).Height = 6
 
@@ -49,7 +49,7 @@ Partial Public Class frmFormule
         ws.Row(5).Height = 8
 
         Dim riga As Integer = 6
-        A(ws, riga, 10, Trad(caa.ccm.Ut))
+        ScriviSezione(ws, riga, 10, Trad(caa.ccm.Ut))
 
         ' GroupBy keeps groups in the order each key first appears, and items keep their source
         ' order inside a group. Every group has at least one item, so the First and Last calls in
@@ -77,7 +77,7 @@ Partial Public Class frmFormule
         Next
         ' The six list items fill rows 7 to 12, since riga starts at 6 and is incremented before
         ' each item is written.
-        A(ws.Range(7, 1, riga, 10))
+        ApplicaBordi(ws.Range(7, 1, riga, 10))
 
         For Each gruppo As IGrouping(Of String, ComplianceRow) In gruppi
             numeroFase += 1
@@ -111,7 +111,7 @@ Partial Public Class frmFormule
                 .Style.Font.Italic = True
                 .Style.Fill.BackgroundColor = XLColor.FromHtml(caa.ccm.Oo)
             End With
-            ws.Row(riga).Height = RowHeight(A(descrizione, 170), 15, 24)
+            ws.Row(riga).Height = RowHeight(ContaRighe(descrizione, 170), 15, 24)
 
             ' intestazione
             riga += 1
@@ -184,7 +184,7 @@ Partial Public Class frmFormule
                     End If
                 End If
 
-                Dim altezza As Double = Math.Max(RowHeight(Math.Max(A(voce.Name, 26) + If(voce.Description = caa.ccm.Bv, 0, A(voce.Description.Replace(caa.ccm.hq, caa.ccm.bf), 26) + 1), A(voce.PhaseLabel, 36)), 15, 30), RowHeight(A(voce.SafetyText, 64), 12.5, 30))
+                Dim altezza As Double = Math.Max(RowHeight(Math.Max(ContaRighe(voce.Name, 26) + If(voce.Description = caa.ccm.Bv, 0, ContaRighe(voce.Description.Replace(caa.ccm.hq, caa.ccm.bf), 26) + 1), ContaRighe(voce.PhaseLabel, 36)), 15, 30), RowHeight(ContaRighe(voce.SafetyText, 64), 12.5, 30))
                 ' Excel rejects row heights above 409 points, so the computed height is capped
                 ' there.
                 ws.Row(riga).Height = Math.Min(409, altezza)
@@ -201,14 +201,14 @@ Partial Public Class frmFormule
                 .Style.Font.Bold = True
                 .Style.Fill.BackgroundColor = XLColor.FromHtml(caa.ccm.ud)
             End With
-            A(ws.Range(rigaInizio, 1, riga, 10))
+            ApplicaBordi(ws.Range(rigaInizio, 1, riga, 10))
         Next
 
         ' ========================================
         ' PROSPETTO RIEPILOGATIVO FINALE
         ' ========================================
         riga += 2
-        A(ws, riga, 10, Trad(caa.ccm.uE))
+        ScriviSezione(ws, riga, 10, Trad(caa.ccm.uE))
 
         riga += 1
         ws.Range(riga, 1, riga, 3).Merge()
@@ -233,32 +233,32 @@ Partial Public Class frmFormule
             ws.Cell(r, 1).Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Right
         Next
 
-        A(ws.Range(If(totaleSpeciale > 0, riga - 2, riga - 1), 1, riga, 4))
+        ApplicaBordi(ws.Range(If(totaleSpeciale > 0, riga - 2, riga - 1), 1, riga, 4))
         ' ========================================
         ' RIFERIMENTI NORME E LEGGI (SERIE A)
         ' ========================================
         riga += 2
-        A(ws, riga, 10, Trad(caa.ccm.uG))
+        ScriviSezione(ws, riga, 10, Trad(caa.ccm.uG))
 
         riga += 1
         ws.Cell(riga, 1).Value = caa.ccm.UE
         ws.Cell(riga, 1).Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
         ws.Range(riga, 2, riga, 10).Merge()
         ws.Cell(riga, 2).Value = Trad(caa.ccm.ug)
-        A(ws.Range(riga, 1, riga, 10))
+        ApplicaBordi(ws.Range(riga, 1, riga, 10))
         ws.Row(riga).Height = 22
 
         ' ========================================
         ' FIRME
         ' ========================================
         riga += 2
-        A(ws, riga, 1, 3, Trad(caa.ccm.uH))
+        ScriviFirma(ws, riga, 1, 3, Trad(caa.ccm.uH))
 
-        A(ws, riga, 4, 7, Trad(caa.ccm.uh))
+        ScriviFirma(ws, riga, 4, 7, Trad(caa.ccm.uh))
 
-        A(ws, riga, 8, 10, Trad(caa.ccm.uI))
+        ScriviFirma(ws, riga, 8, 10, Trad(caa.ccm.uI))
 
-        A(ws, Trad(caa.ccm.ui) & caa.ccm.dw & testo1 & caa.ccm.bK & testo2)
+        ScriviPiePagina(ws, Trad(caa.ccm.ui) & caa.ccm.dw & testo1 & caa.ccm.bK & testo2)
     End Sub
 
     ''' <summary>
@@ -279,7 +279,7 @@ Partial Public Class frmFormule
         ws.Column(8).Width = 26
         Dim testo1 As String = TextBoxName.Text.Trim
         Dim testo2 As String = txtVersione.Text.Trim
-        A(ws, 8, Trad(caa.ccm.uK) + caa.ccm.Us + testo1 + caa.ccm.bK + testo2)
+        ScriviIntestazione(ws, 8, Trad(caa.ccm.uK) + caa.ccm.Us + testo1 + caa.ccm.bK + testo2)
         ws.Row(3).Height = 6
         ws.Range(4, 1, 4, 8).Merge()
         ws.Cell(4, 1).Value = Trad(caa.ccm.uk)
@@ -292,11 +292,11 @@ Partial Public Class frmFormule
         End With
         ws.Row(4).Height = 34
         ws.Row(5).Height = 8
-        A(ws, 6, 1, 2, 3, 3, Trad(caa.ccm.uL), caa.ccm.Bv)
-        A(ws, 6, 4, 4, 5, 8, Trad(caa.ccm.ul), caa.ccm.Bv)
+        ScriviCoppia(ws, 6, 1, 2, 3, 3, Trad(caa.ccm.uL), caa.ccm.Bv)
+        ScriviCoppia(ws, 6, 4, 4, 5, 8, Trad(caa.ccm.ul), caa.ccm.Bv)
         ws.Row(6).Height = 24
         ws.Row(7).Height = 8
-        A(ws, 8, 8, Trad(caa.ccm.uM))
+        ScriviSezione(ws, 8, 8, Trad(caa.ccm.uM))
         Dim intestazioni As String() = New String() {Trad(caa.ccm.um), Trad(caa.ccm.uN), Trad(caa.ccm.un), Trad(caa.ccm.uO), Trad(caa.ccm.uo), Trad(caa.ccm.uP), Trad(caa.ccm.up), Trad(caa.ccm.uQ)}
         Dim riga As Integer
         For colonna As Integer = 0 To intestazioni.Length - 1
@@ -336,9 +336,9 @@ Partial Public Class frmFormule
         ' This second width for column 6 replaces the 12 set earlier, so 17 is the width that is
         ' saved.
         ws.Column(6).Width = 17
-        A(ws.Range(9, 1, riga, 8))
+        ApplicaBordi(ws.Range(9, 1, riga, 8))
         riga += 2
-        A(ws, riga, 8, Trad(caa.ccm.VF))
+        ScriviSezione(ws, riga, 8, Trad(caa.ccm.VF))
         riga += 1
         ws.Cell(riga, 1).Value = Trad(caa.ccm.um)
         ws.Range(riga, 2, riga, 4).Merge()
@@ -358,9 +358,9 @@ Partial Public Class frmFormule
             ws.Range(riga, 2, riga, 4).Merge()
             ws.Row(riga).Height = 24
         Next
-        A(ws.Range(rigaInizio, 1, riga, 8))
+        ApplicaBordi(ws.Range(rigaInizio, 1, riga, 8))
         riga += 2
-        A(ws, riga, 8, Trad(caa.ccm.VH))
+        ScriviSezione(ws, riga, 8, Trad(caa.ccm.VH))
         riga += 1
         ws.Range(riga, 1, riga, 8).Merge()
         ws.Cell(riga, 1).Value = Trad(caa.ccm.Vh)
@@ -368,19 +368,19 @@ Partial Public Class frmFormule
         ws.Cell(riga, 1).Style.Font.FontSize = 12
         ws.Cell(riga, 1).Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
         ws.Cell(riga, 1).Style.Alignment.Vertical = XLAlignmentVerticalValues.Center
-        A(ws.Range(riga, 1, riga, 8))
+        ApplicaBordi(ws.Range(riga, 1, riga, 8))
         ws.Row(riga).Height = 30
         riga += 1
         ws.Range(riga, 1, riga, 8).Merge()
         ws.Cell(riga, 1).Value = Trad(caa.ccm.VI)
         ws.Cell(riga, 1).Style.Alignment.Vertical = XLAlignmentVerticalValues.Top
-        A(ws.Range(riga, 1, riga, 8))
+        ApplicaBordi(ws.Range(riga, 1, riga, 8))
         ws.Row(riga).Height = 48
         riga += 2
-        A(ws, riga, 1, 3, Trad(caa.ccm.Vi))
-        A(ws, riga, 4, 5, Trad(caa.ccm.VJ))
-        A(ws, riga, 6, 8, Trad(caa.ccm.Vj))
-        A(ws, Trad(caa.ccm.VK) & caa.ccm.dw & testo1 & caa.ccm.bK & testo2)
+        ScriviFirma(ws, riga, 1, 3, Trad(caa.ccm.Vi))
+        ScriviFirma(ws, riga, 4, 5, Trad(caa.ccm.VJ))
+        ScriviFirma(ws, riga, 6, 8, Trad(caa.ccm.Vj))
+        ScriviPiePagina(ws, Trad(caa.ccm.VK) & caa.ccm.dw & testo1 & caa.ccm.bK & testo2)
     End Sub
 
     ''' <summary>

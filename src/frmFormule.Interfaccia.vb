@@ -37,7 +37,7 @@ Partial Public Class frmFormule
                     Return
                 End If
 
-                A(dlg.FileName)
+                EsportaExcel(dlg.FileName)
 
                 ' The offer to open the file appears only after writing has succeeded. Any failure
                 ' in the dialog, the write or the open ends in the error message below.
@@ -683,7 +683,7 @@ Partial Public Class frmFormule
     ''' optimisation at least one ingredient.
     ''' </summary>
     Private Sub AggiornaAbilitazioni()
-        Dim componenti As Integer = aN()
+        Dim componenti As Integer = ContaIngredienti()
         btnMPSu.Enabled = cuCanEdit
         btnMPGiu.Enabled = cuCanEdit
         btnNormalizza.Enabled = cuCanEdit

@@ -5,7 +5,7 @@ Partial Public Class frmFormule
     Inherits Form
 
     ''' <summary>
-    ''' Set only while A(percorso, script) runs; Nothing otherwise.
+    ''' Set only while EsportaExcel(percorso, script) runs; Nothing otherwise.
     ''' </summary>
     Private coo As caq
 
@@ -72,13 +72,13 @@ Partial Public Class frmFormule
 
                     ' Dettagli + snapshot
                     InserisciDettagli(conn, trans, idFormula)
-                    B(conn, trans, idFormula)
+                    ScriviSnapshot(conn, trans, idFormula)
 
                     ' Versionatura (versione 1)
                     VersioniFormule.RegistraVersione(conn, trans, idFormula, Traduzioni.Trad(caa.ccm.TW()), caa.ccm.Bv(), Nothing)
 
                     ' Log
-                    A(conn, trans, caa.ccm.bi(), idFormula, caa.ccm.cC() & nome & caa.ccm.bK() & versione)
+                    ScriviLog(conn, trans, caa.ccm.bi(), idFormula, caa.ccm.cC() & nome & caa.ccm.bK() & versione)
 
                     trans.Commit()
                 Catch
@@ -94,7 +94,7 @@ Partial Public Class frmFormule
         ' save still takes the INSERT path.
         idFormulaAperta = idFormula
         AggiornaAbilitazioni()
-        ' am reads name and version back from these fields, so later updates use the values just
+        ' AggiornaFormula reads name and version back from these fields, so later updates use the values just
         ' inserted.
         TextBoxName.Text = nome
         txtVersione.Text = versione
@@ -107,7 +107,7 @@ Partial Public Class frmFormule
     End Sub
 
     ''' <summary>UPDATE formula + cancellazione/reinserimento dettagli + snapshot.</summary>
-    Private Sub am()
+    Private Sub AggiornaFormula()
 
         ' idFormulaAperta 0 means the formula was never inserted, so it must go through InserisciFormula
         ' first.
@@ -137,7 +137,7 @@ Partial Public Class frmFormule
                     VersioniFormule.RegistraVersione(conn, trans, idFormulaAperta, caa.ccm.Bv(), caa.ccm.Bv(), Nothing)
 
                     ' UPDATE formula
-                    Dim cambiata As Boolean = A(conn, trans, idFormulaAperta)
+                    Dim cambiata As Boolean = ComposizioneCambiata(conn, trans, idFormulaAperta)
                     ' The change flag is taken before the details are deleted and reinserted
                     ' below. Taken after that step, the saved rows would already match the grid
                     ' and it would always be False.
@@ -161,13 +161,13 @@ Partial Public Class frmFormule
                         cmd.ExecuteNonQuery()
                     End Using
                     InserisciDettagli(conn, trans, idFormulaAperta)
-                    B(conn, trans, idFormulaAperta)
+                    ScriviSnapshot(conn, trans, idFormulaAperta)
 
                     ' Versionatura
                     VersioniFormule.RegistraVersione(conn, trans, idFormulaAperta, NoteModifiche(), caa.ccm.Bv(), Nothing)
 
                     ' Log UPDATE
-                    A(conn, trans, caa.ccm.br(), idFormulaAperta, caa.ccm.cC() & nome & caa.ccm.bK() & versione)
+                    ScriviLog(conn, trans, caa.ccm.br(), idFormulaAperta, caa.ccm.cC() & nome & caa.ccm.bK() & versione)
 
                     trans.Commit()
                 Catch
@@ -186,7 +186,7 @@ Partial Public Class frmFormule
     End Sub
 
     ''' <summary>True se la composizione in griglia differisce da quella salvata.</summary>
-    Private Function A(conn As SqliteConnection, trans As SqliteTransaction, idFormula As Integer) As Boolean
+    Private Function ComposizioneCambiata(conn As SqliteConnection, trans As SqliteTransaction, idFormula As Integer) As Boolean
 
         Dim salvati As New List(Of (Integer, Double))
         Using cmd As New SqliteCommand(caa.ccm.tC(), conn, trans)
@@ -264,7 +264,7 @@ Partial Public Class frmFormule
     ''' <summary>
     ''' Scrive il record di snapshot per la versione della formula appena salvata.
     ''' </summary>
-    Private Sub B(conn As SqliteConnection, trans As SqliteTransaction, idFormula As Integer)
+    Private Sub ScriviSnapshot(conn As SqliteConnection, trans As SqliteTransaction, idFormula As Integer)
 
         Using cmd As New SqliteCommand(caa.ccm.tD(), conn, trans)
             ' Snapshot dei settaggi globali combinati nella versione della formula
@@ -293,7 +293,7 @@ Partial Public Class frmFormule
     End Sub
 
     ''' <summary>Scrive un record nella tabella log.</summary>
-    Private Sub A(conn As SqliteConnection, trans As SqliteTransaction, azione As String, idRiferimento As Long, descrizione As String)
+    Private Sub ScriviLog(conn As SqliteConnection, trans As SqliteTransaction, azione As String, idRiferimento As Long, descrizione As String)
 
         Using cmd As New SqliteCommand(caa.ccm.qS(), conn, trans)
             cmd.Parameters.AddWithValue(caa.ccm.bm(), DateTime.Now.ToString(caa.ccm.bP()))
@@ -382,7 +382,7 @@ Partial Public Class frmFormule
             CalcolaFormula()
 
             ' With no active ingredient nothing is exported. The Catch below shows the message.
-            If aN() = 0 Then Throw New InvalidOperationException(Traduzioni.Trad(caa.ccm.TS()))
+            If ContaIngredienti() = 0 Then Throw New InvalidOperationException(Traduzioni.Trad(caa.ccm.TS()))
 
             ' Nome e versione: valore predefinito se il campo è vuoto
             Dim nome As String = If(TextBoxName.Text.Trim = caa.ccm.Bv(), caa.ccm.tH(), TextBoxName.Text.Trim)
@@ -395,7 +395,7 @@ Partial Public Class frmFormule
                 dlg.FileName = NomeFileSicuro(nome & caa.ccm.nW() & versione) & caa.ccm.Eg()
                 ' Cancelling the dialog ends the export without writing a file.
                 If Not dlg.ShowDialog() = DialogResult.OK Then Return
-                A(dlg.FileName)
+                EsportaExcel(dlg.FileName)
                 ' Apre il file con l'app predefinita su richiesta
                 If MessageBox.Show(Traduzioni.Trad(caa.ccm.Sn()), Traduzioni.Trad(caa.ccm.SO()), MessageBoxButtons.YesNo) = DialogResult.Yes Then
                     ' UseShellExecute must be True on .NET to open a document with its associated
@@ -410,7 +410,7 @@ Partial Public Class frmFormule
     End Sub
 
     ''' <summary>Conta gli ingredienti attivi nella griglia.</summary>
-    Private Function aN() As Integer
+    Private Function ContaIngredienti() As Integer
 
         ' Counts the same rows InserisciDettagli would save.
         Return dgvFormula.Rows.Cast(Of DataGridViewRow)().Count(Function(riga) Not riga.IsNewRow AndAlso ValoreCella(riga, caa.ccm.RA()) > 0)
@@ -419,20 +419,20 @@ Partial Public Class frmFormule
 
     ''' <summary>Punto di ingresso unico per qualunque esportazione.</summary>
     ''' <param name="percorso">Percorso di destinazione.</param>
-    Private Sub A(percorso As String, Optional ByVal script As caq = Nothing)
+    Private Sub EsportaExcel(percorso As String, Optional ByVal script As caq = Nothing)
 
         coo = script
         ' coo holds the script only for this export. Finally clears it even when writing fails, so
         ' a later export without a script never sees a stale one.
         Try
-            C(percorso)
+            ScriviCartella(percorso)
         Finally
             coo = Nothing
         End Try
 
     End Sub
 
-    Private Sub C(percorso As String)
+    Private Sub ScriviCartella(percorso As String)
 
         ' The workbook is disposed after SaveAs. A failure before SaveAs writes no file.
         Using wb As New XLWorkbook()
@@ -448,7 +448,7 @@ Partial Public Class frmFormule
     End Sub
 
     ''' <summary>Righe 1-2: banner titolo colorato e nome formula.</summary>
-    Private Sub A(ws As IXLWorksheet, colonne As Integer, titolo As String)
+    Private Sub ScriviIntestazione(ws As IXLWorksheet, colonne As Integer, titolo As String)
 
         ' Riga 1 - banner titolo colorato
         ws.Range(1, 1, 1, colonne).Merge()
@@ -480,7 +480,7 @@ Partial Public Class frmFormule
     End Sub
 
     ''' <summary>Riga di sezione distaccata.</summary>
-    Private Sub A(ws As IXLWorksheet, riga As Integer, colonne As Integer, testo As String)
+    Private Sub ScriviSezione(ws As IXLWorksheet, riga As Integer, colonne As Integer, testo As String)
 
         ws.Range(riga, 1, riga, colonne).Merge()
         ws.Cell(riga, 1).Value = testo
@@ -495,7 +495,7 @@ Partial Public Class frmFormule
     End Sub
 
     ''' <summary>Bordatura ALL su un range.</summary>
-    Private Sub A(intervallo As IXLRange)
+    Private Sub ApplicaBordi(intervallo As IXLRange)
 
         intervallo.Style.Border.OutsideBorder = XLBorderStyleValues.Thin
         intervallo.Style.Border.InsideBorder = XLBorderStyleValues.Thin
@@ -505,7 +505,7 @@ Partial Public Class frmFormule
     End Sub
 
     ''' <summary>Coppia etichetta/valore su una riga, con celle unite.</summary>
-    Private Sub A(ws As IXLWorksheet, riga As Integer, colEtichetta1 As Integer, colEtichetta2 As Integer, colValore1 As Integer, colValore2 As Integer, etichetta As String, valore As String)
+    Private Sub ScriviCoppia(ws As IXLWorksheet, riga As Integer, colEtichetta1 As Integer, colEtichetta2 As Integer, colValore1 As Integer, colValore2 As Integer, etichetta As String, valore As String)
 
         ' A range spanning a single column is not merged.
         If colEtichetta2 > colEtichetta1 Then ws.Range(riga, colEtichetta1, riga, colEtichetta2).Merge()
@@ -520,17 +520,17 @@ Partial Public Class frmFormule
         intervalloValore.Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Left
         intervalloValore.Style.Alignment.WrapText = True
         ws.Range(riga, colEtichetta1, riga, colValore2).Style.Alignment.Vertical = XLAlignmentVerticalValues.Center
-        A(ws.Range(riga, colEtichetta1, riga, colValore2))
+        ApplicaBordi(ws.Range(riga, colEtichetta1, riga, colValore2))
         ws.Row(riga).Height = 22
 
     End Sub
 
     ''' <summary>Coppia etichetta/valore numerico formattato. Se il valore è &lt;= 0 scrive un testo sostitutivo.</summary>
-    Private Sub A(ws As IXLWorksheet, riga As Integer, colEtichetta1 As Integer, colEtichetta2 As Integer, colValore1 As Integer, colValore2 As Integer, etichetta As String, valore As Double, formato As String)
+    Private Sub ScriviCoppia(ws As IXLWorksheet, riga As Integer, colEtichetta1 As Integer, colEtichetta2 As Integer, colValore1 As Integer, colValore2 As Integer, etichetta As String, valore As Double, formato As String)
 
         ' The text overload lays out the label, merges and borders. The value cell is then
         ' overwritten.
-        A(ws, riga, colEtichetta1, colEtichetta2, colValore1, colValore2, etichetta, caa.ccm.Bv())
+        ScriviCoppia(ws, riga, colEtichetta1, colEtichetta2, colValore1, colValore2, etichetta, caa.ccm.Bv())
 
         ' Zero and negative values become a translated placeholder text. The number format applies
         ' only to positive values.
@@ -545,7 +545,7 @@ Partial Public Class frmFormule
     End Sub
 
     ''' <summary>Cella unita con nota in corsivo sulla riga sotto.</summary>
-    Private Sub A(ws As IXLWorksheet, riga As Integer, colonna1 As Integer, colonna2 As Integer, testo As String)
+    Private Sub ScriviFirma(ws As IXLWorksheet, riga As Integer, colonna1 As Integer, colonna2 As Integer, testo As String)
 
         ws.Range(riga, colonna1, riga, colonna2).Merge()
         ws.Cell(riga, colonna1).Value = testo
@@ -562,12 +562,12 @@ Partial Public Class frmFormule
         nota.Style.Alignment.Vertical = XLAlignmentVerticalValues.Bottom
         nota.Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Left
         ' The border encloses the value row and the note row as one block.
-        A(ws.Range(riga, colonna1, riga + 1, colonna2))
+        ApplicaBordi(ws.Range(riga, colonna1, riga + 1, colonna2))
         ws.Row(riga + 1).Height = 38
 
     End Sub
 
-    Private Sub A(ws As IXLWorksheet, piePagina As String)
+    Private Sub ScriviPiePagina(ws As IXLWorksheet, piePagina As String)
 
         ' Pagina: orizzontale, centrata, adatta a 1 pagina in larghezza
         ws.PageSetup.PageOrientation = XLPageOrientation.Landscape
@@ -587,7 +587,7 @@ Partial Public Class frmFormule
 
 
     ''' <summary>Stima il numero di righe occupate da un testo in una cella di larghezza data in caratteri.</summary>
-    Private Shared Function A(testo As String, larghezza As Double) As Integer
+    Private Shared Function ContaRighe(testo As String, larghezza As Double) As Integer
 
         ' Null or empty text still takes one row.
         If String.IsNullOrEmpty(testo) Then Return 1

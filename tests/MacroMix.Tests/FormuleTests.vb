@@ -307,7 +307,7 @@ Public Class FormuleTests
     Public Sub AltezzaRigheExcel_RigheDiTestoEAltezzaLimitata()
         ' The export sizes rows from the wrapped lines: 45 characters at width 20 take 3 lines, and
         ' an empty text one; a row never exceeds Excel's 409 points.
-        Dim righe = GetType(frmFormule).GetMethod("A", BindingFlags.Static Or BindingFlags.NonPublic, Nothing, {GetType(String), GetType(Double)}, Nothing)
+        Dim righe = GetType(frmFormule).GetMethod("ContaRighe", BindingFlags.Static Or BindingFlags.NonPublic, Nothing, {GetType(String), GetType(Double)}, Nothing)
         Assert.Equal(3, CInt(righe.Invoke(Nothing, New Object() {New String("x"c, 45), 20.0})))
         Assert.Equal(3, CInt(righe.Invoke(Nothing, New Object() {"ab" & vbLf & vbLf & "cd", 20.0})))
         Assert.Equal(1, CInt(righe.Invoke(Nothing, New Object() {"", 20.0})))
