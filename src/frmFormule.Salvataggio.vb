@@ -7,7 +7,7 @@ Partial Public Class frmFormule
     ''' <summary>
     ''' Set only while EsportaExcel(percorso, script) runs; Nothing otherwise.
     ''' </summary>
-    Private coo As caq
+    Private scriptCorrente As ScriptEsportazione
 
     ''' <summary>
     ''' Legge (o chiede) nome e versione della formula. Ritorna False se vuoto → abort.
@@ -419,15 +419,15 @@ Partial Public Class frmFormule
 
     ''' <summary>Punto di ingresso unico per qualunque esportazione.</summary>
     ''' <param name="percorso">Percorso di destinazione.</param>
-    Private Sub EsportaExcel(percorso As String, Optional ByVal script As caq = Nothing)
+    Private Sub EsportaExcel(percorso As String, Optional ByVal script As ScriptEsportazione = Nothing)
 
-        coo = script
-        ' coo holds the script only for this export. Finally clears it even when writing fails, so
+        scriptCorrente = script
+        ' scriptCorrente holds the script only for this export. Finally clears it even when writing fails, so
         ' a later export without a script never sees a stale one.
         Try
             ScriviCartella(percorso)
         Finally
-            coo = Nothing
+            scriptCorrente = Nothing
         End Try
 
     End Sub

@@ -61,7 +61,7 @@ Public Class LottoProdotto
 End Class
 
 ''' <summary>Export script, passed to frmFormule's export entry point.</summary>
-Public Class caq
+Public Class ScriptEsportazione
 End Class
 
 ''' <summary>A notice of the formula's warning lists.</summary>
