@@ -3,9 +3,9 @@ Imports System.IO
 Partial Public Class FrmMateriePrime
     Inherits Form
 
-    Private def As DataTable
-    Private deg As Integer
-    Private dei As Boolean
+    Private tabellaFile As DataTable
+    Private idMateriaFile As Integer
+    Private filtroInAggiornamento As Boolean
 
 #Region "MATERIE ALTERNATIVE"
 
@@ -217,9 +217,9 @@ Partial Public Class FrmMateriePrime
     Private Sub CaricaFile()
         If dgvXFornImmagini IsNot Nothing Then
             Dim idMateria As Integer = MateriaCorrenteSicura()
-            ' deg remembers which material the grid shows. Adding and deleting files use deg, not
+            ' idMateriaFile remembers which material the grid shows. Adding and deleting files use idMateriaFile, not
             ' the current selection.
-            deg = idMateria
+            idMateriaFile = idMateria
             ' The preview is cleared first so an image of the previous material is never left on
             ' screen.
             MostraAnteprima(Nothing, Nothing)
@@ -231,8 +231,8 @@ Partial Public Class FrmMateriePrime
                 Return
             End If
             Try
-                def = FileMaterie.ElencoFile(idMateria)
-                dgvXFornImmagini.DataSource = def
+                tabellaFile = FileMaterie.ElencoFile(idMateria)
+                dgvXFornImmagini.DataSource = tabellaFile
                 Dim colonne As DataGridViewColumnCollection = dgvXFornImmagini.Columns
                 ' The id and extension columns are hidden but stay in the bound table;
                 ' LeggiFileCorrente reads them from there.
@@ -246,7 +246,7 @@ Partial Public Class FrmMateriePrime
                 ImpostaColonnaFile(caa.ccm.rQ(), Traduzioni.Trad(caa.ccm.rq()), 12.0F, True)
                 ImpostaColonnaFile(caa.ccm.rR(), Traduzioni.Trad(caa.ccm.rr()), 15.0F, True)
                 If colonne.Contains(caa.ccm.ro()) Then colonne(caa.ccm.ro()).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-                lblXFornImgContatore.Text = def.Rows.Count.ToString() & Traduzioni.Trad(caa.ccm.rS()) & caa.ccm.qH() & Traduzioni.Trad(caa.ccm.rs())
+                lblXFornImgContatore.Text = tabellaFile.Rows.Count.ToString() & Traduzioni.Trad(caa.ccm.rS()) & caa.ccm.qH() & Traduzioni.Trad(caa.ccm.rs())
             Catch ex As Exception
                 dgvXFornImmagini.DataSource = Nothing
                 lblXFornImgContatore.Text = Traduzioni.Trad(caa.ccm.rT()) & ex.Message
@@ -267,7 +267,7 @@ Partial Public Class FrmMateriePrime
     End Sub
 
     Private Sub AggiornaPulsantiFile()
-        Dim materiaValida As Boolean = deg > 0
+        Dim materiaValida As Boolean = idMateriaFile > 0
         Dim rigaValida As Boolean = materiaValida AndAlso dgvXFornImmagini.CurrentRow IsNot Nothing
         btnXFornAggiungiImmagine.Enabled = materiaValida AndAlso puoModificare
         btnXFornCaricaImmagine.Enabled = rigaValida
@@ -338,7 +338,7 @@ Partial Public Class FrmMateriePrime
     End Sub
 
     Private Sub AggiungiFile(sender As Object, e As EventArgs) Handles btnXFornAggiungiImmagine.Click
-        If deg > 0 AndAlso puoModificare Then
+        If idMateriaFile > 0 AndAlso puoModificare Then
             Using dialogo As New OpenFileDialog() With {.Filter = caa.ccm.rW(), .Multiselect = True, .Title = Traduzioni.Trad(caa.ccm.acJ())}
                 If dialogo.ShowDialog(Me) <> DialogResult.OK Then Return
                 Dim aggiunti As Integer = 0
@@ -347,7 +347,7 @@ Partial Public Class FrmMateriePrime
                 ' are still processed. The grid reloads once after the loop.
                 For Each percorso As String In dialogo.FileNames
                     Try
-                        FileMaterie.AggiungiFile(deg, percorso, caa.ccm.Bv())
+                        FileMaterie.AggiungiFile(idMateriaFile, percorso, caa.ccm.Bv())
                         aggiunti += 1
                     Catch ex As Exception
                         errori.Add(Path.GetFileName(percorso) & caa.ccm.nh() & ex.Message)
@@ -413,7 +413,7 @@ Partial Public Class FrmMateriePrime
             Dim estensione As String = caa.ccm.Bv()
             If LeggiFileCorrente(idFile, nome, estensione) AndAlso MessageBox.Show(Traduzioni.Trad(caa.ccm.SA()) & nome & Traduzioni.Trad(caa.ccm.Sa()), Traduzioni.Trad(caa.ccm.SB()), MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
                 Try
-                    FileMaterie.EliminaFile(idFile, deg, nome)
+                    FileMaterie.EliminaFile(idFile, idMateriaFile, nome)
                 Catch ex As Exception
                     MessageBox.Show(Traduzioni.Trad(caa.ccm.Sb()) & ex.Message, Traduzioni.Trad(caa.ccm.rY()), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
@@ -496,9 +496,9 @@ Partial Public Class FrmMateriePrime
                 End If
             Next
         End If
-        ' dei suppresses FiltroAlternativeCambiato while the list is rebuilt, and Finally always
+        ' filtroInAggiornamento suppresses FiltroAlternativeCambiato while the list is rebuilt, and Finally always
         ' resets it.
-        dei = True
+        filtroInAggiornamento = True
         Dim indice As Integer
         Try
             cmbXFornStato.BeginUpdate()
@@ -521,13 +521,13 @@ Partial Public Class FrmMateriePrime
             cmbXFornStato.SelectedIndex = indice
         Finally
             cmbXFornStato.EndUpdate()
-            dei = False
+            filtroInAggiornamento = False
         End Try
     End Sub
 
     Private Sub FiltroAlternativeCambiato(sender As Object, e As EventArgs)
         ' Ignores changes made during a rebuild or before the alternatives table is loaded.
-        If dei OrElse dtMaterie Is Nothing Then Return
+        If filtroInAggiornamento OrElse dtMaterie Is Nothing Then Return
         Try
             ForzaChiusuraEdit()
             ApplicaFiltroRicerca()
@@ -552,13 +552,13 @@ Partial Public Class FrmMateriePrime
 
     'Riporta i filtri allo stato iniziale e svuota la ricerca.
     Private Sub AzzeraFiltri()
-        dei = True
+        filtroInAggiornamento = True
         Try
             ' Guards the empty combo box, where setting index 0 would throw.
             If cmbXFornStato.Items.Count > 0 Then cmbXFornStato.SelectedIndex = 0
             chkXFornVisualizzaStorico.Checked = False
         Finally
-            dei = False
+            filtroInAggiornamento = False
         End Try
         AggiornaColonneVisibili()
         If txtXFornInserisciNota.Text <> caa.ccm.Bv() Then
