@@ -279,18 +279,18 @@ Public Class SuggerimentiIndurenti
 
     ' --- Layout dinamico ---
 
-    Private Function S(valore As Single) As Single
-        ' Layout constants are 96-DPI pixels. At 144 DPI, S(12) = 18. Font sizes are in points and
+    Private Function Scala(valore As Single) As Single
+        ' Layout constants are 96-DPI pixels. At 144 DPI, Scala(12) = 18. Font sizes are in points and
         ' are not passed through here.
         Return valore * StileApp.DpiControllo(Me) / 96.0F
     End Function
 
     Private Function NumeroColonne(sezioneCorrente As Sezione) As Integer
-        Dim larghezzaUtile = ClientSize.Width - S(24.0F)
+        Dim larghezzaUtile = ClientSize.Width - Scala(24.0F)
         ' n cards need only n - 1 gaps, so one gap is added to the usable width before dividing.
         ' For example, a 1024 px client at 96 DPI gives (1000 + 12) / (480 + 12) = 2.05, so 2
         ' columns.
-        Dim colonne = Math.Max(1, CInt(Math.Floor((larghezzaUtile + S(12.0F)) / (S(LarghezzaMinimaScheda) + S(12.0F)))))
+        Dim colonne = Math.Max(1, CInt(Math.Floor((larghezzaUtile + Scala(12.0F)) / (Scala(LarghezzaMinimaScheda) + Scala(12.0F)))))
         ' Capping at the card count lets a lone card span the full width. The outer Max keeps an
         ' empty section at 1, so the division in LarghezzaScheda and the Mod in OnPaint never see
         ' zero.
@@ -300,15 +300,15 @@ Public Class SuggerimentiIndurenti
     Private Function LarghezzaScheda(sezioneCorrente As Sezione) As Single
         Dim colonne = NumeroColonne(sezioneCorrente)
         ' With 1024 px and 2 columns: (1024 - 24 - 12) / 2 = 494 px per card.
-        Return (ClientSize.Width - S(24.0F) - (colonne - 1) * S(12.0F)) / colonne
+        Return (ClientSize.Width - Scala(24.0F) - (colonne - 1) * Scala(12.0F)) / colonne
     End Function
 
     Private Function ColonneDettaglio(larghezzaScheda As Single) As Integer
         ' The thresholds are scaled like the widths they are compared with. DisegnaScheda passes
         ' the same card width, so the grid it draws matches the rows counted here.
-        If larghezzaScheda >= S(780.0F) Then
+        If larghezzaScheda >= Scala(780.0F) Then
             Return 3
-        ElseIf larghezzaScheda >= S(560.0F) Then
+        ElseIf larghezzaScheda >= Scala(560.0F) Then
             Return 2
         End If
         Return 1
@@ -326,7 +326,7 @@ Public Class SuggerimentiIndurenti
         ' line up. For example, 7 details across 3 columns need 3 rows.
         Dim righeDettaglio = CInt(Math.Ceiling(massimoDettagli / ColonneDettaglio(LarghezzaScheda(sezioneCorrente))))
         ' The last 12 is bottom padding below the detail grid.
-        Return S(AltezzaSchedaBase) + righeDettaglio * S(AltezzaRigaDettaglio) + S(12.0F)
+        Return Scala(AltezzaSchedaBase) + righeDettaglio * Scala(AltezzaRigaDettaglio) + Scala(12.0F)
     End Function
 
     ''' <summary>
@@ -336,20 +336,20 @@ Public Class SuggerimentiIndurenti
     ''' content or runs past it.
     ''' </summary>
     Private Function AltezzaTotaleContenuto() As Single
-        Dim totale = S(42.0F)
+        Dim totale = Scala(42.0F)
         ' Message mode is told apart from card mode only by _messaggioVuoto differing from its
         ' default text. Imposta puts the default back to select card mode. The 40 here matches the
         ' height of the message rectangle in OnPaint.
-        If _messaggioVuoto <> "[testo predefinito]" Then Return totale + S(40.0F)
+        If _messaggioVuoto <> "[testo predefinito]" Then Return totale + Scala(40.0F)
         For Each sezioneCorrente In _sezioni
-            totale += S(30.0F) + S(34.0F)
+            totale += Scala(30.0F) + Scala(34.0F)
             If sezioneCorrente.Schede.Count = 0 Then
-                totale += S(30.0F)
+                totale += Scala(30.0F)
             Else
                 Dim righe = CInt(Math.Ceiling(sezioneCorrente.Schede.Count / NumeroColonne(sezioneCorrente)))
-                totale += righe * (AltezzaScheda(sezioneCorrente) + S(12.0F))
+                totale += righe * (AltezzaScheda(sezioneCorrente) + Scala(12.0F))
             End If
-            totale += S(10.0F)
+            totale += Scala(10.0F)
         Next
         Return totale
     End Function
@@ -391,27 +391,27 @@ Public Class SuggerimentiIndurenti
         Dim grafica = e.Graphics
         grafica.SmoothingMode = SmoothingMode.AntiAlias
 
-        Dim margine = S(12.0F)
+        Dim margine = Scala(12.0F)
         ' AutoScrollPosition.Y is zero or negative, so adding it moves the content up as the user
         ' scrolls. Everything is painted by hand with this offset, which is why scrolling and the
         ' wheel both force a repaint.
-        Dim y = S(10.0F) + AutoScrollPosition.Y
+        Dim y = Scala(10.0F) + AutoScrollPosition.Y
         Dim x As Single
 
         ' Titolo
         Using fontTitolo As New Font(Font.FontFamily, DimensioneTitolo, FontStyle.Bold)
             TextRenderer.DrawText(grafica, _titolo, fontTitolo, New Point(CInt(margine), CInt(y)), ColoreTitolo)
         End Using
-        y += S(32.0F)
+        y += Scala(32.0F)
 
         If _messaggioVuoto <> "[testo predefinito]" Then
             ' The height of 40 matches the space reserved in AltezzaTotaleContenuto.
-            TextRenderer.DrawText(grafica, _messaggioVuoto, Font, New Rectangle(CInt(margine), CInt(y), CInt(ClientSize.Width - 2 * margine), CInt(S(40.0F))), Color.Firebrick, TextFormatFlags.WordBreak)
+            TextRenderer.DrawText(grafica, _messaggioVuoto, Font, New Rectangle(CInt(margine), CInt(y), CInt(ClientSize.Width - 2 * margine), CInt(Scala(40.0F))), Color.Firebrick, TextFormatFlags.WordBreak)
             DisegnaBordoPagina(grafica)
             Return
         End If
 
-        Dim spazioSchede = S(12.0F)
+        Dim spazioSchede = Scala(12.0F)
 
         For Each sezioneCorrente In _sezioni
             Dim colonne = NumeroColonne(sezioneCorrente)
@@ -421,31 +421,31 @@ Public Class SuggerimentiIndurenti
             ' Intestazione di sezione: piccolo distintivo colorato e titolo
             Using pennello As New SolidBrush(sezioneCorrente.Colore)
                 ' The badge is offset 7 px down to sit level with the section title text.
-                grafica.FillEllipse(pennello, margine, y + S(7.0F), S(11.0F), S(11.0F))
+                grafica.FillEllipse(pennello, margine, y + Scala(7.0F), Scala(11.0F), Scala(11.0F))
             End Using
             Using fontSezione As New Font(Font.FontFamily, DimensioneSezione, FontStyle.Bold)
-                TextRenderer.DrawText(grafica, sezioneCorrente.Titolo, fontSezione, New Point(CInt(margine + S(18.0F)), CInt(y)), ColoreTitolo)
+                TextRenderer.DrawText(grafica, sezioneCorrente.Titolo, fontSezione, New Point(CInt(margine + Scala(18.0F)), CInt(y)), ColoreTitolo)
             End Using
-            y += S(30.0F)
+            y += Scala(30.0F)
 
             ' Riga delle informazioni della sezione, a capsule
             x = margine
             For Each informazione In sezioneCorrente.Informazioni
                 Dim larghezzaTesto = TextRenderer.MeasureText(informazione, Font)
-                Dim capsula = New RectangleF(x, y, larghezzaTesto.Width + S(16.0F), S(24.0F))
+                Dim capsula = New RectangleF(x, y, larghezzaTesto.Width + Scala(16.0F), Scala(24.0F))
                 ' A radius of 12 is half the 24 px height, so the capsule ends are semicircles.
-                Using pennello As New SolidBrush(Color.FromArgb(236, 241, 247)), percorso = PercorsoArrotondato(capsula, S(12.0F))
+                Using pennello As New SolidBrush(Color.FromArgb(236, 241, 247)), percorso = PercorsoArrotondato(capsula, Scala(12.0F))
                     grafica.FillPath(pennello, percorso)
                 End Using
                 TextRenderer.DrawText(grafica, informazione, Font, Rectangle.Round(capsula), ColoreTesto, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
                 ' Capsules sit on a single row, 8 px apart.
-                x += capsula.Width + S(8.0F)
+                x += capsula.Width + Scala(8.0F)
             Next
-            y += S(34.0F)
+            y += Scala(34.0F)
 
             If sezioneCorrente.Schede.Count = 0 Then
                 TextRenderer.DrawText(grafica, sezioneCorrente.Messaggio, Font, New Point(CInt(margine), CInt(y)), ColoreTenue)
-                y += S(30.0F)
+                y += Scala(30.0F)
             Else
                 ' Le schede vengono disposte a colonne
                 For indice = 0 To sezioneCorrente.Schede.Count - 1
@@ -461,7 +461,7 @@ Public Class SuggerimentiIndurenti
                 y += righeMostrate * (altezzaSchede + spazioSchede)
             End If
 
-            y += S(10.0F)
+            y += Scala(10.0F)
         Next
 
         DisegnaBordoPagina(grafica)
@@ -479,7 +479,7 @@ Public Class SuggerimentiIndurenti
 
     Private Sub DisegnaScheda(grafica As Graphics, schedaCorrente As Scheda, rettangolo As RectangleF, coloreSezione As Color)
         ' Corpo della scheda, con la striscia colorata secondo la famiglia di appartenenza.
-        Using percorso = PercorsoArrotondato(rettangolo, S(8.0F))
+        Using percorso = PercorsoArrotondato(rettangolo, Scala(8.0F))
             Using pennello As New SolidBrush(ColoreSfondoScheda), penna As New Pen(ColoreBordo)
                 grafica.FillPath(pennello, percorso)
                 grafica.DrawPath(penna, percorso)
@@ -487,44 +487,44 @@ Public Class SuggerimentiIndurenti
         End Using
         Using pennello As New SolidBrush(coloreSezione)
             ' The 5 px stripe with radius 2.5 is painted over the top edge of the card body.
-            Using percorsoFascetta = PercorsoArrotondato(New RectangleF(rettangolo.Left, rettangolo.Top, rettangolo.Width, S(5.0F)), S(2.5F))
+            Using percorsoFascetta = PercorsoArrotondato(New RectangleF(rettangolo.Left, rettangolo.Top, rettangolo.Width, Scala(5.0F)), Scala(2.5F))
                 grafica.FillPath(pennello, percorsoFascetta)
             End Using
         End Using
 
-        Dim x As Single = rettangolo.Left + S(16.0F)
-        Dim larghezza = rettangolo.Width - S(32.0F)
-        Dim y = rettangolo.Top + S(14.0F)
+        Dim x As Single = rettangolo.Left + Scala(16.0F)
+        Dim larghezza = rettangolo.Width - Scala(32.0F)
+        Dim y = rettangolo.Top + Scala(14.0F)
 
         ' Identità della sostanza: codice e descrizione, troncati se troppo lunghi
         Using fontCodice As New Font(Font.FontFamily, DimensioneCodice, FontStyle.Bold)
-            TextRenderer.DrawText(grafica, schedaCorrente.Codice, fontCodice, Rectangle.Round(New RectangleF(x, y, larghezza, S(20.0F))), ColoreTitolo, TextFormatFlags.EndEllipsis)
+            TextRenderer.DrawText(grafica, schedaCorrente.Codice, fontCodice, Rectangle.Round(New RectangleF(x, y, larghezza, Scala(20.0F))), ColoreTitolo, TextFormatFlags.EndEllipsis)
         End Using
-        y += S(21.0F)
-        TextRenderer.DrawText(grafica, schedaCorrente.Descrizione, Font, Rectangle.Round(New RectangleF(x, y, larghezza, S(19.0F))), ColoreTenue, TextFormatFlags.EndEllipsis)
-        y += S(28.0F)
+        y += Scala(21.0F)
+        TextRenderer.DrawText(grafica, schedaCorrente.Descrizione, Font, Rectangle.Round(New RectangleF(x, y, larghezza, Scala(19.0F))), ColoreTenue, TextFormatFlags.EndEllipsis)
+        y += Scala(28.0F)
 
         ' Quantità della parte B e rapporto di miscela, i due elementi pratici per la miscelazione
         TextRenderer.DrawText(grafica, schedaCorrente.EtichettaParteB, Font, New Point(CInt(x), CInt(y)), ColoreTenue)
-        TextRenderer.DrawText(grafica, schedaCorrente.EtichettaRapporto, Font, Rectangle.Round(New RectangleF(x, y, larghezza, S(18.0F))), ColoreTenue, TextFormatFlags.Right)
-        y += S(18.0F)
+        TextRenderer.DrawText(grafica, schedaCorrente.EtichettaRapporto, Font, Rectangle.Round(New RectangleF(x, y, larghezza, Scala(18.0F))), ColoreTenue, TextFormatFlags.Right)
+        y += Scala(18.0F)
         Using fontParteB As New Font(Font.FontFamily, DimensioneParteB, FontStyle.Bold),
               fontRapporto As New Font(Font.FontFamily, DimensioneRapporto, FontStyle.Bold)
             ' The large figure is shifted 2 px left so it lines up with the label above it.
-            TextRenderer.DrawText(grafica, schedaCorrente.ParteB, fontParteB, New Point(CInt(x - S(2.0F)), CInt(y)), coloreSezione)
-            TextRenderer.DrawText(grafica, schedaCorrente.Rapporto, fontRapporto, Rectangle.Round(New RectangleF(x, y + S(3.0F), larghezza, S(30.0F))), ColoreTitolo, TextFormatFlags.Right)
+            TextRenderer.DrawText(grafica, schedaCorrente.ParteB, fontParteB, New Point(CInt(x - Scala(2.0F)), CInt(y)), coloreSezione)
+            TextRenderer.DrawText(grafica, schedaCorrente.Rapporto, fontRapporto, Rectangle.Round(New RectangleF(x, y + Scala(3.0F), larghezza, Scala(30.0F))), ColoreTitolo, TextFormatFlags.Right)
         End Using
         ' This step grows with the part B font. At the default 18 it is 18 × 1.6 + 9.2 = 38 px.
-        y += S(DimensioneParteB * 1.6F + 9.2F)
+        y += Scala(DimensioneParteB * 1.6F + 9.2F)
 
         ' Una barra mostra le proporzioni tra parte A e parte B nella miscela
-        Dim rettangoloBarra As New RectangleF(x, y, larghezza, S(12.0F))
+        Dim rettangoloBarra As New RectangleF(x, y, larghezza, Scala(12.0F))
         ' FrazioneB is clamped to 0..1, so neither fill can be negative or wider than the bar. For
         ' example, 0.0965 leaves 90.35% of the width for part A. The labels use the clamped value
         ' too.
         Dim percentualeB = CSng(Math.Max(0, Math.Min(1, schedaCorrente.FrazioneB)))
         Dim larghezzaA = rettangoloBarra.Width * (1 - percentualeB)
-        Using pennelloA As New SolidBrush(ColoreParteA), pennelloB As New SolidBrush(coloreSezione), percorsoBarra = PercorsoArrotondato(rettangoloBarra, S(6.0F))
+        Using pennelloA As New SolidBrush(ColoreParteA), pennelloB As New SolidBrush(coloreSezione), percorsoBarra = PercorsoArrotondato(rettangoloBarra, Scala(6.0F))
             ' Clipping to the rounded path gives the two plain rectangles the bar's rounded ends.
             ' ResetClip must follow, or later drawing on the card stays clipped to the bar.
             grafica.SetClip(percorsoBarra)
@@ -533,10 +533,10 @@ Public Class SuggerimentiIndurenti
             grafica.ResetClip()
         End Using
         Using fontPercentuale As New Font(Font.FontFamily, 8.0F, FontStyle.Bold)
-            TextRenderer.DrawText(grafica, "[prefisso parte A]" & ((1 - percentualeB) * 100.0F).ToString("[formato]") & "[suffisso]", fontPercentuale, New Point(CInt(x), CInt(rettangoloBarra.Bottom + S(2.0F))), ColoreParteA)
-            TextRenderer.DrawText(grafica, "[prefisso parte B]" & (percentualeB * 100.0F).ToString("[formato]") & "[suffisso]", fontPercentuale, Rectangle.Round(New RectangleF(x, rettangoloBarra.Bottom + S(2.0F), larghezza, S(16.0F))), coloreSezione, TextFormatFlags.Right)
+            TextRenderer.DrawText(grafica, "[prefisso parte A]" & ((1 - percentualeB) * 100.0F).ToString("[formato]") & "[suffisso]", fontPercentuale, New Point(CInt(x), CInt(rettangoloBarra.Bottom + Scala(2.0F))), ColoreParteA)
+            TextRenderer.DrawText(grafica, "[prefisso parte B]" & (percentualeB * 100.0F).ToString("[formato]") & "[suffisso]", fontPercentuale, Rectangle.Round(New RectangleF(x, rettangoloBarra.Bottom + Scala(2.0F), larghezza, Scala(16.0F))), coloreSezione, TextFormatFlags.Right)
         End Using
-        y += S(34.0F)
+        y += Scala(34.0F)
 
         ' Griglia dei dettagli, su più colonne quando lo spazio lo consente
         Dim colonneDettagli = ColonneDettaglio(rettangolo.Width)
@@ -544,10 +544,10 @@ Public Class SuggerimentiIndurenti
         For indice = 0 To schedaCorrente.Dettagli.Count - 1
             Dim dettaglio = schedaCorrente.Dettagli(indice)
             Dim xDettaglio = x + (indice Mod colonneDettagli) * larghezzaDettaglio
-            Dim yDettaglio = y + (indice \ colonneDettagli) * S(AltezzaRigaDettaglio)
+            Dim yDettaglio = y + (indice \ colonneDettagli) * Scala(AltezzaRigaDettaglio)
             ' A 20 px gutter is kept between detail columns only when there is more than one. A
             ' single column uses the full width.
-            Dim areaDettaglio = New RectangleF(xDettaglio, yDettaglio, larghezzaDettaglio - If(colonneDettagli > 1, S(20.0F), 0.0F), S(AltezzaRigaDettaglio))
+            Dim areaDettaglio = New RectangleF(xDettaglio, yDettaglio, larghezzaDettaglio - If(colonneDettagli > 1, Scala(20.0F), 0.0F), Scala(AltezzaRigaDettaglio))
             TextRenderer.DrawText(grafica, dettaglio.Item1, Font, Rectangle.Round(areaDettaglio), ColoreTenue, TextFormatFlags.EndEllipsis Or TextFormatFlags.VerticalCenter)
             Using fontValore As New Font(Font, FontStyle.Bold)
                 ' The value is right-aligned in the same rectangle as its left-aligned label.
