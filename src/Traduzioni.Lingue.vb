@@ -3,7 +3,7 @@ Partial Public Module Traduzioni
     ''' <summary>
     ''' Maps each key to its translations, with one slot per LinguaApp value cast to Integer.
     ''' </summary>
-    Private ReadOnly dvx As New Dictionary(Of String, String())
+    Private ReadOnly tabellaTraduzioni As New Dictionary(Of String, String())
 
 
     ''' <summary>
@@ -13,7 +13,7 @@ Partial Public Module Traduzioni
     ''' </summary>
     Public Function Trad(chiave As String) As String
         Dim traduzioni As String() = Nothing
-        If Not dvx.TryGetValue(chiave, traduzioni) Then Return chiave
+        If Not tabellaTraduzioni.TryGetValue(chiave, traduzioni) Then Return chiave
         Dim idx As Integer = CInt(LinguaCorrente)
         If idx >= 0 AndAlso idx < traduzioni.Length AndAlso Not String.IsNullOrEmpty(traduzioni(idx)) Then Return traduzioni(idx)
         If traduzioni.Length > 1 AndAlso Not String.IsNullOrEmpty(traduzioni(1)) Then Return traduzioni(1)

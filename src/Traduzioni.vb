@@ -9,7 +9,7 @@ Partial Public Module Traduzioni
 
     Friend Sub AggiungiTraduzione(chiave As String, testo0 As String, testo1 As String, testo2 As String, testo3 As String, Optional testo4 As String = "", Optional testo5 As String = "", Optional testo6 As String = "")
         ' A repeated key overwrites the earlier entry; omitted texts stay empty strings.
-        dvx(chiave) = {testo0, testo1, testo2, testo3, testo4, testo5, testo6}
+        tabellaTraduzioni(chiave) = {testo0, testo1, testo2, testo3, testo4, testo5, testo6}
     End Sub
 
 End Module
