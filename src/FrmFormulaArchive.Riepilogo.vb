@@ -20,14 +20,14 @@ Partial Public Class FrmFormulaArchive
         Try
             ' True when this column differs from caa.ccm.Bv(). Only then are real figures shown;
             ' otherwise each tile shows the placeholder.
-            Dim valoriNascosti As Boolean = Convert.ToString(rigaSel(caa.ccm.Oj())) <> caa.ccm.Bv()
+            Dim valoriVisibili As Boolean = Convert.ToString(rigaSel(caa.ccm.Oj())) <> caa.ccm.Bv()
             ' ── Valori numerici dalla DataGridView ───────────────────
             Dim costoMP As Double = NumR(rigaSel(caa.ccm.nN()))
             Dim prezzoFinito As Double = NumR(rigaSel(caa.ccm.nn()))
-            Dim costoCOGS As Double = NumR(rigaSel(caa.ccm.Ok()))
-            Dim prezzoMinimo As Double = NumR(rigaSel(caa.ccm.OL()))
-            Dim utileNetto As Double = NumR(rigaSel(caa.ccm.Ol()))
-            Dim ebitdaIndustriale As Double = NumR(rigaSel(caa.ccm.OM()))
+            Dim densita As Double = NumR(rigaSel(caa.ccm.Ok()))
+            Dim vocGL As Double = NumR(rigaSel(caa.ccm.OL()))
+            Dim pvc As Double = NumR(rigaSel(caa.ccm.Ol()))
+            Dim cpvc As Double = NumR(rigaSel(caa.ccm.OM()))
             ' CInt rounds the Double to the nearest integer, with halves going to the even one.
             Dim esitoVoc As Integer = CInt(NumR(rigaSel(caa.ccm.[On]())))
             Dim vocCat As LimitiVOC.CategoriaVOC = LimitiVOC.Trova(Convert.ToString(rigaSel(caa.ccm.Op())))
@@ -38,7 +38,7 @@ Partial Public Class FrmFormulaArchive
             ' ── Riquadro riepilogo ───────────────────────────────────
             Dim bRiepilogo As New RiepilogoFormula.Riquadro With {
         .Titolo = Traduzioni.Trad(caa.ccm.qa()),
-        .Valore = If(valoriNascosti, Moneta.Formatta(costoMP, caa.ccm.no()), placeholder),
+        .Valore = If(valoriVisibili, Moneta.Formatta(costoMP, caa.ccm.no()), placeholder),
         .Unita = caa.ccm.qB(),
         .Colore = mClrStileAccentoVerde
     }
@@ -59,12 +59,12 @@ Partial Public Class FrmFormulaArchive
                                       mClrStileAccentoVerde)))
             Dim bVOC As New RiepilogoFormula.Riquadro With {
         .Titolo = caa.ccm.OL(),
-        .Valore = If(valoriNascosti, prezzoMinimo.ToString(caa.ccm.[Or]()), placeholder),
+        .Valore = If(valoriVisibili, vocGL.ToString(caa.ccm.[Or]()), placeholder),
         .Unita = caa.ccm.qc(),
         .Colore = statoVoc
     }
             ' The limit note needs a matching category and visible figures.
-            If vocCat IsNot Nothing AndAlso valoriNascosti Then
+            If vocCat IsNot Nothing AndAlso valoriVisibili Then
                 bVOC.Nota = caa.ccm.qD() & vocCat.LimiteGL.ToString(caa.ccm.[Or]()) & caa.ccm.qd() &
             If(esitoVoc = 2, Traduzioni.Trad(caa.ccm.QC()),
             If(esitoVoc = 1, Traduzioni.Trad(caa.ccm.Qc()), Traduzioni.Trad(caa.ccm.qE())))
@@ -73,14 +73,14 @@ Partial Public Class FrmFormulaArchive
 
             Dim bUtile As New RiepilogoFormula.Riquadro With {
         .Titolo = Traduzioni.Trad(caa.ccm.qe()),
-        .Valore = If(valoriNascosti, utileNetto.ToString(caa.ccm.OS()), placeholder),
+        .Valore = If(valoriVisibili, pvc.ToString(caa.ccm.OS()), placeholder),
         .Unita = caa.ccm.qF(),
         .Colore = System.Drawing.Color.FromArgb(&H7B, &H61, &HC8)
     }
-            If valoriNascosti AndAlso ebitdaIndustriale > 0 Then
-                ' Guarded by ebitdaIndustriale > 0. E.g. 45 over 50 gives 90, shown in mClrStileAccentoArancio; above
+            If valoriVisibili AndAlso cpvc > 0 Then
+                ' Guarded by cpvc > 0. E.g. 45 over 50 gives 90, shown in mClrStileAccentoArancio; above
                 ' 100 it is mClrStileAccentoRosso, below 90 mClrStileAccentoGrigio.
-                Dim incidenza As Double = utileNetto / ebitdaIndustriale * 100
+                Dim incidenza As Double = pvc / cpvc * 100
                 bUtile.Nota = Traduzioni.Trad(caa.ccm.qf()) & caa.ccm.dw() & incidenza.ToString(caa.ccm.[Or]()) & caa.ccm.qF()
                 bUtile.ColoreNota = If(incidenza > 100, mClrStileAccentoRosso,
                                 If(incidenza >= 90, mClrStileAccentoArancio, mClrStileAccentoGrigio))
@@ -90,7 +90,7 @@ Partial Public Class FrmFormulaArchive
         bRiepilogo,
         New RiepilogoFormula.Riquadro With {
             .Titolo = Traduzioni.Trad(caa.ccm.OB()),
-            .Valore = If(valoriNascosti, costoCOGS.ToString(caa.ccm.no()), placeholder),
+            .Valore = If(valoriVisibili, densita.ToString(caa.ccm.no()), placeholder),
             .Unita = caa.ccm.qG(),
             .Colore = mClrStileIntestazione
         },
@@ -100,21 +100,21 @@ Partial Public Class FrmFormulaArchive
 
             Dim inc = Function(et As String, val As String) New RiepilogoFormula.Riga With {.Etichetta = et, .Valore = val}
             Dim sezInfo As New RiepilogoFormula.Sezione With {.Titolo = Traduzioni.Trad(caa.ccm.qg())}
-            Dim tipoOperazione As String = Convert.ToString(rigaSel(caa.ccm.NU()))
+            Dim statoFormula As String = Convert.ToString(rigaSel(caa.ccm.NU()))
             Dim infoInserimento As RiepilogoFormula.Riga = inc(Traduzioni.Trad(caa.ccm.nY()), caa.ccm.Bv())
-            infoInserimento.Badge = EtichettaStato(tipoOperazione).ToUpper()
-            infoInserimento.ColoreBadge = Colore(tipoOperazione)
+            infoInserimento.Badge = EtichettaStato(statoFormula).ToUpper()
+            infoInserimento.ColoreBadge = Colore(statoFormula)
             sezInfo.Righe.Add(infoInserimento)
-            ' The extra row appears only for operations of type caa.ccm.ng().
-            If tipoOperazione = caa.ccm.ng() Then
+            ' The extra row appears only for formulas in state caa.ccm.ng().
+            If statoFormula = caa.ccm.ng() Then
                 sezInfo.Righe.Add(inc(Traduzioni.Trad(caa.ccm.OG()),
                           Convert.ToString(rigaSel(caa.ccm.Nu())) & caa.ccm.qH() & FormattaData(Convert.ToString(rigaSel(caa.ccm.NV())))))
             End If
             sezInfo.Righe.Add(inc(Traduzioni.Trad(caa.ccm.qh()), FormattaData(Convert.ToString(rigaSel(caa.ccm.Nt())))))
             Dim rigaAgg As RiepilogoFormula.Riga = inc(Traduzioni.Trad(caa.ccm.qI()),
-                            If(valoriNascosti, FormattaData(Convert.ToString(rigaSel(caa.ccm.Oj()))), Traduzioni.Trad(caa.ccm.qi())))
+                            If(valoriVisibili, FormattaData(Convert.ToString(rigaSel(caa.ccm.Oj()))), Traduzioni.Trad(caa.ccm.qi())))
             ' Highlighted when figures are not shown.
-            If Not valoriNascosti Then rigaAgg.Colore = mClrStileAccentoRosso
+            If Not valoriVisibili Then rigaAgg.Colore = mClrStileAccentoRosso
             sezInfo.Righe.Add(rigaAgg)
             If vocCat IsNot Nothing Then sezInfo.Righe.Add(inc(Traduzioni.Trad(caa.ccm.Oe()),
                       vocCat.Lettera & caa.ccm.qJ() & vocCat.Tipo & caa.ccm.qj() & vocCat.LimiteGL.ToString(caa.ccm.[Or]()) & caa.ccm.Oc()))
@@ -253,17 +253,17 @@ Partial Public Class FrmFormulaArchive
         If Not haPermessoEliminazione Then Return
         Dim rigaSel As DataRowView = RigaCorrente() : If rigaSel Is Nothing Then Return
         Dim idFormula As Integer = IdFormulaCorrente() : If idFormula = 0 Then Return
-        Dim nome As String = Convert.ToString(rigaSel(caa.ccm.NN())), codice As String = Convert.ToString(rigaSel(caa.ccm.Nn()))
+        Dim codice As String = Convert.ToString(rigaSel(caa.ccm.NN())), nome As String = Convert.ToString(rigaSel(caa.ccm.Nn()))
         ' Row index is read before the archive, while the archived row is still the current row.
         Dim indiceRiga As Integer = dgvElenco.CurrentRow.Index
         ' No is the default button, so pressing Enter does not archive.
         If MessageBox.Show(
-           Traduzioni.Trad(caa.ccm.ql()) & nome & Traduzioni.Trad(caa.ccm.qM()) &
-           codice & Traduzioni.Trad(caa.ccm.qm()) & caa.ccm.cJ() & Traduzioni.Trad(caa.ccm.qN()),
+           Traduzioni.Trad(caa.ccm.ql()) & codice & Traduzioni.Trad(caa.ccm.qM()) &
+           nome & Traduzioni.Trad(caa.ccm.qm()) & caa.ccm.cJ() & Traduzioni.Trad(caa.ccm.qN()),
            Traduzioni.Trad(caa.ccm.qn()),
            MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Return
         Try
-            ArchiviaFormula(idFormula, nome, codice)
+            ArchiviaFormula(idFormula, codice, nome)
             ' Reload runs only after a successful commit.
             CaricaGrigliaFormule(0) : SelezionaRigaIndice(indiceRiga) : OnCambioSelezione()
             MessageBox.Show(Traduzioni.Trad(caa.ccm.qq()), Traduzioni.Trad(caa.ccm.qR()), MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -276,7 +276,7 @@ Partial Public Class FrmFormulaArchive
     ''' Archives a formula: the three statements and the log entry in one transaction. Also used by
     ''' frmFormule's delete button.
     ''' </summary>
-    Friend Shared Sub ArchiviaFormula(idFormula As Integer, nome As String, codice As String)
+    Friend Shared Sub ArchiviaFormula(idFormula As Integer, codice As String, nome As String)
         Using conn = ApriConnessione()
             ' All three statements and the log entry share one transaction: either every
             ' change commits or none does.
@@ -294,7 +294,7 @@ Partial Public Class FrmFormulaArchive
                         ' earlier statements roll back and no log entry is written.
                         If cmd.ExecuteNonQuery() = 0 Then Throw New InvalidOperationException(Traduzioni.Trad(caa.ccm.qp()))
                     End Using
-                    RegistraOperazione(conn, tx, caa.ccm.qQ(), idFormula, caa.ccm.cC() & nome & caa.ccm.bK() & codice)
+                    RegistraOperazione(conn, tx, caa.ccm.qQ(), idFormula, caa.ccm.cC() & codice & caa.ccm.bK() & nome)
                     tx.Commit()
                 Catch
                     ' Rethrowing after the rollback sends the error to the outer handler,
