@@ -356,12 +356,12 @@ Partial Public Class frmFormule
         If idFormulaAperta <= 0 OrElse Not cuCanEdit OrElse Not PuoEliminare() Then Return
 
         Dim nome As String = TextBoxName.Text.Trim, codice As String = TextBoxCode.Text.Trim
-        If MessageBox.Show(Traduzioni.Trad(caa.ccm.ql()) & nome & Traduzioni.Trad(caa.ccm.qM()) & codice & Traduzioni.Trad(caa.ccm.qm()) & caa.ccm.cJ() & Traduzioni.Trad(caa.ccm.qN()),
+        If MessageBox.Show(Traduzioni.Trad(caa.ccm.ql()) & codice & Traduzioni.Trad(caa.ccm.qM()) & nome & Traduzioni.Trad(caa.ccm.qm()) & caa.ccm.cJ() & Traduzioni.Trad(caa.ccm.qN()),
                            Traduzioni.Trad(caa.ccm.qn()),
                            MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Return
 
         Try
-            FrmFormulaArchive.ArchiviaFormula(idFormulaAperta, nome, codice)
+            FrmFormulaArchive.ArchiviaFormula(idFormulaAperta, codice, nome)
         Catch ex As Exception
             MessageBox.Show(ex.Message, Traduzioni.Trad(caa.ccm.qn()), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
