@@ -42,7 +42,7 @@ Partial Public Class FrmFormulaArchive
         ' Returns an empty string when nothing, or something other than a VoceElenco, is selected.
         Dim voce As VoceElenco = TryCast(combo.SelectedItem, VoceElenco)
         If voce IsNot Nothing Then
-            Return voce.Titolo
+            Return voce.Valore
         End If
         Return Testi.cevCemptystring
     End Function

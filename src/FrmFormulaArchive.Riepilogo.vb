@@ -339,29 +339,29 @@ Partial Public Class FrmFormulaArchive
     End Class
 
     Private Class VoceElenco
-        Private _codice As String, _titolo As String
-        Public Property Codice As String
+        Private _testo As String, _valore As String
+        Public Property Testo As String
             Get
-                Return _codice
+                Return _testo
             End Get
             Set(ByVal value As String)
-                _codice = value
+                _testo = value
             End Set
         End Property
-        Public Property Titolo As String
+        Public Property Valore As String
             Get
-                Return _titolo
+                Return _valore
             End Get
             Set(ByVal value As String)
-                _titolo = value
+                _valore = value
             End Set
         End Property
-        Public Sub New(ByVal valoreCodice As String, ByVal valoreTitolo As String)
-            Me.Codice = valoreCodice : Me.Titolo = valoreTitolo
+        Public Sub New(ByVal testo As String, ByVal valore As String)
+            Me.Testo = testo : Me.Valore = valore
         End Sub
         Public Overrides Function ToString() As String
-            ' List controls show the code, not the title.
-            Return Me.Codice
+            ' List controls show the text, not the value.
+            Return Me.Testo
         End Function
     End Class
 
