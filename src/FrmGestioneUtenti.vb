@@ -483,7 +483,7 @@ Public Class FrmGestioneUtenti
                     ' The log row is written in the same transaction, so it is committed or rolled
                     ' back together with the change. Only the caa.ccm.yk marker records a password
                     ' change, never the password itself.
-                    ScriviAbbandono(wConn, wTran, If(wNuovoUtente, caa.ccm.bi, caa.ccm.br),
+                    ScriviLog(wConn, wTran, If(wNuovoUtente, caa.ccm.bi, caa.ccm.br),
                                     wIDSalvato, caa.ccm.yK & wUsername & caa.ccm.ez &
                                     wRuolo & caa.ccm.bH & If(wPassword.Length > 0, caa.ccm.yk, caa.ccm.Bv))
 
@@ -609,7 +609,7 @@ Public Class FrmGestioneUtenti
                         wDel.ExecuteNonQuery()
                     End Using
 
-                    ScriviAbbandono(wConn, wTran, caa.ccm.qQ, _idUtenteSelezionato,
+                    ScriviLog(wConn, wTran, caa.ccm.qQ, _idUtenteSelezionato,
                                     caa.ccm.yK & wUsername)
 
                     wTran.Commit()
@@ -650,9 +650,9 @@ Public Class FrmGestioneUtenti
     End Function
 
     ' --------------------------------------------------------
-    ' Helper: scrittura abbandono
+    ' Helper: scrittura log
     ' --------------------------------------------------------
-    Private Sub ScriviAbbandono(conn As SqliteConnection, tran As SqliteTransaction,
+    Private Sub ScriviLog(conn As SqliteConnection, tran As SqliteTransaction,
                             tipo As String, idEntita As Long, descrizione As String)
         Using wCmd As New SqliteCommand(caa.ccm.yU, conn, tran)
 

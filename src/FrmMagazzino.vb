@@ -243,9 +243,9 @@ Public Class FrmMagazzino
     End Sub
 
     Private Sub ChkMostraEsauriti_CheckedChanged(sender As Object, e As EventArgs) Handles chkMostraEsauriti.CheckedChanged
-        ' With dgvLottoIniziale at -1, CaricaLotti selects the first lot, because the current one
+        ' With materiaLottiCaricati at -1, CaricaLotti selects the first lot, because the current one
         ' may no longer be listed.
-        dgvLottoIniziale = -1
+        materiaLottiCaricati = -1
         CaricaLotti(IdDaGriglia(dgvGiacenze))
     End Sub
 
@@ -339,10 +339,10 @@ Public Class FrmMagazzino
             Traduzioni.Trad(caa.ccm.aax), dgvGiacenze.Rows.Count)
         If dgvGiacenze.Rows.Count > 0 Then SelezionaRiga(dgvGiacenze, IdDaSelezionare)
         ' SelezionaRiga may already have loaded the lots through DgvGiacenze_SelectionChanged.
-        ' Comparing against dgvLottoIniziale avoids a second load, and still loads them when no
-        ' selection event fired. Setting dgvLottoIniziale to -1 beforehand forces the reload even
+        ' Comparing against materiaLottiCaricati avoids a second load, and still loads them when no
+        ' selection event fired. Setting materiaLottiCaricati to -1 beforehand forces the reload even
         ' when the same materia stays selected.
-        If IdDaGriglia(dgvGiacenze) <> dgvLottoIniziale Then CaricaLotti(IdDaGriglia(dgvGiacenze))
+        If IdDaGriglia(dgvGiacenze) <> materiaLottiCaricati Then CaricaLotti(IdDaGriglia(dgvGiacenze))
     End Sub
 
     ''' <summary>
@@ -368,20 +368,20 @@ Public Class FrmMagazzino
 #Region "Scheda Lotti"
 
     ''' <summary>Materia di cui sono caricati i lotti nella griglia: serve a evitare ricaricamenti superflui.</summary>
-    Private dgvLottoIniziale As Integer = -1
+    Private materiaLottiCaricati As Integer = -1
 
     Private Sub DgvGiacenze_SelectionChanged(sender As Object, e As EventArgs) Handles dgvGiacenze.SelectionChanged
         Dim id = IdDaGriglia(dgvGiacenze)
-        If id <> dgvLottoIniziale Then CaricaLotti(id)
+        If id <> materiaLottiCaricati Then CaricaLotti(id)
     End Sub
 
     Private Sub CaricaLotti(materiaID As Integer)
         ' The current lot is kept only when the same materia is reloaded. Otherwise, or after
-        ' dgvLottoIniziale is reset to -1, the first lot is selected. dgvLottoIniziale is updated
+        ' materiaLottiCaricati is reset to -1, the first lot is selected. materiaLottiCaricati is updated
         ' before the grid changes, so selection events raised meanwhile see the new materia and do
         ' not reload.
-        Dim lottoDaSelezionare As Integer = If(materiaID = dgvLottoIniziale, IdDaGriglia(dgvLotti), 0)
-        dgvLottoIniziale = materiaID
+        Dim lottoDaSelezionare As Integer = If(materiaID = materiaLottiCaricati, IdDaGriglia(dgvLotti), 0)
+        materiaLottiCaricati = materiaID
         dgvLotti.Rows.Clear()
         If materiaID <= 0 Then
             lblLotti.Text = Traduzioni.Trad(caa.ccm.aAT)
@@ -456,7 +456,7 @@ Public Class FrmMagazzino
     Private Sub CaricaGestioneMagazzino(materiaID As Integer)
         ' The reset makes CaricaGiacenze reload the lots even when the same materia remains
         ' selected, so they show the edited values.
-        dgvLottoIniziale = -1
+        materiaLottiCaricati = -1
         CaricaGiacenze(materiaID)
     End Sub
 
