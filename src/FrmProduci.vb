@@ -528,7 +528,7 @@ Partial Public Class FrmProduci
         If Not dgvLotti.EndEdit() Then Return
 
         Dim prelieviDaRegistrare As New List(Of Prelievo)()
-        Dim materieCoperte As New List(Of String)()
+        Dim materieScoperte As New List(Of String)()
         Dim materieEccedute As New List(Of String)()
         For Each fabbisogno As Fabbisogno In fabbisogni
             Dim prelevatoKg As Double = 0.0R
@@ -544,29 +544,29 @@ Partial Public Class FrmProduci
                 prelevatoKg += kgLotto
             Next
 
-            ' Despite the name, a positive value is the shortfall. Example: need 10, drawn 7.5,
+            ' A positive value is the shortfall. Example: need 10, drawn 7.5,
             ' records a 2.5 kg line with LottoID 0. A negative value is an excess, which is only
             ' listed.
-            Dim eccessoKg As Double = Math.Round(fabbisogno.NecessarioKg - prelevatoKg, 4)
-            If eccessoKg > 0.0005 Then
+            Dim mancanzaKg As Double = Math.Round(fabbisogno.NecessarioKg - prelevatoKg, 4)
+            If mancanzaKg > 0.0005 Then
                 prelieviDaRegistrare.Add(New Prelievo With {
                     .RawMaterialID = fabbisogno.RawMaterialID,
                     .LottoID = 0,
-                    .Kg = eccessoKg})
-                materieCoperte.Add("- " & fabbisogno.Codice & " - " & fabbisogno.Descrizione &
-                                   ": " & FormattaKg(eccessoKg) & " Kg")
-            ElseIf -eccessoKg > 0.0005 Then
+                    .Kg = mancanzaKg})
+                materieScoperte.Add("- " & fabbisogno.Codice & " - " & fabbisogno.Descrizione &
+                                   ": " & FormattaKg(mancanzaKg) & " Kg")
+            ElseIf -mancanzaKg > 0.0005 Then
                 materieEccedute.Add("- " & fabbisogno.Codice & " - " & fabbisogno.Descrizione &
-                                    ": +" & FormattaKg(-eccessoKg) & " Kg")
+                                    ": +" & FormattaKg(-mancanzaKg) & " Kg")
             End If
         Next
 
         ' First the shortfall list, then the excess list; both default to No.
-        If materieCoperte.Count <= 0 OrElse MessageBox.Show(Trad("Ti stiamo per prelevare delle materie non presente in magazzino o non sufficienti:") & Environment.NewLine & Environment.NewLine & String.Join(Environment.NewLine, materieCoperte) & Environment.NewLine & Environment.NewLine & Trad("Procediamo comunque?"), Trad("Produzione"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
+        If materieScoperte.Count <= 0 OrElse MessageBox.Show(Trad("Ti stiamo per prelevare delle materie non presente in magazzino o non sufficienti:") & Environment.NewLine & Environment.NewLine & String.Join(Environment.NewLine, materieScoperte) & Environment.NewLine & Environment.NewLine & Trad("Procediamo comunque?"), Trad("Produzione"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
             If materieEccedute.Count <= 0 OrElse MessageBox.Show(Trad("Ti stiamo per prelevare delle materie con una quantità maggiore al bisogno:") & Environment.NewLine & Environment.NewLine & String.Join(Environment.NewLine, materieEccedute) & Environment.NewLine & Environment.NewLine & Trad("Procediamo comunque?"), Trad("Produzione"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = DialogResult.Yes Then
                 ' The plain confirmation is asked only when no warning was shown, so every path
                 ' asks at least one Yes/No question.
-                If materieCoperte.Count <> 0 OrElse materieEccedute.Count <> 0 OrElse
+                If materieScoperte.Count <> 0 OrElse materieEccedute.Count <> 0 OrElse
                    MessageBox.Show(String.Format(CultureInfo.CurrentCulture,
                                                  Trad("Confermi la produzione di {0} Kg del ramo formula selezionato?"),
                                                  FormattaKg(quantitaKg), codiceFormula & " - " & nomeFormula),
