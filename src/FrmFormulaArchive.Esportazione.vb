@@ -488,7 +488,7 @@ Partial Public Class FrmFormulaArchive
                 cmd.Parameters.AddWithValue(ColMP.Id, idProdotto)
                 Using reader As SqliteDataReader = cmd.ExecuteReader()
                     If Not reader.Read() Then Return Nothing
-                    Dim risp = New RecordFormula() With {
+                    Return New RecordFormula() With {
                        .Nome = reader.GetString(0),
                        .Codice = reader.GetString(1),
                        .Id = reader.GetInt32(2),
@@ -507,7 +507,6 @@ Partial Public Class FrmFormulaArchive
                        .Valore11 = reader.GetDouble(15),
                        .Valore12 = reader.GetDouble(16)
                    }
-                    Return risp
                 End Using
             End Using
         End Using

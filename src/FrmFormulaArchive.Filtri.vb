@@ -205,10 +205,10 @@ Partial Public Class FrmFormulaArchive
                             ' Values are rounded by CInt; zero or negative amounts produce no
                             ' badge.
                             If valore > 0 Then
-                                indicatori.Add((Moneta.Simbolo & "" & CStr(valore), mClrStileAccentoArancio))
+                                indicatori.Add((Moneta.Simbolo & CStr(valore), mClrStileAccentoArancio))
                             End If
                             If quantita > 0 Then
-                                indicatori.Add(("" & CStr(quantita), mClrStileAccentoRosso))
+                                indicatori.Add((CStr(quantita), mClrStileAccentoRosso))
                             End If
                             If stato = 2 Then
                                 indicatori.Add((Testi.cevVocVerde, mClrStileAccentoRosso))
@@ -453,7 +453,7 @@ Partial Public Class FrmFormulaArchive
         If String.IsNullOrWhiteSpace(categoria) Then
             Return Traduzioni.Trad("")
         End If
-        Dim chiave As String = "" & categoria.Trim()
+        Dim chiave As String = categoria.Trim()
         Dim tradotto As String = Traduzioni.Trad(chiave)
         ' When Trad returns the key unchanged it is treated as untranslated, and the trimmed raw
         ' category is shown.

@@ -132,7 +132,7 @@ Partial Public Class FrmMateriePrime
         lblSelezionaMP.Text = messaggio
         ' The label shows only for a non-empty message and is brought to the front so the grid
         ' does not cover it.
-        lblSelezionaMP.Visible = If(messaggio <> Costanti.Vuoto, True, False)
+        lblSelezionaMP.Visible = messaggio <> Costanti.Vuoto
         If lblSelezionaMP.Visible Then lblSelezionaMP.BringToFront()
     End Sub
 

@@ -69,7 +69,7 @@ Partial Public Module Traduzioni
     ''' replaced by sp.Bv first, and any code that matches no case gives Inglese.
     ''' </summary>
     Public Function LinguaDaCodice(codice As String) As LinguaApp
-        Select Case CStr(If(codice, sp.Bv)).Trim.ToUpperInvariant
+        Select Case If(codice, sp.Bv).Trim.ToUpperInvariant
             Case sp.CXn : Return LinguaApp.Italiano
             Case sp.CXO : Return LinguaApp.Francese
             Case sp.CXo : Return LinguaApp.Tedesco

@@ -213,7 +213,7 @@ Partial Public Class frmFormule
             lblAvvisoObsolete.Top = lblAvvisoPrezzi.Top + 30
             btnSostituisciObsolete.Top = btnAggiornaPrezzi.Top + 30
         End If
-        pnlAvvisiFormula.Visible = If(prezziCambiati, True, ciSonoObsolete)
+        pnlAvvisiFormula.Visible = prezziCambiati OrElse ciSonoObsolete
         ' This forces a repaint, so CellFormatting reapplies the obsolete highlight from the
         ' refreshed set.
         dgvFormula.Invalidate()

@@ -483,7 +483,7 @@ Module DemoData
             For Each statement In statements.Select(Function(s) s.Trim()).Distinct()
                 Using statementCommand As New SqliteCommand(caa.ccm.Ct(), connection, transaction)
                     statementCommand.Parameters.AddWithValue(caa.ccm.Cr(), materialId)
-                    statementCommand.Parameters.AddWithValue(caa.ccm.bL(), statement.Trim())
+                    statementCommand.Parameters.AddWithValue(caa.ccm.bL(), statement)
                     statementCommand.ExecuteNonQuery()
                 End Using
             Next
