@@ -187,7 +187,7 @@ Public Class FrmCaricoLotto
         Dim quantita As Double = CDbl(Me.nudQuantita.Value)
         ' The picker has 3 decimals, so 0.001 kg is the smallest accepted quantity. Zero is
         ' rejected.
-        If quantita <= 0.0005 Then
+        If quantita <= Magazzino.TolleranzaKg Then
             MessageBox.Show(Traduzioni.Trad("Inserire una quantità maggiore di zero."), Traduzioni.Trad("Carico lotto materia prima"), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.nudQuantita.Focus()
             Exit Sub

@@ -287,7 +287,7 @@ Public Class FrmMagazzino
                     cmd.Parameters.AddWithValue(caa.ccm.aaU(), Magazzino.OggiDb())
                     ' This is the same tolerance the code uses below, so quantities within 0.0005
                     ' are treated as zero in the query too.
-                    cmd.Parameters.AddWithValue(caa.ccm.aau(), 0.0005)
+                    cmd.Parameters.AddWithValue(caa.ccm.aau(), Magazzino.TolleranzaKg)
                     cmd.Parameters.AddWithValue(caa.ccm.aaV(), ricerca)
                     ' The search is sent both as typed and wrapped in caa.ccm.qF on both sides.
                     cmd.Parameters.AddWithValue(caa.ccm.dN(), caa.ccm.qF() & ricerca & caa.ccm.qF())
@@ -306,7 +306,7 @@ Public Class FrmMagazzino
                             ' Disabled materie are hidden only when blocco is within the 0.0005
                             ' tolerance and no search text is given. A search always lists them,
                             ' greyed.
-                            If disattivata AndAlso blocco <= 0.0005 AndAlso ricerca = caa.ccm.Bv Then Continue While
+                            If disattivata AndAlso blocco <= Magazzino.TolleranzaKg AndAlso ricerca = caa.ccm.Bv Then Continue While
 
                             Dim riga = dgvGiacenze.Rows(dgvGiacenze.Rows.Add())
                             riga.Cells(caa.ccm.mq).Value = Magazzino.LeggiIntero(r, caa.ccm.mq)
@@ -323,8 +323,8 @@ Public Class FrmMagazzino
                             riga.Cells(caa.ccm.aaD).Value = stato.Etichetta
                             riga.Cells(caa.ccm.aaD).Style.ForeColor = stato.Colore
                             riga.Cells(caa.ccm.aaD).Style.SelectionForeColor = Color.White
-                            If giacenza <= 0.0005 Then riga.Cells(caa.ccm.SE).Style.ForeColor = StileApp.TemaRosso
-                            If blocco - giacenza <= 0.0005 Then riga.Cells(caa.ccm.aAy).Style.ForeColor = ColoreNeutro
+                            If giacenza <= Magazzino.TolleranzaKg Then riga.Cells(caa.ccm.SE).Style.ForeColor = StileApp.TemaRosso
+                            If blocco - giacenza <= Magazzino.TolleranzaKg Then riga.Cells(caa.ccm.aAy).Style.ForeColor = ColoreNeutro
                             If disattivata Then riga.DefaultCellStyle.ForeColor = ColoreNeutro
                         End While
                     End Using
@@ -353,7 +353,7 @@ Public Class FrmMagazzino
     ''' it.
     ''' </summary>
     Private Function ClassificaStatoGiacenza(giacenza As Double, scorta As Double, lottiUtilizz As Integer, minScadenza As String) As (Etichetta As String, Colore As Color, InScorta As Boolean)
-        If giacenza <= 0.0005 Then Return (Traduzioni.Trad(caa.ccm.aaY), StileApp.TemaRosso, True)
+        If giacenza <= Magazzino.TolleranzaKg Then Return (Traduzioni.Trad(caa.ccm.aaY), StileApp.TemaRosso, True)
         If scorta > 0D AndAlso giacenza < scorta Then Return (Traduzioni.Trad(caa.ccm.aay), ColoreAvviso, True)
         If lottiUtilizz > 0 Then Return (Traduzioni.Trad(caa.ccm.aaZ), StileApp.TemaRosso, True)
         Dim giorni = Magazzino.GiorniAllaScadenza(minScadenza)
@@ -406,7 +406,7 @@ Public Class FrmMagazzino
                     Dim colore As Color
                     ' Lot states are ordered by precedence: exhausted, then blocked, then expired,
                     ' then expiring within 30 days, and otherwise usable.
-                    If lotto.ResidualKg <= 0.0005 Then
+                    If lotto.ResidualKg <= Magazzino.TolleranzaKg Then
                         etichetta = Traduzioni.Trad(caa.ccm.aBb)
                         colore = ColoreNeutro
                     ElseIf lotto.Blocked Then

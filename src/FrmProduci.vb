@@ -309,11 +309,11 @@ Partial Public Class FrmProduci
         Dim cellaDaComprare As DataGridViewCell = riga.Cells(CaLavoraModulo.COL_DAACQUISTARE)
         ' A negative value means less is drawn than needed. Example: need 10, drawn 7.5, gives
         ' -2.5, shown as 2.5 kg.
-        If ammancoKg < -0.0005 Then
+        If ammancoKg < -Magazzino.TolleranzaKg Then
             cellaDaComprare.Value = Trad("Prelevare") & " " & FormattaKg(-ammancoKg) & " Kg"
             cellaDaComprare.Style.ForeColor = TemaRosso
             riga.Cells(CaLavoraModulo.COL_PRELEVABILE).Style.ForeColor = TemaRosso
-        ElseIf ammancoKg > 0.0005 Then
+        ElseIf ammancoKg > Magazzino.TolleranzaKg Then
             cellaDaComprare.Value = Trad("Da prelevare") & " " & FormattaKg(ammancoKg) & " Kg"
             cellaDaComprare.Style.ForeColor = coloreAttenzione
             riga.Cells(CaLavoraModulo.COL_PRELEVABILE).Style.ForeColor = coloreAttenzione
@@ -331,7 +331,7 @@ Partial Public Class FrmProduci
         Dim materieInMancanza As Integer = 0
         For Each fabbisogno As Fabbisogno In fabbisogni
             ' Only shortages are counted here; excess draws do not raise this warning.
-            If fabbisogno.NecessarioKg - KgPrelevatiRM(fabbisogno.RawMaterialID) > 0.0005 Then
+            If fabbisogno.NecessarioKg - KgPrelevatiRM(fabbisogno.RawMaterialID) > Magazzino.TolleranzaKg Then
                 materieInMancanza += 1
             End If
         Next
@@ -438,7 +438,7 @@ Partial Public Class FrmProduci
         Dim giacenzaKg As Double = Convert.ToDouble(dgvLotti.Rows(e.RowIndex).Cells("Giacenza").Value)
         ' The 0.0005 tolerance accepts a value rounded to 4 decimals. Example: stock 12.34567 and
         ' input 12.3457 is accepted.
-        If kgPrelievo > giacenzaKg + 0.0005 Then
+        If kgPrelievo > giacenzaKg + Magazzino.TolleranzaKg Then
             MessageBox.Show(String.Format(CultureInfo.CurrentCulture,
                             Trad("Valore massimo prelevabile: {0} kg."),
                             FormattaKg(giacenzaKg)), Trad("Produzione"), MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -460,7 +460,7 @@ Partial Public Class FrmProduci
         kgPrelievo = Math.Round(Math.Max(0, kgPrelievo), 4)
 
         ' The dictionary keeps only positive draws; values at or below 0.0005 remove the lot.
-        If kgPrelievo > 0.0005 Then
+        If kgPrelievo > Magazzino.TolleranzaKg Then
             prelievi(lottoID) = kgPrelievo
         Else
             prelievi.Remove(lottoID)
@@ -535,7 +535,7 @@ Partial Public Class FrmProduci
             For Each lotto As LottoMateria In LottiDellaRMSelezionata(fabbisogno.RawMaterialID)
                 Dim kgLotto As Double = KgPrelevatoDaLotto(lotto.ID)
                 ' Lots at or below 0.0005 kg are not recorded.
-                If kgLotto <= 0.0005 Then Continue For
+                If kgLotto <= Magazzino.TolleranzaKg Then Continue For
                 prelieviDaRegistrare.Add(New Prelievo With {
                     .RawMaterialID = fabbisogno.RawMaterialID,
                     .LottoID = lotto.ID,
@@ -548,14 +548,14 @@ Partial Public Class FrmProduci
             ' records a 2.5 kg line with LottoID 0. A negative value is an excess, which is only
             ' listed.
             Dim mancanzaKg As Double = Math.Round(fabbisogno.NecessarioKg - prelevatoKg, 4)
-            If mancanzaKg > 0.0005 Then
+            If mancanzaKg > Magazzino.TolleranzaKg Then
                 prelieviDaRegistrare.Add(New Prelievo With {
                     .RawMaterialID = fabbisogno.RawMaterialID,
                     .LottoID = 0,
                     .Kg = mancanzaKg})
                 materieScoperte.Add("- " & fabbisogno.Codice & " - " & fabbisogno.Descrizione &
                                    ": " & FormattaKg(mancanzaKg) & " Kg")
-            ElseIf -mancanzaKg > 0.0005 Then
+            ElseIf -mancanzaKg > Magazzino.TolleranzaKg Then
                 materieEccedute.Add("- " & fabbisogno.Codice & " - " & fabbisogno.Descrizione &
                                     ": +" & FormattaKg(-mancanzaKg) & " Kg")
             End If

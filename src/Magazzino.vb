@@ -14,7 +14,7 @@ Imports MacroMix.Dati
 Public Module Magazzino
 
     ''' <summary>Quantities within half a gram are treated as zero, as in the forms.</summary>
-    Private Const TolleranzaKg As Double = 0.0005
+    Public Const TolleranzaKg As Double = 0.0005
 
     ''' <summary>Date format of the expiry dates and of OggiDb.</summary>
     Private Const FormatoData As String = "yyyy-MM-dd"

@@ -522,7 +522,7 @@ Partial Public Class frmFormule
         disponibilitaMaterie.TryGetValue(idIndurente, disponibile)
         ' A 0.0005 tolerance absorbs rounding. A need of 10.0004 against 10.0 available is not
         ' flagged; 10.001 is.
-        Return necessario - disponibile > 0.0005
+        Return necessario - disponibile > Magazzino.TolleranzaKg
     End Function
 
     Private Sub dgvIndurentiDose_CellFormatting(
@@ -599,7 +599,7 @@ Partial Public Class frmFormule
             Dim necessario As Double = ValoreCella(riga, caa.ccm.Se())
 
             ' Rows dosing 0.0005 or less create no withdrawal.
-            If Not necessario <= 0.0005 Then
+            If Not necessario <= Magazzino.TolleranzaKg Then
                 Dim fabbisogno As Magazzino.Fabbisogno = fabbisogni.FirstOrDefault(Function(f) f.RawMaterialID = idIndurente)
                 If fabbisogno Is Nothing Then
                     fabbisogno = New Magazzino.Fabbisogno With {
