@@ -268,10 +268,10 @@ Partial Public Class frmFormule
                   costoTotale As Double, costoGrammo As Double)
 
         ' Colori semantici dei riquadri
-        Dim verde As Color = Color.FromArgb(39, 128, 72)
+        Dim verde As Color = _coloreVerde
         Dim arancio As Color = Color.FromArgb(214, 120, 0)
-        Dim rosso As Color = Color.FromArgb(192, 57, 43)
-        Dim blu As Color = Color.FromArgb(25, 65, 105)
+        Dim rosso As Color = StileApp.TemaRosso
+        Dim blu As Color = _coloreIntestazione
 
         ' Determina colore e valore del riquadro VOC.
         Dim categoria As LimitiVOC.CategoriaVOC = LeggiCategoriaVOC()

@@ -382,7 +382,7 @@ Partial Public Class frmFormule
         ' Returns 0, 1 or 2. With a limit of 500, a value of 450 already gives 1 because the
         ' threshold is 90% of the limit (450). A value of exactly 500 still gives 1 because only a
         ' strictly greater value gives 2. A limit of zero or less turns the check off.
-        If voc >= ivoc1.LimiteGL * 0.9 Then Return 1
+        If voc >= ivoc1.LimiteGL * FATTORE_SOGLIA Then Return 1
         Return 0
     End Function
 

@@ -176,7 +176,7 @@ Partial Public Class frmFormule
             If(pct > 0, T.SegnoPiu, T.Vuoto) & pct.ToString(T.FormatoPercentuale, Globalization.CultureInfo.CurrentCulture) & T.ChiusuraPercentuale
 
             ' Red only when the new cost is higher. Equal or lower costs show green.
-            lblAvvisoPrezzi.ForeColor = If(costoNuovo > costoAttuale, StileApp.TemaRosso, Color.FromArgb(39, 128, 72))
+            lblAvvisoPrezzi.ForeColor = If(costoNuovo > costoAttuale, StileApp.TemaRosso, _coloreVerde)
 
             Dim dettagli As New List(Of String)
             For Each r As DataGridViewRow In righeCambiate
