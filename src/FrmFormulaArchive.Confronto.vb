@@ -220,7 +220,7 @@ Partial Public Class FrmFormulaArchive
             ' A row with no favourable direction only gets coloured text. The row background
             ' keeps its default.
             If verso = 0 Then
-                coloreTesto = Color.FromArgb(25, 65, 105)
+                coloreTesto = mClrStileIntestazione
             ElseIf delta * verso > 0 Then
                 coloreTesto = Color.DarkGreen
                 sfondo = mClrStatoNuovaVersioneSfondo

@@ -370,9 +370,9 @@ Public Class GraficoFilm
             Case 1
                 Return Color.FromArgb(214, 120, 0)
             Case 2
-                Return Color.FromArgb(192, 57, 43)
+                Return StileApp.TemaRosso
             Case Else
-                Return Color.FromArgb(25, 65, 105)
+                Return StileApp.TemaBlu
         End Select
     End Function
 
@@ -469,7 +469,7 @@ Public Class GraficoFilm
             End Using
         Next
         ' The dashed CPVC line is fixed at lambda 1.0, independent of PorositaLimite.
-        Using penCpvc As New Pen(Color.FromArgb(192, 57, 43), Scala(1.0F)) With {.DashStyle = Drawing2D.DashStyle.Dash}
+        Using penCpvc As New Pen(StileApp.TemaRosso, Scala(1.0F)) With {.DashStyle = Drawing2D.DashStyle.Dash}
             g.DrawLine(penCpvc, ascissaX(1.0), area.Top, ascissaX(1.0), area.Bottom)
         End Using
         Dim dimensioneCpvc = TextRenderer.MeasureText(caa.ccm.OM(), Me.Font)
@@ -478,7 +478,7 @@ Public Class GraficoFilm
         Using pennelloSfondo As New SolidBrush(Color.FromArgb(220, Color.White))
             g.FillRectangle(pennelloSfondo, origineCpvc.X - 1, origineCpvc.Y, dimensioneCpvc.Width, dimensioneCpvc.Height)
         End Using
-        TextRenderer.DrawText(g, caa.ccm.OM(), Me.Font, origineCpvc, Color.FromArgb(192, 57, 43))
+        TextRenderer.DrawText(g, caa.ccm.OM(), Me.Font, origineCpvc, StileApp.TemaRosso)
         ' The formula line, the markers and the label are drawn only for a positive lambda. A
         ' lambda above 1.2 sits at the right edge.
         If Me._lambda > 0.0 Then
