@@ -166,7 +166,7 @@ Partial Public Class FrmFormulaArchive
                 sezioni.Add(sezMP)
                 Dim sezTop As New RiepilogoFormula.Sezione With {.Titolo = Traduzioni.Trad(caa.ccm.qk())}
                 ' Bars are scaled to the first ingredient's dose, so that one gets a full bar. At
-                ' most the first five entries are listed, in the order C returns them.
+                ' most the first five entries are listed, in the order ComponentiFormula returns them.
                 Dim doseMax As Double = mp(0).Dose
                 For i As Integer = 0 To Math.Min(5, mp.Count) - 1
                     Dim ing As IngredienteMP = mp(i)

@@ -202,7 +202,7 @@ Partial Public Class FrmMateriePrime
     End Sub
 
     ''' <summary>
-    ''' Any exception from BH is swallowed and reported as 0, which callers treat as no material
+    ''' Any exception from IdSelezionato is swallowed and reported as 0, which callers treat as no material
     ''' selected.
     ''' </summary>
     Private Function MateriaCorrenteSicura() As Integer

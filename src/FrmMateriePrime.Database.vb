@@ -137,7 +137,7 @@ Partial Public Class FrmMateriePrime
         If ris = DialogResult.Cancel Then
             e.Cancel = True
         ElseIf ris = DialogResult.Yes Then
-            ' AndAlso means Bl runs only when Bb returns True; if either returns False the form
+            ' AndAlso means SalvaSchedaSicurezza runs only when SalvaModificheMateriePrimeSuDB returns True; if either returns False the form
             ' stays open.
             If Not (SalvaModificheMateriePrimeSuDB() AndAlso SalvaSchedaSicurezza()) Then e.Cancel = True
         End If

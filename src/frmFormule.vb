@@ -255,7 +255,7 @@ Partial Public Class frmFormule
                     End If
 
                     ' The id is stored as Double, like the other numeric cells read through
-                    ' ValoreNumerico.
+                    ' ValoreCella.
                     riga.Cells(caa.ccm.RA()).Value = CDbl(idMateria)
 
                     Dim campiTesto() As String = {
