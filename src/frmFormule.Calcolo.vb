@@ -275,7 +275,7 @@ Partial Public Class frmFormule
 
         ' Determina colore e valore del riquadro VOC.
         Dim categoria As LimitiVOC.CategoriaVOC = LeggiCategoriaVOC()
-        Dim statoVOCCorrente As Integer = LeggiStimoloVOC(vocGL)   ' 0 = ok, 1 = warning, 2 = errore
+        Dim statoVOCCorrente As Integer = LivelloVOC(vocGL)   ' 0 = ok, 1 = warning, 2 = errore
         ' Red for error, orange for warning, blue when no category is selected, and green
         ' otherwise.
         Dim coloreVOC As Color = If(statoVOCCorrente = 2, rosso,
@@ -483,13 +483,13 @@ Partial Public Class frmFormule
         End If
 
         ' Verifica limiti VOC
-        Select Case LeggiStimoloVOC(totaliCalcolo.VOCGL)
+        Select Case LivelloVOC(totaliCalcolo.VOCGL)
             Case 1
-                AggiungiAvviso(ILimiteTooltip(totaliCalcolo.VOCGL))
+                AggiungiAvviso(TestoLimiteVOC(totaliCalcolo.VOCGL))
                 avviso = True
 
             Case 2
-                AggiungiAvviso(ILimiteTooltip(totaliCalcolo.VOCGL))
+                AggiungiAvviso(TestoLimiteVOC(totaliCalcolo.VOCGL))
                 errore = True
         End Select
 
@@ -727,9 +727,9 @@ Partial Public Class frmFormule
 
     ''' <summary>After a load: recalculates and refreshes the price and obsolete notices and the files tab.</summary>
     Private Sub AggiornaStato()
-        aggiornaAbilitazioneInteraFormula()
+        RicalcolaFormula()
         AggiornaAvvisi()
-        LayoutProporzionato()
+        CaricaFileFormula()
     End Sub
 
     Private Function SalvaFormula() As Boolean

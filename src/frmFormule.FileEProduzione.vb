@@ -44,7 +44,7 @@ Partial Public Class frmFormule
                     e.FormattingApplied = True
                 End If
             End Sub
-        LayoutProporzionato()
+        CaricaFileFormula()
     End Sub
 
 #End Region
@@ -57,12 +57,12 @@ Partial Public Class frmFormule
         Return Permessi.HaPermesso(CCFeature.Formulas, Permessi.AzionePermesso.Eliminazione)
     End Function
     Private Sub tc_SelectedIndexChanged(sender As Object, e As TabControlEventArgs) Handles TabControl1.Selected
-        If e.TabPage Is TabPage4 Then LayoutProporzionato()
+        If e.TabPage Is TabPage4 Then CaricaFileFormula()
         ' The production tab shows the doses for the current batch quantity.
         If e.TabPage Is TabPage3 Then RicalcolaDosiProduzione()
     End Sub
 
-    Private Sub LayoutProporzionato()
+    Private Sub CaricaFileFormula()
         ' Guards against a call before the grid exists.
         If dgvFiles Is Nothing Then Exit Sub
 
@@ -265,7 +265,7 @@ Partial Public Class frmFormule
             Next
 
             ' Reloads once, after all files, even if none was added.
-            LayoutProporzionato()
+            CaricaFileFormula()
 
             ' The summary appears only when at least one file failed.
             If percorsoRisorsa.Count > 0 Then
@@ -357,7 +357,7 @@ Partial Public Class frmFormule
             End Try
 
             ' Reloads after the attempt, whether the delete succeeded or failed.
-            LayoutProporzionato()
+            CaricaFileFormula()
         End If
     End Sub
 

@@ -227,7 +227,7 @@ Partial Public Class frmFormule
             Return
         End If
 
-        aggiornaAbilitazioneInteraFormula()
+        RicalcolaFormula()
 
     End Sub
 
@@ -419,7 +419,7 @@ Partial Public Class frmFormule
             ' This is reached only when a row was actually added, because cancel and duplicate
             ' both return earlier.
             cuHasUnsavedChanges = True
-            aggiornaAbilitazioneInteraFormula()
+            RicalcolaFormula()
             SuggerisciIndurenti()
         End If
     End Sub
@@ -431,7 +431,7 @@ Partial Public Class frmFormule
             If MessageBox.Show(Traduzioni.Trad("FOR-MSG-003") & descrizione & Traduzioni.Trad("FOR-MSG-004"), Traduzioni.Trad("FOR-MSG-005"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                 dgvFormula.Rows.Remove(dgvFormula.CurrentRow)
                 cuHasUnsavedChanges = True
-                aggiornaAbilitazioneInteraFormula()
+                RicalcolaFormula()
                 SuggerisciIndurenti()
             End If
         End If
@@ -461,7 +461,7 @@ Partial Public Class frmFormule
             ' value is the same.
             cella.Value = ParseNumero(Convert.ToString(cella.Value))
             cuHasUnsavedChanges = True
-            aggiornaAbilitazioneInteraFormula()
+            RicalcolaFormula()
         End If
     End Sub
 
@@ -640,7 +640,7 @@ Partial Public Class frmFormule
         End If
     End Sub
 
-    Private Sub aggiornaAbilitazioneInteraFormula()
+    Private Sub RicalcolaFormula()
         CalcolaFormula()
         ' The hardener suggestions read the equivalents of the calculation just made.
         SuggerisciIndurenti()
@@ -675,7 +675,7 @@ Partial Public Class frmFormule
     Private Sub TimerStatsPannello_Tick(sender As Object, e As EventArgs)
         ' One tick per burst of changes: the timer is stopped before recalculating.
         _timerRicalcolo.Stop()
-        aggiornaAbilitazioneInteraFormula()
+        RicalcolaFormula()
     End Sub
 
     ''' <summary>
@@ -739,12 +739,12 @@ Partial Public Class frmFormule
             r.Cells(caa.ccm.QV()).Value = Math.Round(ValoreCella(r, caa.ccm.QV()) * 100.0 / totale, 4)
         Next
         cuHasUnsavedChanges = True
-        aggiornaAbilitazioneInteraFormula()
+        RicalcolaFormula()
     End Sub
 
     Private Sub btnSuggerisci_Click(sender As Object, e As EventArgs) Handles btnSuggerisci.Click
         ' Recalculates first, so the doses follow the grid as it is now, then shows them.
-        aggiornaAbilitazioneInteraFormula()
+        RicalcolaFormula()
         TabControl1.SelectedTab = TabPage2
     End Sub
 

@@ -340,7 +340,7 @@ Partial Public Class frmFormule
             End If
 
             ' The files tab now lists the attachments of the new id.
-            LayoutProporzionato()
+            CaricaFileFormula()
         Catch ex As Exception
             MessageBox.Show(ex.Message, Traduzioni.Trad(caa.ccm.tg()), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

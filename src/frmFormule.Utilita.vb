@@ -330,7 +330,7 @@ Partial Public Class frmFormule
 
     Private Sub btnLimitiVOC_Click(sender As Object, e As EventArgs) Handles btnLimitiVOC.Click
         ' The VOC of the last calculation against the selected category's limit.
-        MessageBox.Show(ILimiteTooltip(totaliCalcolo.VOCGL), Traduzioni.Trad("LimitiVOC"), MessageBoxButtons.OK, MessageBoxIcon.Information)
+        MessageBox.Show(TestoLimiteVOC(totaliCalcolo.VOCGL), Traduzioni.Trad("LimitiVOC"), MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
     Private Sub CategoriaVOC_SelectedIndexChanged(sender As Object, e As EventArgs)
@@ -375,7 +375,7 @@ Partial Public Class frmFormule
         Return caa.ccm.Bv()
     End Function
 
-    Private Function LeggiStimoloVOC(ByVal voc As Double) As Integer
+    Private Function LivelloVOC(ByVal voc As Double) As Integer
         Dim ivoc1 As LimitiVOC.CategoriaVOC = LeggiCategoriaVOC()
         If ivoc1 Is Nothing OrElse ivoc1.LimiteGL <= 0 Then Return 0
         If voc > ivoc1.LimiteGL Then Return 2
@@ -386,14 +386,14 @@ Partial Public Class frmFormule
         Return 0
     End Function
 
-    Private Function ILimiteTooltip(ByVal voc As Double) As String
+    Private Function TestoLimiteVOC(ByVal voc As Double) As String
         Dim ivoc1 As LimitiVOC.CategoriaVOC = LeggiCategoriaVOC()
         If ivoc1 Is Nothing Then Return caa.ccm.Bv()
 
         ' Only the exceeded state changes the tooltip wording. A value near the limit (state 1)
         ' still shows the conforming text.
-        Dim nvCompreso As Boolean = LeggiStimoloVOC(voc) = 2
-        Dim stato As String = If(nvCompreso, Traduzioni.Trad("LimiteVOCSuperatoTooltip"), Traduzioni.Trad("LimiteVOCConformeTooltip"))
+        Dim superato As Boolean = LivelloVOC(voc) = 2
+        Dim stato As String = If(superato, Traduzioni.Trad("LimiteVOCSuperatoTooltip"), Traduzioni.Trad("LimiteVOCConformeTooltip"))
         Return caa.ccm.Qb() & voc.ToString(caa.ccm.Or(), CultureInfo.CurrentCulture) &
                caa.ccm.Vz() & Traduzioni.Trad(caa.ccm.OC()) & " " &
                ivoc1.Lettera & caa.ccm.qJ() & ivoc1.Tipo & caa.ccm.nh() &
@@ -401,16 +401,16 @@ Partial Public Class frmFormule
                caa.ccm.Oc() & " " & stato
     End Function
 
-    Private Sub Limite(ByVal rtb As RichTextBox, ByVal voc As Double)
+    Private Sub ScriviLimiteVOC(ByVal rtb As RichTextBox, ByVal voc As Double)
         Dim ivoc1 As LimitiVOC.CategoriaVOC = LeggiCategoriaVOC()
         If ivoc1 Is Nothing Then Return
 
-        Dim nvCompreso As Integer = LeggiStimoloVOC(voc)
-        Dim stato As String = If(nvCompreso = 2, Traduzioni.Trad("LimiteSuperato"),
-                             If(nvCompreso = 1, Traduzioni.Trad("LimiteAvvicinamento"),
+        Dim livello As Integer = LivelloVOC(voc)
+        Dim stato As String = If(livello = 2, Traduzioni.Trad("LimiteSuperato"),
+                             If(livello = 1, Traduzioni.Trad("LimiteAvvicinamento"),
                                                      Traduzioni.Trad("LimiteVOCOK")))
-        Dim statoCol As Color = If(nvCompreso = 2, Color.Firebrick,
-                             If(nvCompreso = 1, Color.DarkOrange, Color.DarkGreen))
+        Dim statoCol As Color = If(livello = 2, Color.Firebrick,
+                             If(livello = 1, Color.DarkOrange, Color.DarkGreen))
 
         ScriviVoce(rtb,
             Traduzioni.Trad(caa.ccm.OC()) & caa.ccm.ez() & ivoc1.Lettera & caa.ccm.qJ() & ivoc1.Tipo & caa.ccm.bH(),

@@ -175,13 +175,13 @@ Public Class FormuleTests
     End Sub
 
     <Fact>
-    Public Sub LeggiStimoloVOC_SogliaAl90PercentoEOltreIlLimite()
+    Public Sub LivelloVOC_SogliaAl90PercentoEOltreIlLimite()
         Dim frm = Apri()
         ' The first category after "none" has a 30 g/L limit.
         frm.cboCategoriaVoc.SelectedIndex = 1
-        Assert.Equal(New Integer() {0, 1, 1, 2}, {26.9, 27, 30, 30.1}.Select(Function(v) CInt(Chiama(frm, "LeggiStimoloVOC", v))).ToArray())
+        Assert.Equal(New Integer() {0, 1, 1, 2}, {26.9, 27, 30, 30.1}.Select(Function(v) CInt(Chiama(frm, "LivelloVOC", v))).ToArray())
         frm.cboCategoriaVoc.SelectedIndex = 0
-        Assert.Equal(0, CInt(Chiama(frm, "LeggiStimoloVOC", 1000.0)))
+        Assert.Equal(0, CInt(Chiama(frm, "LivelloVOC", 1000.0)))
     End Sub
 
     <Fact>
