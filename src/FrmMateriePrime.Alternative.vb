@@ -121,7 +121,7 @@ Partial Public Class FrmMateriePrime
                     formuleAggiornate = sostituzione.FormuleAggiornate
                 End Using
                 ' Runs only when the dialog returned OK.
-                CaricaMateriePrime()
+                CaricaFormuleMateria()
                 ' The conditions short-circuit left to right, so the question is asked only when
                 ' at least one formula changed and every earlier check passes.
                 If formuleAggiornate > 0 AndAlso puoModificare AndAlso Not SchedaRegistrata(riga) AndAlso FormuleConMateria(idMateria).Count = 0 AndAlso MessageBox.Show(Traduzioni.Trad(caa.ccm.ach()), Traduzioni.Trad(caa.ccm.aCw()), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
@@ -574,7 +574,7 @@ Partial Public Class FrmMateriePrime
         ' Columns are narrowed only for a usage in unitaMisura other than abC. Usages found only in the
         ' data show every group.
         Dim filtroAttivo As Boolean = utilizzo <> caa.ccm.Bv() AndAlso unitaMisura.Contains(utilizzo, StringComparer.OrdinalIgnoreCase) AndAlso Not String.Equals(utilizzo, caa.ccm.abC(), StringComparison.OrdinalIgnoreCase)
-        For Each gruppo In securityCatalogFields
+        For Each gruppo In colonnePerUtilizzo
             ' A group is visible when no filter is active or its usage list contains the chosen
             ' usage, ignoring case.
             Dim visibile As Boolean = Not filtroAttivo OrElse gruppo.Item2.Contains(utilizzo, StringComparer.OrdinalIgnoreCase)

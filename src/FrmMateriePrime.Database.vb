@@ -592,7 +592,7 @@ Partial Public Class FrmMateriePrime
 
     Private Sub AggiornaScheda()
         CaricaNote()
-        CaricaMateriePrime()
+        CaricaFormuleMateria()
         CaricaPrezzi()
         CaricaFile()
         CaricaCronologiaCosti()

@@ -11,7 +11,7 @@ Partial Public Class FrmMateriePrime
     ''' </summary>
     Private ReadOnly _colCompKeysFix() As String = {caa.ccm.qt(), caa.ccm.qU()}
 
-    Private Sub CaricaMateriePrime()
+    Private Sub CaricaFormuleMateria()
         ' ResumeLayout sits in Finally so layout resumes after the early returns and after errors.
         dgvFornitori.SuspendLayout()
         Try
@@ -169,7 +169,7 @@ Partial Public Class FrmMateriePrime
             frmDettaglio.ShowDialog(Me)
         End Using
         ' Necessario ricaricare la griglia delle formule poichè la formula potrebbe essere cambiata
-        CaricaMateriePrime()
+        CaricaFormuleMateria()
     End Sub
 
     ''' <summary>
@@ -508,7 +508,7 @@ Partial Public Class FrmMateriePrime
                                 For Each r In rowsToProcess
                                     ' Code and name, both trimmed, are joined with Costanti.DUEP
                                     ' and passed to the import/export record.
-                                    Dim idxOrd As String = GetStringSicuro(r, Costanti.COL_COD_MP_INTERNAL) & Costanti.DUEP & GetStringSicuro(r, Costanti.COL_NOME_MP)
+                                    Dim descrizioneLog As String = GetStringSicuro(r, Costanti.COL_COD_MP_INTERNAL) & Costanti.DUEP & GetStringSicuro(r, Costanti.COL_NOME_MP)
 
                                     If r.RowState = DataRowState.Added Then
                                         For Each col In colComp
@@ -528,7 +528,7 @@ Partial Public Class FrmMateriePrime
                                         If GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP) > 0 Then
                                             Me.AggiungiStoricoPrezzo(conn, trans, newId, GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP))
                                         End If
-                                        RegistraAzione(conn, trans, Costanti.DB_IMPORT, newId, idxOrd)
+                                        RegistraAzione(conn, trans, Costanti.DB_IMPORT, newId, descrizioneLog)
                                         countInsert += 1
 
                                     Else ' Modified
@@ -554,7 +554,7 @@ Partial Public Class FrmMateriePrime
                                         If dtMaterie.Columns.Contains(Costanti.COL_PREZZO_1KG_MP) AndAlso Math.Abs(Convert.ToDouble(r(Costanti.COL_PREZZO_1KG_MP, DataRowVersion.Original)) - GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP)) > 0.0000001 Then
                                             Me.AggiungiStoricoPrezzo(conn, trans, idMP, GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP))
                                         End If
-                                        RegistraAzione(conn, trans, Costanti.DB_UPDATE, idMP, idxOrd)
+                                        RegistraAzione(conn, trans, Costanti.DB_UPDATE, idMP, descrizioneLog)
                                         countUpdate += 1
 
                                     End If

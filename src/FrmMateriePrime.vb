@@ -72,7 +72,7 @@ Partial Public Class FrmMateriePrime
     ''' Shared, so all instances share one list, built once when the type initializes. ReadOnly
     ''' fixes only the reference, so changing the list's contents affects every open form.
     ''' </summary>
-    Private Shared ReadOnly securityCatalogFields As List(Of (String(), String())) = CreaColonnePerUtilizzo()
+    Private Shared ReadOnly colonnePerUtilizzo As List(Of (String(), String())) = CreaColonnePerUtilizzo()
 
     ''' <summary>
     ''' InitializeComponent must come first, since the WithEvents fields below stay Nothing until it
