@@ -479,7 +479,7 @@ Partial Public Class FrmFornitori
                            If(rif = caa.ccm.Bv(), ColoreAvviso, ColoreNeutro))
         ElseIf e.ColumnIndex = colMpDescr.Index Then
             DisegnaTestoDuriga(e.Graphics, e.CellBounds, Convert.ToString(riga(caa.ccm.mS())),
-                               FormulaGrid(Convert.ToString(riga(caa.ccm.Qu()))),
+                               TestoTipoMateria(Convert.ToString(riga(caa.ccm.Qu()))),
                                selezionata, colTxt, ColoreNeutro)
         Else
             Dim chips As New List(Of (String, Color))
@@ -535,7 +535,7 @@ Partial Public Class FrmFornitori
 
     ' === COSTRUZIONE FORMULA ===
 
-    Private Shared Function FormulaGrid(ByVal materiale As String) As String
+    Private Shared Function TestoTipoMateria(ByVal materiale As String) As String
         ' When Trad returns the key unchanged, no translation exists, and the trimmed raw value is
         ' shown instead.
         If String.IsNullOrWhiteSpace(materiale) Then Return caa.ccm.[on]()
@@ -690,8 +690,8 @@ Partial Public Class FrmFornitori
     ' === INTESTAZIONE ===
 
     Private Sub AggiornaIntestazione()
-        Dim codice As String = txtNome.Text.Trim()
-        lblNomeGrande.Text = If(codice = caa.ccm.Bv(), Traduzioni.Trad(caa.ccm.XC()), codice)
+        Dim nome As String = txtNome.Text.Trim()
+        lblNomeGrande.Text = If(nome = caa.ccm.Bv(), Traduzioni.Trad(caa.ccm.XC()), nome)
 
         Dim parti As New List(Of String)
         If txtCodice.Text.Trim() <> caa.ccm.Bv() Then parti.Add(txtCodice.Text.Trim())
@@ -714,8 +714,8 @@ Partial Public Class FrmFornitori
     Private Sub pnlAvatar_Paint(sender As Object, e As PaintEventArgs) Handles pnlAvatar.Paint
         Dim graphics = e.Graphics
         graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-        Dim codice As String = txtNome.Text.Trim()
-        Dim parole = codice.Split(New Char() {" "c, "-"c, "."c}, StringSplitOptions.RemoveEmptyEntries)
+        Dim nome As String = txtNome.Text.Trim()
+        Dim parole = nome.Split(New Char() {" "c, "-"c, "."c}, StringSplitOptions.RemoveEmptyEntries)
         Dim iniziali As String = caa.ccm.Xc()
         ' Examples: "Acme Chemicals" gives "AC" and "Zeta" gives "ZE". Space, hyphen and dot
         ' separate words.
@@ -730,14 +730,14 @@ Partial Public Class FrmFornitori
             Color.FromArgb(40, 140, 80), Color.FromArgb(220, 120, 20),
             Color.FromArgb(200, 70, 90), Color.FromArgb(30, 150, 160)}
         Dim coloreCerchio As Color
-        If codice = caa.ccm.Bv() Then
+        If nome = caa.ccm.Bv() Then
             coloreCerchio = ColoreNeutro
         Else
             ' The colour comes from the sum of UTF-16 codes modulo 6, so the same name always gets
             ' the same colour. For example, "AB" gives 65 + 66 = 131, and 131 mod 6 = 5, the last
             ' entry.
             Dim somma As Integer = 0
-            For Each c As Char In codice
+            For Each c As Char In nome
                 somma += AscW(c)
             Next
             coloreCerchio = paletteAvatar(somma Mod paletteAvatar.Length)
