@@ -34,7 +34,7 @@ Public Module Fornitori
             Do
                 n += 1
                 codice = caa.ccm.Ff() & n.ToString(caa.ccm.FG())
-            Loop While ExCodice(cn, codice)
+            Loop While EsisteCodice(cn, codice)
             Using cmd As New SqliteCommand(caa.ccm.Fg(), cn)
                 cmd.Parameters.AddWithValue(caa.ccm.bL(), codice)
                 cmd.Parameters.AddWithValue(caa.ccm.bo(), nome)
@@ -44,7 +44,7 @@ Public Module Fornitori
         Next
     End Sub
 
-    Private Function ExCodice(cn As SqliteConnection, codice As String) As Boolean
+    Private Function EsisteCodice(cn As SqliteConnection, codice As String) As Boolean
         Using cmd As New SqliteCommand(caa.ccm.FH(), cn)
             cmd.Parameters.AddWithValue(caa.ccm.bL(), codice)
             Return Convert.ToInt32(cmd.ExecuteScalar()) > 0
