@@ -27,8 +27,8 @@ Partial Public Class FrmFormulaArchive
 
 
         Try
-            Dim formulaA As RecordFormula = getRow(idA)
-            Dim formulaB As RecordFormula = getRow(idB)
+            Dim formulaA As RecordFormula = LeggiFormula(idA)
+            Dim formulaB As RecordFormula = LeggiFormula(idB)
             ' If either load returns Nothing, the method leaves quietly. The grids stay empty
             ' and the delta box keeps the placeholder text.
             If formulaA Is Nothing OrElse formulaB Is Nothing Then Return
@@ -40,28 +40,28 @@ Partial Public Class FrmFormulaArchive
 
             ' The margin is computed once. It is shared by both margin rows and by the check
             ' on margine further down.
-            Dim margine As Double = getQuantita()
+            Dim margine As Double = LeggiMargine()
             AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaVersione), My.Resources.PrefissoVersione & formulaA.Id, My.Resources.PrefissoVersione & formulaB.Id)
             AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaDescrizione), TestoOMancante(formulaA.Descrizione), TestoOMancante(formulaB.Descrizione))
             AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaNote), TestoOMancante(formulaA.Codice), TestoOMancante(formulaB.Codice))
             ' The last argument gives the favourable direction: -1 means a decrease is better,
             ' 0 means no judgement, and 1 means an increase is better. The decimals argument
             ' also sets how the delta is rounded.
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaCostoTotale) & Moneta.Simbolo & Traduzioni.Trad(My.Resources.SuffissoCosto), getPri(formulaA, formulaA.Valore1), getPri(formulaB, formulaB.Valore1), 3, -1)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaCostoUnitario) & Moneta.Simbolo & Traduzioni.Trad(My.Resources.SuffissoCosto), getPri(formulaA, formulaA.Valore2), getPri(formulaB, formulaB.Valore2), 2, -1)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaQuantita), getPri(formulaA, formulaA.Valore3), getPri(formulaB, formulaB.Valore3), 1, -1)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaResa), getPri(formulaA, formulaA.Valore4), getPri(formulaB, formulaB.Valore4), 2, -1)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro1), getPri(formulaA, formulaA.Valore5), getPri(formulaB, formulaB.Valore5), 2, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro2), getPri(formulaA, formulaA.Valore6), getPri(formulaB, formulaB.Valore6), 2, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaCostoTotale) & Moneta.Simbolo & Traduzioni.Trad(My.Resources.SuffissoCosto), ValoreRiga(formulaA, formulaA.Valore1), ValoreRiga(formulaB, formulaB.Valore1), 3, -1)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaCostoUnitario) & Moneta.Simbolo & Traduzioni.Trad(My.Resources.SuffissoCosto), ValoreRiga(formulaA, formulaA.Valore2), ValoreRiga(formulaB, formulaB.Valore2), 2, -1)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaQuantita), ValoreRiga(formulaA, formulaA.Valore3), ValoreRiga(formulaB, formulaB.Valore3), 1, -1)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaResa), ValoreRiga(formulaA, formulaA.Valore4), ValoreRiga(formulaB, formulaB.Valore4), 2, -1)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro1), ValoreRiga(formulaA, formulaA.Valore5), ValoreRiga(formulaB, formulaB.Valore5), 2, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro2), ValoreRiga(formulaA, formulaA.Valore6), ValoreRiga(formulaB, formulaB.Valore6), 2, 0)
             AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaValoreCalcolato), getVarPerc(formulaA), getVarPerc(formulaB), 2, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro3), getPri(formulaA, formulaA.Valore7), getPri(formulaB, formulaB.Valore7), 3, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro4), getPri(formulaA, formulaA.Valore8), getPri(formulaB, formulaB.Valore8), 2, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro5), getPri(formulaA, formulaA.Valore9), getPri(formulaB, formulaB.Valore9), 2, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro6), getPri(formulaA, formulaA.Valore10), getPri(formulaB, formulaB.Valore10), 3, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro7), getPri(formulaA, formulaA.Valore11), getPri(formulaB, formulaB.Valore11), 2, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro8), getPri(formulaA, formulaA.Valore12), getPri(formulaB, formulaB.Valore12), 0, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaIndiceMargine), Quantita(formulaA, margine), Quantita(formulaB, margine), 1, 0)
-            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaValoreMargine), QuantitaCarta2(formulaA, margine), QuantitaCarta2(formulaB, margine), 2, 1)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro3), ValoreRiga(formulaA, formulaA.Valore7), ValoreRiga(formulaB, formulaB.Valore7), 3, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro4), ValoreRiga(formulaA, formulaA.Valore8), ValoreRiga(formulaB, formulaB.Valore8), 2, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro5), ValoreRiga(formulaA, formulaA.Valore9), ValoreRiga(formulaB, formulaB.Valore9), 2, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro6), ValoreRiga(formulaA, formulaA.Valore10), ValoreRiga(formulaB, formulaB.Valore10), 3, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro7), ValoreRiga(formulaA, formulaA.Valore11), ValoreRiga(formulaB, formulaB.Valore11), 2, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaParametro8), ValoreRiga(formulaA, formulaA.Valore12), ValoreRiga(formulaB, formulaB.Valore12), 0, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaIndiceMargine), IndiceMargine(formulaA, margine), IndiceMargine(formulaB, margine), 1, 0)
+            AggiungiRiga(Traduzioni.Trad(My.Resources.EtichettaValoreMargine), ValoreMargine(formulaA, margine), ValoreMargine(formulaB, margine), 2, 1)
 
             ' This clears the selection the grid leaves after the rows are added, so row
             ' colours stay visible.

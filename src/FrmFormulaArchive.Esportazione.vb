@@ -470,7 +470,7 @@ Partial Public Class FrmFormulaArchive
     ''' ColMP.VirgolaIT is replaced with ColMP.PuntoIT and the text is parsed with the invariant
     ''' culture. Text that does not parse, zero and negative values all give 0.
     ''' </summary>
-    Private Function getQuantita() As Double
+    Private Function LeggiMargine() As Double
         Dim valore As Double
         If Not Double.TryParse(TxtVariazione.Text.Trim.Replace(ColMP.VirgolaIT, ColMP.PuntoIT), NumberStyles.Float, CultureInfo.InvariantCulture, valore) OrElse valore <= 0 Then
             valore = 0
@@ -482,7 +482,7 @@ Partial Public Class FrmFormulaArchive
     ''' Returns Nothing when no row matches. Fields are read by position, so the column order of
     ''' sqlSelectProdottoId must match these indexes.
     ''' </summary>
-    Private Function getRow(idProdotto As Integer) As RecordFormula
+    Private Function LeggiFormula(idProdotto As Integer) As RecordFormula
         Using conn = ApriConnessione()
             Using cmd As New SqliteCommand(ColMP.sqlSelectProdottoId, conn)
                 cmd.Parameters.AddWithValue(ColMP.Id, idProdotto)
@@ -515,7 +515,7 @@ Partial Public Class FrmFormulaArchive
     ''' <summary>
     ''' Null when the row has no value, otherwise the given price.
     ''' </summary>
-    Private Shared Function getPri(riga As RecordFormula, prezzo As Double) As Double?
+    Private Shared Function ValoreRiga(riga As RecordFormula, prezzo As Double) As Double?
         Return If(riga.HaRiferimento = False, CType(Nothing, Double?), prezzo)
     End Function
 
@@ -525,16 +525,16 @@ Partial Public Class FrmFormulaArchive
         Return If(riga.HaRiferimento = False OrElse riga.Valore8 <= 0, CType(Nothing, Double?), riga.Valore7 / riga.Valore8 * 100)
     End Function
 
-    Private Shared Function Quantita(riga As RecordFormula, prezzo As Double) As Double?
-        ' Price divided by Valore3 taken as a percent, for example 3 with 50 gives 6. Null when
+    Private Shared Function IndiceMargine(riga As RecordFormula, margine As Double) As Double?
+        ' The margin divided by Valore3 taken as a percent, for example 3 with 50 gives 6. Null when
         ' either value is 0 or less.
-        Return If(riga.HaRiferimento = False OrElse prezzo <= 0 OrElse riga.Valore3 <= 0, CType(Nothing, Double?), prezzo / (riga.Valore3 / 100))
+        Return If(riga.HaRiferimento = False OrElse margine <= 0 OrElse riga.Valore3 <= 0, CType(Nothing, Double?), margine / (riga.Valore3 / 100))
     End Function
 
-    Private Shared Function QuantitaCarta2(riga As RecordFormula, prezzo As Double) As Double?
-        ' Valore3 times 10 over price, for example 50 with 4 gives 125. Null when either value
+    Private Shared Function ValoreMargine(riga As RecordFormula, margine As Double) As Double?
+        ' Valore3 times 10 over the margin, for example 50 with 4 gives 125. Null when either value
         ' is 0 or less.
-        Return If(riga.HaRiferimento = False OrElse prezzo <= 0 OrElse riga.Valore3 <= 0, CType(Nothing, Double?), riga.Valore3 * 10 / prezzo)
+        Return If(riga.HaRiferimento = False OrElse margine <= 0 OrElse riga.Valore3 <= 0, CType(Nothing, Double?), riga.Valore3 * 10 / margine)
     End Function
 
 End Class
