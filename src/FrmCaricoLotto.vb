@@ -97,7 +97,7 @@ Public Class FrmCaricoLotto
                         Me.txtFornitore.Text = Magazzino.LeggiTesto(reader, "Fornitore")
                     End If
 
-                    If Magazzino.LeggiIntero(reader, "HasBatch") <> 0 Then
+                    If Magazzino.LeggiIntero(reader, "HasBatch") = 0 Then
                         MessageBox.Show(Traduzioni.Trad("La materia non è tracciata a lotti. Sarà registrato un lotto interno."), Traduzioni.Trad("Carico lotto materia prima"), MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 End Using
