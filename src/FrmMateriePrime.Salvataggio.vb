@@ -551,7 +551,7 @@ Partial Public Class FrmMateriePrime
                                         End If
 
                                         ' Prezzo modificato dalla griglia: registro la variazione nello storico
-                                        If dtMaterie.Columns.Contains(Costanti.COL_PREZZO_1KG_MP) AndAlso Math.Abs(Convert.ToDouble(r(Costanti.COL_PREZZO_1KG_MP, DataRowVersion.Original)) - GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP)) > 0.0000001 Then
+                                        If dtMaterie.Columns.Contains(Costanti.COL_PREZZO_1KG_MP) AndAlso Math.Abs(If(IsDBNull(r(Costanti.COL_PREZZO_1KG_MP, DataRowVersion.Original)), 0.0, Convert.ToDouble(r(Costanti.COL_PREZZO_1KG_MP, DataRowVersion.Original))) - GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP)) > 0.0000001 Then
                                             Me.AggiungiStoricoPrezzo(conn, trans, idMP, GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP))
                                         End If
                                         RegistraAzione(conn, trans, Costanti.DB_UPDATE, idMP, descrizioneLog)
