@@ -340,9 +340,9 @@ Partial Public Class FrmMateriePrime
     ''' <summary>
     ''' A missing column or null gives 0. Non-numeric content still throws.
     ''' </summary>
-    Private Shared Function GetDoubleSicuro(ByVal row As DataRow, ByVal col As String) As Double
+    Private Shared Function GetDoubleSicuro(ByVal row As DataRow, ByVal col As String, Optional ByVal versione As DataRowVersion = DataRowVersion.Default) As Double
         If Not row.Table.Columns.Contains(col) Then Return 0
-        Dim v = row(col)
+        Dim v = row(col, versione)
         If (v Is Nothing OrElse v Is DBNull.Value) Then Return 0.0
         Return Convert.ToDouble(v)
     End Function
@@ -551,7 +551,7 @@ Partial Public Class FrmMateriePrime
                                         End If
 
                                         ' Prezzo modificato dalla griglia: registro la variazione nello storico
-                                        If dtMaterie.Columns.Contains(Costanti.COL_PREZZO_1KG_MP) AndAlso Math.Abs(If(IsDBNull(r(Costanti.COL_PREZZO_1KG_MP, DataRowVersion.Original)), 0.0, Convert.ToDouble(r(Costanti.COL_PREZZO_1KG_MP, DataRowVersion.Original))) - GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP)) > 0.0000001 Then
+                                        If dtMaterie.Columns.Contains(Costanti.COL_PREZZO_1KG_MP) AndAlso Math.Abs(GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP, DataRowVersion.Original) - GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP)) > 0.0000001 Then
                                             Me.AggiungiStoricoPrezzo(conn, trans, idMP, GetDoubleSicuro(r, Costanti.COL_PREZZO_1KG_MP))
                                         End If
                                         RegistraAzione(conn, trans, Costanti.DB_UPDATE, idMP, descrizioneLog)
